@@ -1,6 +1,6 @@
 Imports System.IO
 Module Module1
-  Public currAppPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+  Public currAppPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
   Public FileName(5) As String
   Public AppName As String = "LanveFen CaldeRo"
   Sub Main()

@@ -1,0 +1,27 @@
+#!/usr/bin/env bash
+# ./start.sh Sync|Optimizer|DalviLor|BravaNix : runs a built program (./test.sh or dotnet build
+# Enterprise.sln -c Release builds them) under mono with MONO_IOMAP=all. The device programs
+# Sync and DalviLor are first copied into ${DEVICE_ROOT:-/}/Program Files/CaldeRo, as the
+# device's installer did, and run there.
+set -eu
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+case "${1:-}" in
+  Sync)      dir=001_Sync/src;            exe=Sync.exe ;;
+  Optimizer) dir=002_Optimizer/src;       exe=Optimizer.exe ;;
+  DalviLor)  dir=004_DalviLor/src;        exe=CaldeRo.exe ;;
+  BravaNix)  dir=005_BravaNix/src;        exe=BravaNix.exe ;;
+  *) echo "usage: $0 Sync|Optimizer|DalviLor|BravaNix" >&2; exit 2 ;;
+esac
+bin=$dir/bin/Release/net48
+[ -f "$bin/$exe" ] || dotnet build "$dir" -c Release -nologo -v q
+case "$1" in
+  Sync|DalviLor)
+    dev="${DEVICE_ROOT:-/}/Program Files/CaldeRo"
+    mkdir -p "$dev"
+    cp -r "$bin"/. "$dev"/
+    cd "$dev" ;;
+  *) cd "$bin" ;;
+esac
+shift
+exec mono "$exe" "$@"
