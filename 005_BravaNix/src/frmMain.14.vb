@@ -14,7 +14,6 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
 
-    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hWnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
 
 #Region "Delete Record Functions"
     ''' <summary>
@@ -486,7 +485,6 @@ Partial Public Class frmMain
     End Sub
 
     'Developer Options Panel Here
-    Private WithEvents my_rapi As RAPI
     Private WithEvents my_activesync As OpenNETCF.Desktop.Communication.ActiveSync
 
     ''' <summary>

@@ -242,16 +242,6 @@ Partial Public Class frmMain
 		End Try
 	End Function
 
-       ''' <summary>
-       ''' Turns a field into SQL literal text. Nothing or DBNull gives an empty string, and single
-       ''' quotes are doubled. Non-string values go through CStr, so dates and numbers take the
-       ''' current culture's format.
-       ''' </summary>
-       Private Function SqlText(ByVal Value As Object) As String
-           If Value Is Nothing OrElse IsDBNull(Value) Then Return ""
-           Return CStr(Value).Replace("'", "''")
-       End Function
-
        Private Function MoveResigedProfile(ByVal SrcPath As String, ByVal DesPath As String)
            ' The array's upper bound of 12 gives it 13 slots. The last stays Nothing and the loop
            ' never reaches it.

@@ -276,8 +276,8 @@ Partial Public Class frmMain
         ' Opens at most one print window and disables this form so the user works in the print
         ' window.
         If fPrint Is Nothing Then
-            Dim Print As New frmPrint
-            Print.Show()
+            fPrint = New frmPrint
+            fPrint.Show()
             Me.Enabled = False
         End If
     End Sub
