@@ -697,6 +697,10 @@ Module AnalysisProcess
         fTarg.Write(srcFile, 0, Convert.ToInt32(fs.Length))
         fs.Close()
         fTarg.Close()
+        ' The graph goes over the marked copy, into the same file.
+        Dim markedGraph As New Bitmap(New MemoryStream(srcFile))
+        Graphics.FromImage(markedGraph).DrawImage(bmpGraph, 0, 0, bmpGraph.Width, bmpGraph.Height)
+        markedGraph.Save(targFilePath, Imaging.ImageFormat.Bmp)
 
         Array.Clear(ReflectiveMap, 0, ReflectiveMap.Length)
         Array.Clear(Center_drynessMask, 0, Center_drynessMask.Length)
@@ -1085,7 +1089,7 @@ Module AnalysisProcess
                     If x_sub01 < 0 Then x_sub01 = 0
                     If y_sub01 < 0 Then y_sub01 = 0
                     If x_plus01 > img.Width - 1 Then x_plus01 = img.Width - 1
-                    If y_plus01 > img.Width - 1 Then y_plus01 = img.Width - 1
+                    If y_plus01 > img.Height - 1 Then y_plus01 = img.Height - 1
 
                     ' Neighbours run round the pixel with y growing downward: p2 left, p3 lower
                     ' left, p4 below, p5 lower right, p6 right, p7 upper right, p8 above, p9 upper
@@ -1111,6 +1115,7 @@ Module AnalysisProcess
 
                     ' Counts 0-to-1 steps going round the ring. Exactly one step means the set
                     ' neighbours form a single run, so deleting the pixel cannot split the line.
+                    N1 = 0
                     If p3 - p2 = 1 Then N1 += 1
                     If p4 - p3 = 1 Then N1 += 1
                     If p5 - p4 = 1 Then N1 += 1
@@ -1163,7 +1168,7 @@ Module AnalysisProcess
                     If x_sub01 < 0 Then x_sub01 = 0
                     If y_sub01 < 0 Then y_sub01 = 0
                     If x_plus01 > img.Width - 1 Then x_plus01 = img.Width - 1
-                    If y_plus01 > img.Width - 1 Then y_plus01 = img.Width - 1
+                    If y_plus01 > img.Height - 1 Then y_plus01 = img.Height - 1
 
                     p1 = thinTemp(thinX, thinY)
                     p2 = thinTemp(x_sub01, thinY)
@@ -1504,6 +1509,10 @@ Module AnalysisProcess
         fTarg.Write(srcFile, 0, Convert.ToInt32(fs.Length))
         fs.Close()
         fTarg.Close()
+        ' The graph goes over the marked copy, into the same file.
+        Dim markedGraph As New Bitmap(New MemoryStream(srcFile))
+        Graphics.FromImage(markedGraph).DrawImage(graphBitmap, 0, 0, graphBitmap.Width, graphBitmap.Height)
+        markedGraph.Save(targFilePath, Imaging.ImageFormat.Bmp)
 
         Array.Clear(ReflectiveMap, 0, ReflectiveMap.Length)
         Array.Clear(gausDataG, 0, gausDataG.Length)
@@ -2000,9 +2009,13 @@ Module AnalysisProcess
         graph.DrawString("Pores is " & poreStatement, fontOneScore, New SolidBrush(Color.Blue), 13, 44)
 
         fTarg = New FileStream(targFilePath, FileMode.OpenOrCreate, FileAccess.Write)
-        fTarg.Write(srcFile, 0, Convert.ToInt32(srcFile.Length))
+        fTarg.Write(srcFile, 0, Convert.ToInt32(fs.Length))
         fTarg.Close()
         fs.Close()
+        ' The graph goes over the marked copy, into the same file.
+        Dim markedGraph As New Bitmap(New MemoryStream(srcFile))
+        Graphics.FromImage(markedGraph).DrawImage(bmpGraph, 0, 0, bmpGraph.Width, bmpGraph.Height)
+        markedGraph.Save(targFilePath, Imaging.ImageFormat.Bmp)
 
         Array.Clear(ReflectiveMap, 0, img.Width * img.Height)
         Array.Clear(GreyMap, 0, img.Width * img.Height)

@@ -333,6 +333,7 @@ Module calderoReportModule
                 calderoReportPrinter.DrawLine(248, 681, 488, 681, Color.DarkGray)
                 calderoReportPrinter.DrawLine(248, 701, 488, 701, Color.DarkGray)
                 calderoReportPrinter.DrawLine(248, 721, 488, 721, Color.DarkGray)
+                calderoReportPrinter.EndDoc()
 
             Catch ex As PrinterCEException
                 ' A PrinterCE failure shuts the printer down here and clears the reference, so the
@@ -693,6 +694,7 @@ Module calderoReportModule
                     calderoReportPrinter.DrawLine(248, 701, 488, 701, Color.DarkGray)
                     calderoReportPrinter.DrawLine(248, 721, 488, 721, Color.DarkGray)
                 Next
+                calderoReportPrinter.EndDoc()
 
             Catch ex As PrinterCEException
                 ' A PrinterCE failure shuts the printer down here and clears the reference, so
