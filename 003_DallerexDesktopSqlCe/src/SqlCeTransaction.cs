@@ -47,7 +47,7 @@ namespace Dallerex.DesktopSqlCe
             if (m_pipe.WaitForAny())
             {
                 PipeMessage receipt = m_pipe.GetMessage();
-                if (receipt.Code == (uint)ResultCode.Failure)
+                if (receipt.Code == (uint)CommandCode.Fail)
                     throw new SqlCeException(m_pipe);
             }
             else {
