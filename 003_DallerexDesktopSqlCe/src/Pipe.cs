@@ -32,7 +32,6 @@ namespace Dallerex.DesktopSqlCe
 
 		public License License
 		{
-			get { return m_license; }
 			set { m_license = value; }
 		}
 
