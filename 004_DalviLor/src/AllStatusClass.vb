@@ -14,7 +14,7 @@ Module AllStatusClass
         ''' </summary>
         Public Shared NewUpdated As String = "New,Updated"
         Public Shared NewDeleted As String = "New,Deleted" ' not need, with new will not connected to Desktop
-        Public Shared NewUpdatedDeleted As String = "New,Updated,Delete"
+        Public Shared NewUpdatedDeleted As String = "New,Updated,Deleted"
         Public Shared UpdatedDeleted As String = "Updated,Deleted"
         Public Shared NewRecord As String = "New"
     End Class

@@ -665,8 +665,8 @@ Public Class CoreDB
 
             Dim CustomerTableName As String = "Customer"
             Dim CustomerValueStr As String = ""
-            Dim RecordStatus As String
-            Dim SyncStatus As String
+            Dim RecordStatus As String = ""
+            Dim SyncStatus As String = ""
 
             'Convert distributor record status for the record in Customer table
             CustomerValueStr = CustomerValueStr & "'" & DBValue(oldCustomer("ID")) & "',"
@@ -714,8 +714,8 @@ Public Class CoreDB
 
             Dim ProfileTableName As String = "Profile"
             Dim ProfileValueStr As String = ""
-            Dim RecordStatus As String
-            Dim SyncStatus As String
+            Dim RecordStatus As String = ""
+            Dim SyncStatus As String = ""
 
             ' This row is positional like the customer row. The field order must follow the new
             ' Profile table's columns, including the five empty strings at the end.

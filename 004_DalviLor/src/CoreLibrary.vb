@@ -21,7 +21,7 @@ Public Class CoreLibrary
                     If UpdateResult = "OldSync" Then
                         If Not UpdateFrom0157To0200() Then
                             MsgBox("Uable to update from old version.")
-                            Application.Exit()
+                            End
                         End If
                     End If
                 End If

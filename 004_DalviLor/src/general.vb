@@ -28,7 +28,7 @@ Module General
     ''' <summary>
     ''' Every path below except DataFilePath is built from the executable's folder.
     ''' </summary>
-    Public currAppPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().GetName().CodeBase)
+    Public currAppPath As String = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location)
     Public db_name As String = "caldero_db.sdf"
     Public db_location As String = currAppPath & "\" & db_name
     Public System_db_name As String = "system_db.sdf"
