@@ -96,9 +96,9 @@ Public Class frmMain
 
 #Region "Form Events"
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' CodeBase names the assembly file, so its directory is the application folder that holds
+        ' Location names the assembly file, so its directory is the application folder that holds
         ' both databases.
-        general.currAppPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        general.currAppPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location)
         general.profileDBConnStr = "Data Source=" & general.currAppPath & "\profile_db.sdf"
 
         ' Runs before the preferences are read, so the profile database is in place first.
