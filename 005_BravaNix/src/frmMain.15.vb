@@ -425,6 +425,7 @@ Partial Public Class frmMain
                             Return False
                         Else
                             General.Log("Location: IsCaldeRoPPCIsRunning()", "PPC CaldeRo can not be killed")
+                            CopyTxtToDevice("StopSyncExe")
                             MsgDialog("[Serious Error] CaldeRo PPC can not be stopped.")
                             Return True
                         End If
@@ -443,6 +444,7 @@ Partial Public Class frmMain
                 End If
             Else
                 General.Log("Location: IsCaldeRoPPCIsRunning()", "Sync.exe has not respond")
+                CopyTxtToDevice("StopSyncExe")
                 MsgDialog("[Serious Error] CaldeRo PPC can not be detected if it is running or not.")
                 Return True
             End If
@@ -492,7 +494,6 @@ Partial Public Class frmMain
         Dim n As Integer
         ' The loop ends on the first copy that succeeds.
         Do
-            n = 0
             Try
                 '' For avoiding copy fail which cause for desktop txt is created irrdpoerly
                 Dim tickcount As Integer = System.Environment.TickCount

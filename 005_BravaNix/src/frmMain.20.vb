@@ -95,10 +95,10 @@ Partial Public Class frmMain
                 End If
 
                 Dim ppcpath As String = PPC_DataFilePath & "\" & SyncCustomerID.ToString & "\" & SyncProfileID.ToString
-                Call CopyProfileImageFromPPC(desktoppath, ppcpath)
+                Dim Copied As Boolean = CopyProfileImageFromPPC(desktoppath, ppcpath)
 
-                'Delete file from pocket pc
-                my_rapi.RemoveDeviceDirectory(ppcpath, True)
+                'Delete file from pocket pc once every image there has reached the desktop
+                If Copied Then my_rapi.RemoveDeviceDirectory(ppcpath, True)
 
             Catch ex As Exception
                 ' File errors are only logged. The record is already inserted, so the function
@@ -115,9 +115,10 @@ Partial Public Class frmMain
             Return False
         End Try
     End Function
-    Private Sub CopyProfileImageFromPPC(ByVal desktoppath As String, ByVal ppcpath As String)
+    Private Function CopyProfileImageFromPPC(ByVal desktoppath As String, ByVal ppcpath As String) As Boolean
 
         Try
+            CopyProfileImageFromPPC = True
             Dim FileCount As Integer = 12
             Dim filename(FileCount) As String
             filename(0) = "discGraph1.bmp"
@@ -154,12 +155,14 @@ Partial Public Class frmMain
                         Log("Location: CopyProfileImageFromPPC() - All Discoloration files can not be copied", "")
                     End If
                 End If
+                If Not File.Exists(desktoppath & "\" & filename(i)) AndAlso my_rapi.DeviceFileExists(ppcpath & "\" & filename(i)) Then CopyProfileImageFromPPC = False
             Next
         Catch ex As Exception
             Log("frmMain.vb - CopyDataFiles() Description: Copy file from pocket pc", ex.Message)
+            CopyProfileImageFromPPC = False
         End Try
 
-    End Sub
+    End Function
     Private Function UpdateDesktopProfile(ByVal dis_UUID As String, ByVal Profile_dr As DataRow) As Boolean
         Try
             Dim tablename As String = "Profile"
