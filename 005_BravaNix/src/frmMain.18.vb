@@ -102,7 +102,7 @@ Partial Public Class frmMain
                         bSyncStatusUpdatedRecord = True
                     End If
 
-                    If drPPCRecord("SyncStatus").ToString.LastIndexOf("Delete") <> -1 Then
+                    If drPPCRecord("SyncStatus").ToString.LastIndexOf("Deleted") <> -1 Then
                         bSyncStatusDeletedRecord = True
                     End If
 
@@ -288,7 +288,7 @@ Partial Public Class frmMain
                                         bSyncStatusUpdatedRecord3 = True
                                     End If
 
-                                    If drPPCRecord2("SyncStatus").ToString.LastIndexOf("Delete") <> -1 Then
+                                    If drPPCRecord2("SyncStatus").ToString.LastIndexOf("Deleted") <> -1 Then
                                         bSyncStatusDeletedRecord3 = True
                                     End If
 
