@@ -2176,7 +2176,7 @@ Module AnalysisProcess
                 Next
                 meanHigh /= img.Height * img.Width - cumHist(threshold)
             End If
-            variance = cumHist(threshold) * (img.Height * img.Width - cumHist(threshold)) * (meanLow - meanHigh) * (meanLow - meanHigh)
+            variance = CDbl(cumHist(threshold)) * (img.Height * img.Width - cumHist(threshold)) * (meanLow - meanHigh) * (meanLow - meanHigh)
             If variance > maxVariance Then
                 maxVariance = variance
                 bestThreshold = threshold
