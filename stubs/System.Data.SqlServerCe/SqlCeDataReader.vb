@@ -24,8 +24,9 @@ Namespace System.Data.SqlServerCe
             Return inner.GetInt32(ordinal)
         End Function
 
+        ' A datetime column holds text here: the device code writes M/d/yyyy h:mm:ss AM, SQLite ISO 8601.
         Public Function GetDateTime(ByVal ordinal As Integer) As DateTime
-            Return inner.GetDateTime(ordinal)
+            Return DateTime.Parse(inner.GetString(ordinal), Globalization.CultureInfo.InvariantCulture)
         End Function
 
         Public Function GetValue(ByVal ordinal As Integer) As Object
