@@ -35,9 +35,3 @@ INSERT INTO Weighting VALUES ('32', '0.25', '0.25', '0.25', '0.25');
 CREATE TABLE market (country_id TEXT, language TEXT, description TEXT);
 INSERT INTO market VALUES ('32', 'en', 'Market 32');
 
--- skin profile part of the main window (frmMain.Imaging.vb)
-INSERT INTO MultiLanguage VALUES
- ('0301en', 'Skin profile'), ('0304en', 'Capture'), ('0305en', 'Analyse'), ('0306en', 'Print'),
- ('0307en', 'Print list'), ('0308en', 'Help'), ('0309en', 'Full screen'), ('0310en', 'Profiles remaining'),
- ('0311en', 'Profile ID'), ('0312en', 'Recommended system'), ('0313en', 'Total score'),
- ('0314en', 'Choose or add a customer (and a profile) first.'), ('0315en', 'Wear make-up');
