@@ -17,7 +17,7 @@ Public Module General
     Public currCustomerID As Integer = 0
     Public currProfileID As Integer = 0
 
-    Public LanguageID As String = "E"
+    Public LanguageID As String = "en"
     Public dsLanguage As New DataSet
 
     ' Jscape licence key: none is held here.
@@ -40,7 +40,18 @@ Public Module General
     Public fEditProfile As frmEditProfile
 
     Public Sub Main()
-        currAppPath = Application.StartupPath
+        LoadSettings(Application.StartupPath)
+        Application.EnableVisualStyles()
+        fMain = New frmMain
+        Application.Run(fMain)
+    End Sub
+
+    ''' <summary>
+    ''' Sets the paths from the program's folder and reads the language (Lang.txt), the language
+    ''' tables and the tab images.
+    ''' </summary>
+    Public Sub LoadSettings(ByVal AppPath As String)
+        currAppPath = AppPath
         DataFilePath = currAppPath & "\CustomerFile"
         dbConnStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & currAppPath & "\caldero.mdb"
         If File.Exists(currAppPath & "\Lang.txt") Then
@@ -48,6 +59,7 @@ Public Module General
             LanguageID = sr.ReadLine
             sr.Close()
         End If
+        dsLanguage = New DataSet
         Dim da As New OleDbDataAdapter("SELECT * FROM LanguageType", dbConnStr)
         da.Fill(dsLanguage, "LanguageType")
         da = New OleDbDataAdapter("SELECT * FROM Language", dbConnStr)
@@ -55,10 +67,6 @@ Public Module General
         ActiveTabImage = Image.FromFile(currAppPath & "\tab_active.jpg")
         InactiveTabImage = Image.FromFile(currAppPath & "\tab_inactive.jpg")
         MouseEnterTabImage = Image.FromFile(currAppPath & "\tab_mouseenter.jpg")
-
-        Application.EnableVisualStyles()
-        fMain = New frmMain
-        Application.Run(fMain)
     End Sub
 
     ''' <summary>
@@ -81,8 +89,7 @@ Public Module General
 
     ''' <summary>
     ''' INSERT INTO TableName VALUES (Values) on the desktop database; False on failure. With
-    ''' LogError False (the form the distributor insert uses, which falls back to an update) a
-    ''' failure is not logged.
+    ''' Quiet True (the distributor insert, which falls back to an update) a failure is not logged.
     ''' </summary>
     Public Function InsertRecord(ByVal TableName As String, ByVal Values As String, Optional ByVal Quiet As Boolean = False) As Boolean
         Return Execute("INSERT INTO " & TableName & " VALUES (" & Values & ")", Quiet)

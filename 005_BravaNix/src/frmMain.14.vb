@@ -87,7 +87,7 @@ Partial Public Class frmMain
                             For k = 0 To profCounter - 1
                                 For i = 0 To Profile_ds.Profile.Rows.Count - 1
                                     dRowP = Profile_ds.Profile.Rows(i)
-                                    If dRowP.Item("UUID") = dRowUUID And dRowP.Item("CustomerID") = dRowID Then
+                                    If dRowP.Item("UUID") = dRowUUID And dRowP.Item("CustomerID") = dRowID And dRowP.Item("RecordStatus") <> "Inactive" Then
                                         dRowP.Item("RecordStatus") = "Inactive"
                                         If dRowP.Item("SyncStatus") = "Normal" Then
                                             dRowP.Item("SyncStatus") = "Deleted"
@@ -167,7 +167,7 @@ Partial Public Class frmMain
                             For k = 0 To profCounter - 1
                                 For i = 0 To Profile_ds.Profile.Rows.Count - 1
                                     dRowP = Profile_ds.Profile.Rows(i)
-                                    If dRowP.Item("UUID") = dRowUUID And dRowP.Item("CustomerID") = dRowID Then
+                                    If dRowP.Item("UUID") = dRowUUID And dRowP.Item("CustomerID") = dRowID And dRowP.Item("RecordStatus") <> "Inactive" Then
                                         dRowP.Item("RecordStatus") = "Inactive"
                                         If dRowP.Item("SyncStatus") = "Normal" Then
                                             dRowP.Item("SyncStatus") = "Deleted"
