@@ -6,8 +6,8 @@ Namespace System.Data.SqlServerCe
         Friend ReadOnly Inner As SqliteConnection
 
         Public Sub New(ByVal connectionString As String)
-            ' WAL: a reader left open does not lock out writers, as on SQL CE.
-            Inner = New SqliteConnection("Data Source=" & FileOf(connectionString) & ";FailIfMissing=True;Journal Mode=WAL")
+            ' No WAL: every commit lands in the .sdf file itself, which the programs copy, move and delete.
+            Inner = New SqliteConnection("Data Source=" & FileOf(connectionString) & ";FailIfMissing=True")
         End Sub
 
         ' The file named by "Data Source=..." in a SQL CE connection string, as a local path.
