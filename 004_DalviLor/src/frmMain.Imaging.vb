@@ -22,56 +22,57 @@ Partial Class frmMain
             tabMain.TabPages.Add(imgPage)
             Dim y As Integer = 4
             imgProfileID = AddField(imgPage, "0311", y)
-            imgProfileIDs = New TextBox With {.Location = New Point(82, 0), .Width = 72}
+            imgProfileID.Width = 124
+            imgProfileIDs = New TextBox With {.Location = New Point(74, 0), .Width = 66}
             For Each t As TextBox In New TextBox() {imgProfileID, imgProfileIDs}
                 AddHandler t.GotFocus, Sub() Safer_Inputpanel(imgInputPanel, True)
                 AddHandler t.LostFocus, Sub() Safer_Inputpanel(imgInputPanel, False)
             Next
             ImgButton("0218", 4, y, AddressOf LoadProfile_Click)
-            ImgButton("0217", 80, y, AddressOf NewProfile_Click)
-            ImgButton("0211", 156, y, AddressOf SaveProfile_Click)
+            ImgButton("0217", 74, y, AddressOf NewProfile_Click)
+            ImgButton("0211", 144, y, AddressOf SaveProfile_Click)
             y += 26
             imgWearMakeUp = AddChoice(imgPage, "0315", y, "Y", "N")
-            imgTarget = New ComboBox With {.Location = New Point(4, y), .Width = 150, .DropDownStyle = ComboBoxStyle.DropDownList}
+            imgTarget = New ComboBox With {.Location = New Point(4, y), .Width = 136, .DropDownStyle = ComboBoxStyle.DropDownList}
             imgTarget.Items.AddRange(New String() {PhotoFileName, DiscolorationImage1FileName, DiscolorationImage2FileName, DiscolorationImage3FileName, LinesWrinklesImageFileName, TextureImageFileName, PoresImageFileName})
             imgTarget.SelectedIndex = 0
             imgPage.Controls.Add(imgTarget)
-            ImgButton("0304", 156, y, AddressOf Capture_Click)
+            ImgButton("0304", 144, y, AddressOf Capture_Click)
             y += 26
-            imgPicture = New PictureBox With {.Location = New Point(4, y), .Size = New Size(224, 168), .SizeMode = PictureBoxSizeMode.Zoom, .BorderStyle = BorderStyle.FixedSingle}
+            imgPicture = New PictureBox With {.Location = New Point(4, y), .Size = New Size(208, 156), .SizeMode = PictureBoxSizeMode.Zoom, .BorderStyle = BorderStyle.FixedSingle}
             imgPage.Controls.Add(imgPicture)
-            y += 172
+            y += 160
             ImgButton("0305", 4, y, AddressOf Analyse_Click)
             y += 26
-            imgScores = AddLabel(imgPage, Nothing, 4, y, 228)
-            imgScores.Height = 80
-            y += 82
-            AddLabel(imgPage, "0312", 4, y, 228)
+            imgScores = AddLabel(imgPage, Nothing, 4, y, 208)
+            imgScores.Height = 96
+            y += 98
+            AddLabel(imgPage, "0312", 4, y, 208)
             y += 18
-            imgSystem = New ComboBox With {.Location = New Point(4, y), .Width = 228, .DropDownStyle = ComboBoxStyle.DropDownList}
+            imgSystem = New ComboBox With {.Location = New Point(4, y), .Width = 208, .DropDownStyle = ComboBoxStyle.DropDownList}
             For Each id As String In ProductIDs
                 imgSystem.Items.Add(classProfile.GetSystemName(id))
             Next
             AddHandler imgSystem.SelectedIndexChanged, AddressOf System_Changed
             imgPage.Controls.Add(imgSystem)
             y += 24
-            imgSystemDesc = AddLabel(imgPage, Nothing, 4, y, 228)
+            imgSystemDesc = AddLabel(imgPage, Nothing, 4, y, 208)
             imgSystemDesc.Height = 32
             y += 34
             ImgButton("0306", 4, y, AddressOf Print_Click)
             imgProfileIDs.Top = y
             imgPage.Controls.Add(imgProfileIDs)
-            ImgButton("0307", 156, y, AddressOf PrintList_Click)
+            ImgButton("0307", 144, y, AddressOf PrintList_Click)
             y += 26
             ImgButton("0308", 4, y, AddressOf Help_Click)
-            imgFullScreen = AddCheck(imgPage, "0309", 82, y)
+            imgFullScreen = AddCheck(imgPage, "0309", 74, y)
             AddHandler imgFullScreen.CheckedChanged, AddressOf FullScreen_Changed
             y += 26
-            imgRemaining = AddLabel(imgPage, Nothing, 4, y, 228)
+            imgRemaining = AddLabel(imgPage, Nothing, 4, y, 208)
             y += 20
-            imgStatus = AddLabel(imgPage, Nothing, 4, y, 228)
+            imgStatus = AddLabel(imgPage, Nothing, 4, y, 208)
             imgStatus.Height = 40
-            ShowTexts(imgPage)
+            ShowTexts(tabMain)
             General.ProfileRemaining = CheckProfileRemaining()
             imgRemaining.Text = GetLanguage("0310") & ": " & General.ProfileRemaining
             OpenDeviceDriver()
@@ -83,10 +84,12 @@ Partial Class frmMain
 
     ' Every button of the tab sounds when pressed.
     Private Sub ImgButton(ByVal key As String, ByVal x As Integer, ByVal y As Integer, ByVal click As EventHandler)
-        AddHandler AddButton(imgPage, key, x, y).Click, Sub(s As Object, ev As EventArgs)
-                                                             ButtonSound()
-                                                             click(s, ev)
-                                                         End Sub
+        Dim b As Button = AddButton(imgPage, key, x, y)
+        b.Width = 68
+        AddHandler b.Click, Sub(s As Object, ev As EventArgs)
+                                ButtonSound()
+                                click(s, ev)
+                            End Sub
     End Sub
 
     Private Function ProfileFolder() As String
@@ -99,7 +102,7 @@ Partial Class frmMain
             Return
         End If
         General.Profile = New classProfile
-        classProfile.WearMakeUp = CStr(imgWearMakeUp.SelectedItem)
+        classProfile.WearMakeUp = imgWearMakeUp.Text
         classProfile.Add(classCustomer.ID)
         ShowProfile()
     End Sub
@@ -115,7 +118,7 @@ Partial Class frmMain
 
     Private Sub SaveProfile_Click(ByVal sender As Object, ByVal e As EventArgs)
         If classProfile.ProfileID = 0 Then Return
-        classProfile.WearMakeUp = CStr(imgWearMakeUp.SelectedItem)
+        classProfile.WearMakeUp = imgWearMakeUp.Text
         If imgSystem.SelectedIndex >= 0 Then classProfile.RecommendedSystem = ProductIDs(imgSystem.SelectedIndex)
         classProfile.LastUpdate = Now
         classProfile.UpdateProfileRecord()
@@ -149,7 +152,8 @@ Partial Class frmMain
     ' Analyses the profile's images, keeps the best discoloration set, scores and saves the profile.
     Private Sub Analyse_Click(ByVal sender As Object, ByVal e As EventArgs)
         Try
-            Dim f As String = ProfileFolder()
+            ' System.Drawing opens files by the platform's own path form.
+            Dim f As String = ProfileFolder().Replace("\"c, Path.DirectorySeparatorChar)
             classProfile.scoreDiscoloration1 = colorEvenness(LoadPicture(f & DiscolorationImage1FileName), f & DiscolorationImage1FileName, f & "discResult1.txt", f & "discGraph1.bmp", 1)
             classProfile.scoreDiscoloration2 = colorEvenness(LoadPicture(f & DiscolorationImage2FileName), f & DiscolorationImage2FileName, f & "discResult2.txt", f & "discGraph2.bmp", 2)
             classProfile.scoreDiscoloration3 = colorEvenness(LoadPicture(f & DiscolorationImage3FileName), f & DiscolorationImage3FileName, f & "discResult3.txt", f & "discGraph3.bmp", 3)
@@ -169,7 +173,7 @@ Partial Class frmMain
 
     Private Sub ShowProfile()
         imgProfileID.Text = classProfile.ProfileID.ToString
-        imgWearMakeUp.SelectedItem = classProfile.WearMakeUp
+        imgWearMakeUp.Text = classProfile.WearMakeUp
         imgSystem.SelectedIndex = Array.IndexOf(ProductIDs, classProfile.RecommendedSystem)
         imgScores.Text = GetLanguage("0145") & ": " & classProfile.scoreDiscoloration1 & " / " & classProfile.scoreDiscoloration2 & " / " & classProfile.scoreDiscoloration3 & _
             " -> " & classProfile.scoreFinalDiscoloration & " (" & classProfile.GroupingScore(classProfile.scoreFinalDiscoloration) & ")" & vbCrLf & _

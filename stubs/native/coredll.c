@@ -3,7 +3,6 @@
    entries on this machine's files (a device path \A\B is /A/B). */
 #include <X11/Xlib.h>
 #include <X11/Xutil.h>
-#include <X11/Xatom.h>
 #include <stdint.h>
 #include <stdlib.h>
 #include <string.h>
@@ -95,28 +94,26 @@ intptr_t SendMessageW(intptr_t hwnd, int msg, int wparam, int lparam)
 }
 
 /* The window that holds the mouse capture. Mono takes the capture inside its own X11 event
-   handling, so here the answer is this program's shown top-level window (Mono marks its
-   windows with _NET_WM_PID), the window a control of it captures for. */
-static Window own_window(Display *d, Window w, Atom pid_atom)
+   handling, out of sight of this library, so the answer is the topmost shown top-level window
+   with a title: the program's window that its controls capture for, when it runs alone on its
+   display. */
+static Window own_window(Display *d)
 {
-    Atom type;
-    int format;
-    unsigned long n, after;
-    unsigned char *data = NULL;
-    XWindowAttributes wa;
     Window root, parent, *children = NULL, found = 0;
-    unsigned int count, i;
+    XWindowAttributes wa;
+    unsigned int n, i;
+    char *name;
 
-    if (XGetWindowProperty(d, w, pid_atom, 0, 1, False, XA_CARDINAL, &type, &format, &n, &after, &data) == Success && data) {
-        int mine = n == 1 && (pid_t)*(unsigned long *)data == getpid();
-        XFree(data);
-        if (mine && XGetWindowAttributes(d, w, &wa) && wa.map_state == IsViewable)
-            return w;
-    }
-    if (!XQueryTree(d, w, &root, &parent, &children, &count))
+    if (!XQueryTree(d, DefaultRootWindow(d), &root, &parent, &children, &n))
         return 0;
-    for (i = count; i > 0 && !found; i--)   /* topmost first */
-        found = own_window(d, children[i - 1], pid_atom);
+    for (i = n; i > 0 && !found; i--) {
+        name = NULL;
+        if (XGetWindowAttributes(d, children[i - 1], &wa) && wa.map_state == IsViewable &&
+            XFetchName(d, children[i - 1], &name) && name && *name)
+            found = children[i - 1];
+        if (name)
+            XFree(name);
+    }
     if (children)
         XFree(children);
     return found;
@@ -128,7 +125,7 @@ intptr_t GetCapture(void)
     if (!d)
         return 0;
     XSync(d, False);
-    return (intptr_t)own_window(d, DefaultRootWindow(d), XInternAtom(d, "_NET_WM_PID", False));
+    return (intptr_t)own_window(d);
 }
 
 /* SetCapture: Mono keeps the pointer grab itself; the window holding the capture is answered. */
