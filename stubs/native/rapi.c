@@ -1,8 +1,8 @@
 /* Stand-in for the desktop's rapi.dll (remote API to the connected device): CeRapiInit,
    CeRapiUninit and CeCreateProcess. The device is the folder named by DEVICE_ROOT (device path
    \A\B is $DEVICE_ROOT/A/B); CeCreateProcess starts the mapped .NET exe under mono with
-   MONO_IOMAP=all, detached, in its own folder. The strings are UTF-16 (the callers declare
-   the entries Unicode). */
+   MONO_IOMAP=all, detached, in its own folder. The callers declare the entries Unicode, but
+   Mono passes a VB Declare's strings as UTF-8; UTF-16 text is taken too. */
 #define _GNU_SOURCE
 #include <errno.h>
 #include <fcntl.h>
@@ -36,13 +36,17 @@ int CeRapiUninit(void)
     return S_OK;
 }
 
-/* UTF-16 to a new UTF-8 string (NULL for NULL). */
-static char *utf8(const uint16_t *w)
+/* A new UTF-8 copy of the UTF-8 or UTF-16 text (NULL for NULL). */
+static char *utf8(const void *text)
 {
+    const uint16_t *w = text;
+    const unsigned char *b = text;
     size_t n = 0, i, o = 0;
     char *s;
-    if (!w)
+    if (!text)
         return NULL;
+    if (!(b[0] && !b[1]))
+        return strdup(text);
     while (w[n])
         n++;
     s = malloc(n * 3 + 1);
@@ -109,8 +113,8 @@ static pid_t spawn_mono(const char *path, char *args)
     return pid;
 }
 
-int CeCreateProcess(const uint16_t *appName, const uint16_t *cmdLine, int procAttr, int threadAttr,
-                    int inherit, int flags, int env, const uint16_t *curDir, int si,
+int CeCreateProcess(const void *appName, const void *cmdLine, int procAttr, int threadAttr,
+                    int inherit, int flags, int env, const void *curDir, int si,
                     PROCESS_INFORMATION *pi)
 {
     const char *root = device_root();
