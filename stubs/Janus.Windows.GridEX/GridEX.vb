@@ -399,12 +399,13 @@ Namespace Janus.Windows.GridEX
         ''' <summary>A header click sorts on that column (again reverses it); a click on a selector box checks the row.</summary>
         Private Sub InnerMouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
             Dim hit = Inner.HitTest(e.X, e.Y)
-            If hit.ColumnIndex < 0 Then Return
-            Dim lh = LineHeight()
-            Dim line = If(hit.RowIndex >= 0, (e.Y - Inner.GetCellDisplayRectangle(hit.ColumnIndex, hit.RowIndex, False).Top) \ lh, 0)
+            Dim col = hit.ColumnIndex, rowIndex = hit.RowIndex
+            Dim header = hit.Type = DataGridViewHitTestType.ColumnHeader
+            If col < 0 OrElse Not header AndAlso hit.Type <> DataGridViewHitTestType.Cell Then Return
+            Dim line = If(header, 0, (e.Y - Inner.GetRowDisplayRectangle(rowIndex, False).Top) \ LineHeight())
             For Each en In _root.Entries
-                If en.Col <> hit.ColumnIndex OrElse line < en.Row OrElse line >= en.Row + en.RowSpan Then Continue For
-                If hit.Type = DataGridViewHitTestType.ColumnHeader Then
+                If en.Col <> col OrElse line < en.Row OrElse line >= en.Row + en.RowSpan Then Continue For
+                If header Then
                     If _root.SortKeys.Count > 0 AndAlso _root.SortKeys(0).Column Is en.Column Then
                         Dim k = _root.SortKeys(0)
                         _root.SortKeys.Clear()
@@ -414,8 +415,8 @@ Namespace Janus.Windows.GridEX
                         _root.SortKeys.Add(New GridEXSortKey(en.Column, SortOrder.Ascending))
                     End If
                     EnsureView()
-                ElseIf hit.Type = DataGridViewHitTestType.Cell AndAlso en.Column.ActAsSelector AndAlso hit.RowIndex < view.Count Then
-                    Dim r = view(hit.RowIndex)
+                ElseIf en.Column.ActAsSelector AndAlso rowIndex < view.Count Then
+                    Dim r = view(rowIndex)
                     r.IsChecked = Not r.IsChecked
                 End If
                 Exit For

@@ -353,8 +353,13 @@ Namespace Janus.Windows.GridEX
                 For k As Integer = 0 To CInt(Field(cset, "ColumnCount", "0")) - 1
                     t.LayoutWidths.Add(CInt(Field(cset, "ColumnWidth" & k, "100")))
                 Next
+                ' A column's position is its place among the column set's entries; columns outside the set have none.
+                For Each c In t.Columns
+                    c.Position = -1
+                Next
                 For k As Integer = 0 To CInt(Field(cset, "EntriesCount", "0")) - 1
                     Dim col = t.Columns(CInt(Field(cset, "ColIndex" & k, "0")))
+                    col.Position = k
                     If col.Visible Then
                         t.Entries.Add(New LayoutEntry With {.Column = col, .Row = CInt(Field(cset, "Row" & k, "0")),
                             .Col = CInt(Field(cset, "Col" & k, "0")), .RowSpan = CInt(Field(cset, "RowSpan" & k, "1"))})
