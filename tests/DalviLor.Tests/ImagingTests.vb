@@ -1,5 +1,6 @@
 Imports System.Drawing
 Imports System.Linq
+Imports System.Windows.Forms
 Imports DalviLor
 
 ' D4-D7, D9: the imager, the skin analysis, the profile and its scores, the report, on pictures
@@ -15,7 +16,10 @@ Public Class ImagingTests
     Dim here As New DirectoryInfo(Path.GetDirectoryName(GetType(ImagingTests).Assembly.Location))
     bin = Path.Combine(here.FullName, "..", "..", "..", "..", "..", "004_DalviLor", "src", "bin", here.Parent.Name, "net48")
     For Each so As String In Directory.GetFiles(bin, "lib*.so")
-      If Not File.Exists(Path.Combine(here.FullName, Path.GetFileName(so))) Then File.Copy(so, Path.Combine(here.FullName, Path.GetFileName(so)))
+      Dim copy As String = Path.Combine(here.FullName, Path.GetFileName(so))
+      If File.Exists(copy) AndAlso File.GetLastWriteTimeUtc(copy) >= File.GetLastWriteTimeUtc(so) Then Continue For
+      File.Delete(copy)
+      File.Copy(so, copy)
     Next
     Directory.CreateDirectory(Path.Combine(root, "CustomerFile"))
     Directory.CreateDirectory(Path.Combine(root, "SystemPicture"))
@@ -191,5 +195,41 @@ Public Class ImagingTests
       Assert.Equal(1224, page.Width)
     End Using
   End Sub
+
+  ' The tab's full-screen box moves the shown window to the top and gives it the taskbar's
+  ' 26 pixels; clearing it moves the window down under the taskbar again.
+  <Fact>
+  Public Sub D9_FullScreenOnTheProfileTabResizesTheWindow()
+    Using f As New frmMain
+      f.Show()
+      Application.DoEvents()
+      Dim box As CheckBox = FindByTag(Of CheckBox)(f, "0309")
+      Dim height As Integer = f.Height
+      box.Checked = True
+      Assert.True(WaitFor(Function() f.Top = 0 And f.Height = height + 26))
+      box.Checked = False
+      Assert.True(WaitFor(Function() f.Top = 26))
+      Assert.StartsWith("Profiles remaining: ", FindByTag(Of TabPage)(f, "0301").Controls.OfType(Of Label)().Last(Function(l) l.Text <> "").Text)
+    End Using
+  End Sub
+
+  Private Shared Function FindByTag(Of T As Control)(ByVal parent As Control, ByVal key As String) As T
+    For Each c As Control In parent.Controls
+      If TypeOf c Is T AndAlso Equals(c.Tag, key) Then Return DirectCast(c, T)
+      Dim inner As T = FindByTag(Of T)(c, key)
+      If inner IsNot Nothing Then Return inner
+    Next
+    Return Nothing
+  End Function
+
+  Private Shared Function WaitFor(ByVal check As Func(Of Boolean)) As Boolean
+    Dim sw As Stopwatch = Stopwatch.StartNew()
+    While sw.ElapsedMilliseconds < 10000
+      Application.DoEvents()
+      If check() Then Return True
+      Threading.Thread.Sleep(50)
+    End While
+    Return False
+  End Function
 
 End Class
