@@ -65,10 +65,11 @@ Public Class DalviLorTests
     Install157()
     Dim title As String = Nothing
     Dim closeWhenShown As EventHandler = Nothing
+    ' The first window up is closed once it waits for input (a message box too, so nothing hangs).
     closeWhenShown = Sub()
                        RemoveHandler Application.Idle, closeWhenShown
-                       title = General.fMain.Text
-                       General.fMain.Close()
+                       title = Application.OpenForms(0).Text
+                       Application.OpenForms(0).Close()
                      End Sub
     AddHandler Application.Idle, closeWhenShown
 
