@@ -1,7 +1,7 @@
 Module runPPCapp
     Public Declare Unicode Function CeRapiInit Lib "rapi.dll" () As Integer
     Public Declare Unicode Function CeRapiUninit Lib "rapi.dll" () As Integer
-    Public Declare Unicode Function CeCreateProcess Lib "rapi.dll" (ByVal Filename As String, ByVal param As String, ByVal procAttr As Integer, ByVal threadAttr As Integer, ByVal boolh As Integer, ByVal creFlags As Integer, ByVal env As Integer, ByVal curDir As String, ByVal si As Integer, ByRef pi As PROCESSINFO) As Integer
+    Public Declare Unicode Function CeCreateProcess Lib "rapi.dll" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal Filename As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal param As String, ByVal procAttr As Integer, ByVal threadAttr As Integer, ByVal boolh As Integer, ByVal creFlags As Integer, ByVal env As Integer, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal curDir As String, ByVal si As Integer, ByRef pi As PROCESSINFO) As Integer
 
     Public Structure PROCESSINFO
         Dim hProcess As IntPtr
