@@ -194,8 +194,12 @@ Namespace C1.Win.C1Chart
                 Next
                 Return l
             End If
-            l.Plot = New Rectangle(area.X + 50, area.Y + 20, Math.Max(area.Width - 65, 10), Math.Max(area.Height - 45, 10))
             Dim ax = ChartArea.AxisX, ay = ChartArea.AxisY
+            Dim labelH = Font.Height
+            For Each vl In ax.ValueLabels
+                labelH = Math.Max(labelH, TextRenderer.MeasureText(vl.Text, Font).Height)
+            Next
+            l.Plot = New Rectangle(area.X + 50, area.Y + 20, Math.Max(area.Width - 65, 10), Math.Max(area.Height - 30 - labelH, 10))
             Dim xs As New List(Of Single), ys As New List(Of Single) From {0}
             For Each s In g.ChartData
                 xs.AddRange(s.Xs) : ys.AddRange(s.Ys)
