@@ -32,6 +32,8 @@ Public Class ImagingTests
     General.SystemPicturePath = Path.Combine(root, "SystemPicture")
     General.DataFilePath = Path.Combine(root, "CustomerFile")
     General.Distributor = New classDistributor
+    Environment.SetEnvironmentVariable("CALDERO_IMAGE", Nothing)
+    Environment.SetEnvironmentVariable("PRINTERCE_OUT", Nothing)
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
