@@ -324,9 +324,9 @@ Public Class SyncTests
   <Fact>
   Public Sub NewCustomerAndProfileArriveOnTheDesktopWithTheirFiles()
     DeviceRows(Dist("New"), Cust(1, "Eve New", "New", "2007-05-01 09:00:00"), Prof(1, 1, "New", "Y"))
-    DeviceFile("1\Photo.bmp")
+    DeviceFile("1/Photo.bmp")
     For Each n As String In {"discGraph1", "Discoloration1", "LinesWrinkles", "wrinkleGraph", "Pores", "PoresGraph", "Texture", "textureGraph"}
-      DeviceFile("1\1\" & n & ".bmp")
+      DeviceFile("1/1/" & n & ".bmp")
     Next
     Assert.True(Stages())
     Assert.Equal("Device Nine", Desk("SELECT Name FROM Distributor WHERE UUID = 'DEV9'"))
@@ -348,10 +348,12 @@ Public Class SyncTests
     DeviceRows(Dist("Updated"), Cust(1, "Ann Device", "Updated", "2007-05-03 10:00:00"),
                Cust(2, "Bob Device", "Updated", "2007-05-01 10:00:00"), Cust(3, "Cy Gone", "New,Updated,Deleted", "2007-05-01 10:00:00"),
                Prof(3, 3, "Normal", "N"))
-    DeviceFile("1\Photo.bmp")
+    DeviceFile("1/Photo.bmp")
     Desk("INSERT INTO Distributor (UUID, Name, DateOfLastSync) VALUES ('DEV9', 'Old Name', '2007-01-01')")
     For Each c As Object() In {New Object() {1, "Ann Desk", "2007-05-02 10:00:00"}, New Object() {2, "Bob Desk", "2007-05-02 10:00:00"}, New Object() {3, "Cy Desk", "2007-05-02 10:00:00"}}
       Desk("INSERT INTO Customer (UUID, ID, Name, RecordStatus, LastUpdate, SyncStatus) VALUES ('DEV9', " & c(0) & ", '" & c(1) & "', 'Completed', '" & c(2) & "', 'Updated')")
+      ' Each one's folder, as the sync that brought it left it.
+      Directory.CreateDirectory(Path.Combine(dir, "CustomerFile", "DEV9", CStr(c(0))))
     Next
     Desk("INSERT INTO Profile (UUID, ProfileID, CustomerID, CreateDateTime, RecordStatus, SyncStatus) VALUES ('DEV9', 3, 3, '2007-05-01 09:00:00', 'Completed', 'Normal')")
     Run("LoadDataSet")
@@ -384,8 +386,8 @@ Public Class SyncTests
   <Fact>
   Public Sub MergeMovesTheDeviceImagesThenItsStatementIsRefused()
     DeviceRows(Dist("Normal"), Cust(1, "Keep", "Normal", "2007-05-01 09:00:00"), Cust(2, "Merged Away", "Normal", "2007-05-01 09:00:00"), Prof(5, 2, "Normal", "N"))
-    DeviceFile("1\Photo.bmp")
-    DeviceFile("2\5\Pores.bmp")
+    DeviceFile("1/Photo.bmp")
+    DeviceFile("2/5/Pores.bmp")
     Desk("INSERT INTO MergeTable (UUID, MergeOrder, MergedCustomer, DeletedCustomer) VALUES ('DEV9', 1, 1, 2)")
     Assert.False(CBool(Run("MergedCustomer")))
     Assert.True(File.Exists(Path.Combine(pics, "1", "5", "Pores.bmp")))
@@ -399,8 +401,8 @@ Public Class SyncTests
     Desk("INSERT INTO Distributor (UUID, Name) VALUES ('DEV9', 'Device Nine')")
     Desk("INSERT INTO Customer (UUID, ID, Name, RecordStatus, SyncStatus) VALUES ('DEV9', 1, 'Eve', 'Completed', 'Normal')")
     Run("LoadDataSet")
-    DeviceFile("1\1\Pores.bmp")
-    DeviceFile("1\1\Texture.bmp")
+    DeviceFile("1/1/Pores.bmp")
+    DeviceFile("1/1/Texture.bmp")
     ' A folder where the desktop copy of Texture.bmp should go makes that copy fail.
     Directory.CreateDirectory(Path.Combine(dir, "CustomerFile", "DEV9", "1", "1", "Texture.bmp"))
     Assert.True(CBool(Run("SyncCustomerAndProfile")))
