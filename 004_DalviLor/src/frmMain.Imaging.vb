@@ -113,6 +113,7 @@ Partial Class frmMain
         General.Profile = New classProfile
         classProfile.LoadProfile(id)
         classCustomer.LoadCustomer(classProfile.CustomerID)
+        ShowCustomer()
         ShowProfile()
     End Sub
 
