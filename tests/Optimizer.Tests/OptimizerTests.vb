@@ -28,9 +28,10 @@ Public Class OptimizerTests
         File.Delete(Path.Combine(app, f & suffix))
       Next
     Next
-    For Each f As String In {"optimizer.sdf", "profile_db_new.sdf", "optimizer.ini"}
+    For Each f As String In {"optimizer.sdf", "profile_db_new.sdf"}
       File.Copy(Path.Combine(bin, f), Path.Combine(app, f), True)
     Next
+    File.Copy(Path.Combine(bin, "..", "..", "..", "data", "optimizer.ini"), Path.Combine(app, "optimizer.ini"), True)
     general.userLanguage = ""
     general.userMarket = "32"
     general.userQuestion = ""
@@ -377,6 +378,7 @@ Public Class OptimizerTests
       main.bBeam.PerformClick()
       Pump()
       Dim b As frmBeam = Shown(Of frmBeam)()
+      Assert.Equal("Beam", b.bBeam.Text)
       b.bBeam.PerformClick()
       Pump()
       Assert.Equal({"Pocket PC Beam software can not be found"}, boxes)

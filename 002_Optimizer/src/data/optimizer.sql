@@ -18,9 +18,9 @@ CREATE TABLE level (level_id nvarchar(10), gender nvarchar(10), prodtype_id nvar
 
 INSERT INTO message (message_key, alert_type, message) VALUES
  ('1524', 'Beam', ''), ('1657', 'New Profile', ''), ('1658', 'Review Profiles', ''), ('1659', 'Market / Language', ''),
- ('1622', 'Profile name', ''), ('1642', 'Note', ''), ('1740', 'Enter a name for the new profile', ''),
+ ('1622', 'Profile name', ''), ('1642', 'Note', ''), ('1740', 'Profile', ''),
  ('1636', 'Tap a profile to open it', ''),
- ('1602', 'Current market', ''), ('1611', 'Current language', ''), ('1645', 'Tap a market or a language to change it', ''),
+ ('1602', 'Market and language', ''), ('1611', 'Market', ''), ('1645', 'Language', ''),
  ('1639', 'Your regimen', ''), ('1743', 'Product', ''), ('1664', 'Summary', ''), ('1663', 'Products', ''), ('1739', 'Notes', ''),
  ('1643', 'The questionnaire is not finished yet. Answer every question to see your recommendation.', ''),
  ('1654', 'Thank you for completing the questionnaire.', ''),
