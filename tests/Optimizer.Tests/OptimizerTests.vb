@@ -77,8 +77,14 @@ Public Class OptimizerTests
     Pump()
   End Sub
 
+  ' The screen of that kind on show, waited for up to 3 s.
   Private Shared Function Shown(Of T As Form)() As T
-    Return Application.OpenForms.OfType(Of T)().LastOrDefault(Function(f) f.Visible)
+    Dim sw As Stopwatch = Stopwatch.StartNew()
+    Do
+      Dim f As T = Application.OpenForms.OfType(Of T)().LastOrDefault(Function(x) x.Visible)
+      If f IsNot Nothing OrElse sw.ElapsedMilliseconds > 3000 Then Return f
+      Pump()
+    Loop
   End Function
 
   Private Sub Start()
@@ -257,7 +263,7 @@ Public Class OptimizerTests
     ' As on the device, closing a screen activates the one beneath it: a window manager does that here.
     Dim wm As Process = Process.Start(New ProcessStartInfo("matchbox-window-manager", "-use_titlebar no") With {.UseShellExecute = False})
     Try
-      Thread.Sleep(1000)
+      Thread.Sleep(2000)
       Start()
       Dim c As frmConcern = ToConcern("Ann")
       TapRow(c.lstConcern, 0)
