@@ -130,6 +130,7 @@ Public Class SyncTests
     For Each r As DialogResult In replies
       answers.Enqueue(r)
     Next
+    Assert.True(f.picSyncButton.Enabled)
     Run("picSyncButton_Click", f.picSyncButton, EventArgs.Empty)
     Assert.True(PumpUntil(Function() answers.Count = 0 AndAlso Not f.SynTimer.Enabled AndAlso Application.OpenForms.Count = 1, 120000))
   End Sub
