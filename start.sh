@@ -23,5 +23,9 @@ case "$1" in
     cd "$dev" ;;
   *) cd "$bin" ;;
 esac
+# The device's shell activated the screen below a closed one; Optimizer's screens rely on it.
+if [ "$1" = Optimizer ] && ! xprop -root _NET_SUPPORTING_WM_CHECK 2>/dev/null | grep -q window; then
+  matchbox-window-manager >/dev/null 2>&1 &
+fi
 shift
 exec mono "$exe" "$@"
