@@ -28,9 +28,9 @@ Public Module General
     Public ActiveTabImage As Image
     Public InactiveTabImage As Image
     Public MouseEnterTabImage As Image
-    Public ActiveTabFontColor As Color = Color.White
-    Public InactiveTabFontColor As Color = Color.Black
-    Public MouseEnterTabFontColor As Color = Color.FromArgb(87, 87, 87)
+    Public ActiveTabFontColor As Color = Color.FromArgb(189, 171, 85)
+    Public InactiveTabFontColor As Color = Color.White
+    Public MouseEnterTabFontColor As Color = Color.FromArgb(227, 227, 227)
     Public HighlightColor As Color = Color.FromArgb(255, 255, 192)
 
     Public fMain As frmMain
@@ -39,10 +39,21 @@ Public Module General
     Public fMerge As frmMerge
     Public fEditProfile As frmEditProfile
 
+    ' Mono's own dllmap, through which the program's GDI+ entries reach gdipluspaths.
+    <System.Runtime.InteropServices.DllImport("__Internal", CharSet:=System.Runtime.InteropServices.CharSet.Ansi)>
+    Private Sub mono_dllmap_insert(ByVal assembly As IntPtr, ByVal dll As String, ByVal func As String, ByVal tdll As String, ByVal tfunc As String)
+    End Sub
+
     Public Sub Main()
         LoadSettings(Application.StartupPath)
         Application.EnableVisualStyles()
         fMain = New frmMain
+        ' Mono measures the form's font wider than Windows did for AutoScaleBaseSize, and would
+        ' stretch the 800-wide layout that frmMain_Resize centres; it is shown at its design size.
+        fMain.AutoScale = False
+        ' Under Mono the window is made here, before frmMain_Load disables it, or its controls take
+        ' no clicks once FormLoadTimer_Tick enables it again.
+        Dim handle As IntPtr = fMain.Handle
         Application.Run(fMain)
     End Sub
 
@@ -52,6 +63,8 @@ Public Module General
     ''' </summary>
     Public Sub LoadSettings(ByVal AppPath As String)
         currAppPath = AppPath
+        ' Mono's GDI+ opens image files by the name as given: the stand-in reads the "\" paths.
+        If File.Exists(currAppPath & "/libgdipluspaths.so") Then mono_dllmap_insert(IntPtr.Zero, "gdiplus", Nothing, currAppPath & "/libgdipluspaths.so", Nothing)
         DataFilePath = currAppPath & "\CustomerFile"
         dbConnStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & currAppPath & "\caldero.mdb"
         If File.Exists(currAppPath & "\Lang.txt") Then
@@ -64,9 +77,9 @@ Public Module General
         da.Fill(dsLanguage, "LanguageType")
         da = New OleDbDataAdapter("SELECT * FROM Language", dbConnStr)
         da.Fill(dsLanguage, "Language")
-        ActiveTabImage = Image.FromFile(currAppPath & "\tab_active.jpg")
-        InactiveTabImage = Image.FromFile(currAppPath & "\tab_inactive.jpg")
-        MouseEnterTabImage = Image.FromFile(currAppPath & "\tab_mouseenter.jpg")
+        ActiveTabImage = Image.FromFile(currAppPath & "\tab_active.png")
+        InactiveTabImage = Image.FromFile(currAppPath & "\tab_inactive.png")
+        MouseEnterTabImage = Image.FromFile(currAppPath & "\tab_mouseenter.png")
     End Sub
 
     ''' <summary>
