@@ -70,7 +70,10 @@ Namespace C1.Win.C1Chart
                 Legend.Visible = ln.GetAttribute("Visible") = "True"
                 If ln.GetAttribute("Compass") <> "" Then Legend.Compass = ln.GetAttribute("Compass")
                 Legend.Text = NodeText(ln, "Text")
+                Legend.Bounds = DefaultBounds(ln)
             End If
+            Dim cn = TryCast(doc.SelectSingleNode("/Chart2DPropBag/ChartArea"), System.Xml.XmlElement)
+            If cn IsNot Nothing Then ChartArea.Bounds = DefaultBounds(cn)
             For Each an As System.Xml.XmlElement In doc.SelectNodes("/Chart2DPropBag/Axes/Axis")
                 Dim a As Axis
                 Select Case an.GetAttribute("Compass")
@@ -95,6 +98,13 @@ Namespace C1.Win.C1Chart
         Private Shared Function NodeText(ByVal n As System.Xml.XmlNode, ByVal name As String) As String
             Dim t = n.SelectSingleNode(name)
             Return If(t Is Nothing, "", t.InnerText)
+        End Function
+
+        ''' <summary>The designer's fixed place (LocationDefault, SizeDefault); empty when it left it to the chart.</summary>
+        Private Shared Function DefaultBounds(ByVal e As System.Xml.XmlElement) As Rectangle
+            Dim loc = e.GetAttribute("LocationDefault").Split(","c), size = e.GetAttribute("SizeDefault").Split(","c)
+            If loc.Length <> 2 OrElse size.Length <> 2 OrElse CInt(loc(0)) < 0 OrElse CInt(loc(1)) < 0 Then Return Rectangle.Empty
+            Return New Rectangle(CInt(loc(0)), CInt(loc(1)), CInt(size(0)), CInt(size(1)))
         End Function
 
         Private Shared Function Number(ByVal s As String) As Double
@@ -167,7 +177,9 @@ Namespace C1.Win.C1Chart
                     w = Math.Max(w, TextRenderer.MeasureText(s.Label, Font).Width + 20)
                 Next
                 Dim h = (items.Count + If(Legend.Text <> "", 1, 0)) * lineH + 6
-                If Legend.Compass = "South" Then
+                If Not Legend.Bounds.IsEmpty Then
+                    l.Legend = New Rectangle(Legend.Bounds.X + Math.Max(Legend.Bounds.Width - w - 6, 0) \ 2, Legend.Bounds.Y, w + 6, h)
+                ElseIf Legend.Compass = "South" Then
                     l.Legend = New Rectangle((area.Width - w) \ 2, area.Bottom - h - 4, w + 6, h)
                     area.Height -= h + 8
                 Else
@@ -175,10 +187,11 @@ Namespace C1.Win.C1Chart
                     area.Width -= w + 20
                 End If
             End If
+            If Not ChartArea.Bounds.IsEmpty Then area = ChartArea.Bounds
             If ChartGroups.Count = 0 Then Return l
             Dim g = ChartGroups(0)
             If g.ChartType = Chart2DTypeEnum.Pie Then
-                Dim radius = CSng(Math.Max(Math.Min(area.Width, area.Height) / 2 - 10, 5))
+                Dim radius = CSng(Math.Max(Math.Min(area.Width, area.Height) / 2 - 18, 5))
                 Dim center As New PointF(area.X + area.Width / 2.0F, area.Y + area.Height / 2.0F)
                 Dim total As Double = 0
                 For Each s In g.ChartData
@@ -199,7 +212,7 @@ Namespace C1.Win.C1Chart
             For Each vl In ax.ValueLabels
                 labelH = Math.Max(labelH, TextRenderer.MeasureText(vl.Text, Font).Height)
             Next
-            l.Plot = New Rectangle(area.X + 50, area.Y + 20, Math.Max(area.Width - 65, 10), Math.Max(area.Height - 30 - labelH, 10))
+            l.Plot = New Rectangle(area.X + 60, area.Y + 20, Math.Max(area.Width - 75, 10), Math.Max(area.Height - 30 - labelH, 10))
             Dim xs As New List(Of Single), ys As New List(Of Single) From {0}
             For Each s In g.ChartData
                 xs.AddRange(s.Xs) : ys.AddRange(s.Ys)
@@ -277,7 +290,7 @@ Namespace C1.Win.C1Chart
                     End If
                     If ay.Text <> "" Then
                         Dim state = g.Save()
-                        g.TranslateTransform(2, l.Plot.Top + l.Plot.Height / 2.0F)
+                        g.TranslateTransform(l.Plot.Left - 30 - Font.Height, l.Plot.Top + l.Plot.Height / 2.0F)
                         g.RotateTransform(-90)
                         Dim sz = g.MeasureString(ay.Text, Font)
                         g.DrawString(ay.Text, Font, fore, -sz.Width / 2, 0)

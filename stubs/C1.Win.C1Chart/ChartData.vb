@@ -183,12 +183,14 @@ Namespace C1.Win.C1Chart
 
     Public Class Area
         Inherits ChartPart
+        Friend Bounds As Rectangle
         Public ReadOnly Property AxisX As New Axis
         Public ReadOnly Property AxisY As New Axis
     End Class
 
     Public Class Legend
         Inherits ChartPart
+        Friend Bounds As Rectangle
         Private _text As String = ""
         Public Property Visible As Boolean
         Public Property Compass As String = "East"

@@ -351,8 +351,8 @@ Namespace Janus.Windows.GridEX
                     If en.Col = e.ColumnIndex Then caption = en.Column.Caption : Exit For
                 Next
                 Using hf
-                    TextRenderer.DrawText(g, caption, hf, b, If(hs.ForeColor.IsEmpty, Color.Black, hs.ForeColor),
-                        TextFormatFlags.VerticalCenter Or TextFormatFlags.WordBreak Or TextFormatFlags.Left)
+                    TextRenderer.DrawText(g, caption, hf, b, If(hs.ForeColor.IsEmpty, Color.Black, hs.ForeColor), TextFormatFlags.VerticalCenter Or
+                        TextFormatFlags.Left Or If(caption.Contains(" "), TextFormatFlags.WordBreak, TextFormatFlags.SingleLine Or TextFormatFlags.EndEllipsis))
                 End Using
                 e.Handled = True
                 Return
