@@ -10,7 +10,7 @@ Namespace C1.Win.C1Chart
         YCoord
     End Enum
 
-    Public Enum Chart2DTypeEnum
+    Friend Enum Chart2DTypeEnum
         XYPlot
         Bar
         Pie
@@ -49,21 +49,10 @@ Namespace C1.Win.C1Chart
             Me.which = which
         End Sub
 
-        Default Public Property Item(ByVal index As Integer) As Object
+        Default Public ReadOnly Property Item(ByVal index As Integer) As Object
             Get
                 If which = 2 Then Return New PointF(series.Xs(index), series.Ys(index))
                 Return If(which = 0, series.Xs, series.Ys)(index)
-            End Get
-            Set(ByVal value As Object)
-                If which <> 1 Then series.Xs(index) = Convert.ToSingle(value)
-                If which <> 0 Then series.Ys(index) = Convert.ToSingle(value)
-                series.Redraw()
-            End Set
-        End Property
-
-        Public ReadOnly Property Length As Integer
-            Get
-                Return series.Xs.Count
             End Get
         End Property
 
@@ -119,7 +108,7 @@ Namespace C1.Win.C1Chart
 
     Public Class ChartGroup
         Inherits ChartPart
-        Public Property ChartType As Chart2DTypeEnum = Chart2DTypeEnum.XYPlot
+        Friend ChartType As Chart2DTypeEnum = Chart2DTypeEnum.XYPlot
         Friend ClusterWidth As Single = 50
         Public ReadOnly Property ChartData As New Collection(Of ChartDataSeries)
 
@@ -146,7 +135,7 @@ Namespace C1.Win.C1Chart
     Public Class ValueLabel
         Inherits ChartPart
         Private _text As String = ""
-        Public Property NumericValue As Double
+        Friend NumericValue As Double
         Public Property Text As String
             Get
                 Return _text
@@ -161,12 +150,8 @@ Namespace C1.Win.C1Chart
     Public Class Axis
         Inherits ChartPart
         Private _text As String = ""
-        Public Property Min As Double
-        Public Property Max As Double
-        Public Property AutoMin As Boolean = True
-        Public Property AutoMax As Boolean = True
-        Public Property UnitMajor As Double
-        Public Property AutoMajor As Boolean = True
+        Friend Min, Max, UnitMajor As Double
+        Friend AutoMin, AutoMax, AutoMajor As Boolean
         Friend UseValueLabels As Boolean
         Public ReadOnly Property ValueLabels As New Collection(Of ValueLabel)
 
@@ -192,8 +177,8 @@ Namespace C1.Win.C1Chart
         Inherits ChartPart
         Friend Bounds As Rectangle
         Private _text As String = ""
-        Public Property Visible As Boolean
-        Public Property Compass As String = "East"
+        Friend Visible As Boolean
+        Friend Compass As String = "East"
         Public Property Text As String
             Get
                 Return _text

@@ -21,7 +21,7 @@ Namespace Janus.Windows.GridEX
         [Or]
     End Enum
 
-    Public Enum ColumnType
+    Friend Enum ColumnType
         Text
         Image
         CheckBox
@@ -150,16 +150,12 @@ Namespace Janus.Windows.GridEX
     Public Class GridEXColumn
         Friend Table As GridEXTable
         Private _caption As String = ""
-        Public Property Key As String = ""
-        Public Property DataMember As String = ""
-        Public Property Bound As Boolean = True
-        Public Property ColumnType As ColumnType = ColumnType.Text
-        Public Property Visible As Boolean = True
-        Public Property Width As Integer = 100
+        Friend Key, DataMember, FormatString As String
+        Friend Bound, Visible, ActAsSelector As Boolean
+        Friend ColumnType As ColumnType
+        Friend Width As Integer
         Public Property Position As Integer
         Public Property AllowSize As Boolean = True
-        Public Property ActAsSelector As Boolean
-        Public Property FormatString As String = ""
         Friend IndexValue As Integer
 
         Public ReadOnly Property Index As Integer
@@ -396,7 +392,7 @@ Namespace Janus.Windows.GridEX
         Private ReadOnly row As GridEXRow
         Private _value As Object
         Private _text As String
-        Public ReadOnly Property Column As GridEXColumn
+        Friend ReadOnly Column As GridEXColumn
         Public Property Image As Image
 
         Friend Sub New(ByVal row As GridEXRow, ByVal column As GridEXColumn, ByVal value As Object)
