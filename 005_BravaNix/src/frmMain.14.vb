@@ -271,7 +271,7 @@ Partial Public Class frmMain
             Dim strReceived As String
             ' The mailto handler's command line decides between Outlook and the default mail
             ' client.
-            myRegistry = Registry.ClassesRoot.OpenSubKey("mailto\\shell\\open\\command", False)
+            myRegistry = Registry.ClassesRoot.OpenSubKey("mailto\shell\open\command", False)
             strReceived = myRegistry.GetValue("")
             myRegistry.Close()
 
@@ -317,7 +317,7 @@ Partial Public Class frmMain
                 If DialogResult.OK = MessageBox.Show(GetLanguage("0071").Replace("(fileName)", MailAttachmentPath), "LanveFen CaldeRo", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) Then
                     ErrMaker = "16"
 
-                    ShellExecute(Me.Handle.ToInt32, "Open", MailStr, Nothing, Nothing, 1)
+                    ShellExecute(Me.Handle.ToInt32, "Open", MailStr, "", "", 1)
                     ErrMaker = "17"
                     Dim fpath As String
                     ' Folder part of the path: C:\Reports\a.pdf gives C:\Reports. A path with no
