@@ -164,6 +164,7 @@ Partial Public Class frmMain
                     If (RowT2.Item("UUID") = currUUID) And (RowT2.Item("CustomerID") = RowID) And (RowT2.Item("RecordStatus") <> "Delete") And (RowT2.Item("RecordStatus") <> "Inactive") Then
                         Rowd = RowT2.Item("CreateDateTime")
                         If (Rowd >= ChartStartDate) And (Rowd <= ChartEndDate) Then
+                            Dim pair As Integer = sysProd(1)
 
                             ' Each of the four code fields counts at most once, in one bucket. 045
                             ' and 047 share bucket 1, any other non-empty code falls to bucket 4,
@@ -220,28 +221,27 @@ Partial Public Class frmMain
                                 profOKF = True
                             End If
 
-                            If (RowT2.Item("NotUsed4") = "101") Then
+                            If (RowT2.Item("AdditionalSystem3") = "101") Then
                                 sysProd(0) += 1
                                 profOKF = True
-                            ElseIf (RowT2.Item("NotUsed4") = "045") Or (RowT2.Item("NotUsed4") = "047") Then
+                            ElseIf (RowT2.Item("AdditionalSystem3") = "045") Or (RowT2.Item("AdditionalSystem3") = "047") Then
                                 sysProd(1) += 1
                                 profOKF = True
-                            ElseIf (RowT2.Item("NotUsed4") = "102") Then
+                            ElseIf (RowT2.Item("AdditionalSystem3") = "102") Then
                                 sysProd(2) += 1
                                 profOKF = True
-                            ElseIf (RowT2.Item("NotUsed4") = "106") Then
+                            ElseIf (RowT2.Item("AdditionalSystem3") = "106") Then
                                 sysProd(3) += 1
                                 profOKF = True
-                            ElseIf (RowT2.Item("NotUsed4") <> "") Then
+                            ElseIf (RowT2.Item("AdditionalSystem3") <> "") Then
                                 sysProd(4) += 1
                                 profOKF = True
                             End If
 
                             If (sysProd(1) > 0) Then
-                                ' The Integer takes a Double and rounds half to even, so 1 becomes
-                                ' 0, 3 becomes 2 and 5 becomes 4. This runs on the running total
-                                ' after each profile in range, not once at the end.
-                                sysProd(1) = sysProd(1) / 2
+                                ' Only this profile's share is halved, so its 045 and 047 together
+                                ' count once and a lone 045 or 047 counts 0.
+                                sysProd(1) = pair + (sysProd(1) - pair) \ 2
                             End If
 
                         End If
@@ -357,6 +357,7 @@ Partial Public Class frmMain
                                     ' Uses whatever range was last set, without checking the dates
                                     ' again.
                                     If (Rowd >= ChartStartDate) And (Rowd <= ChartEndDate) Then
+                                        Dim pair As Integer = sysProd(1)
                                         If (RowT2.Item("RecommendedSystem") = "101") Then
                                             sysProd(0) += 1
                                             ' Counting still covers every bucket, but the flag is
@@ -410,25 +411,25 @@ Partial Public Class frmMain
                                             If (i = 4) Then profOKF = True
                                         End If
 
-                                        If (RowT2.Item("NotUsed4") = "101") Then
+                                        If (RowT2.Item("AdditionalSystem3") = "101") Then
                                             sysProd(0) += 1
                                             If (i = 0) Then profOKF = True
-                                        ElseIf (RowT2.Item("NotUsed4") = "045") Or (RowT2.Item("NotUsed4") = "047") Then
+                                        ElseIf (RowT2.Item("AdditionalSystem3") = "045") Or (RowT2.Item("AdditionalSystem3") = "047") Then
                                             sysProd(1) += 1
                                             If (i = 1) Then profOKF = True
-                                        ElseIf (RowT2.Item("NotUsed4") = "102") Then
+                                        ElseIf (RowT2.Item("AdditionalSystem3") = "102") Then
                                             sysProd(2) += 1
                                             If (i = 2) Then profOKF = True
-                                        ElseIf (RowT2.Item("NotUsed4") = "106") Then
+                                        ElseIf (RowT2.Item("AdditionalSystem3") = "106") Then
                                             sysProd(3) += 1
                                             If (i = 3) Then profOKF = True
-                                        ElseIf (RowT2.Item("NotUsed4") <> "") Then
+                                        ElseIf (RowT2.Item("AdditionalSystem3") <> "") Then
                                             sysProd(4) += 1
                                             If (i = 4) Then profOKF = True
                                         End If
 
                                         If (sysProd(1) > 0) Then
-                                            sysProd(1) = sysProd(1) / 2
+                                            sysProd(1) = pair + (sysProd(1) - pair) \ 2
                                         End If
 
                                     End If
