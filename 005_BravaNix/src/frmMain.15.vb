@@ -103,34 +103,34 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub inactive() Handles my_activesync.Inactive
         lblSyncStatus.Text = GetLanguage("0056")
-        picSyncButton.Image = Image.FromFile(currAppPath & "/sync_stop.png")
+        picSyncButton.Image = Image.FromFile(currAppPath & "\sync_stop.png")
         picSyncButton.Enabled = False
         lblSyncStatus.Update()
     End Sub
     Private Sub disconnected() Handles my_activesync.Disconnect
         lblSyncStatus.Text = GetLanguage("0056")
-        picSyncButton.Image = Image.FromFile(currAppPath & "/sync_stop.png")
+        picSyncButton.Image = Image.FromFile(currAppPath & "\sync_stop.png")
         picSyncButton.Enabled = False
         lblSyncStatus.Update()
     End Sub
 
     Private Sub m_activesync_Active() Handles my_activesync.Active
         lblSyncStatus.Text = GetLanguage("0053")
-        picSyncButton.Image = Image.FromFile(currAppPath & "/sync_start.png")
+        picSyncButton.Image = Image.FromFile(currAppPath & "\sync_start.png")
         picSyncButton.Enabled = True
         lblSyncStatus.Update()
     End Sub
 
     Private Sub m_activesync_Listen() Handles my_activesync.Listen
         lblSyncStatus.Text = GetLanguage("0055")
-        picSyncButton.Image = Image.FromFile(currAppPath & "/sync_stop.png")
+        picSyncButton.Image = Image.FromFile(currAppPath & "\sync_stop.png")
         picSyncButton.Enabled = False
         lblSyncStatus.Update()
     End Sub
 
     Private Sub m_activesync_Answer() Handles my_activesync.Answer
         lblSyncStatus.Text = GetLanguage("0054")
-        picSyncButton.Image = Image.FromFile(currAppPath & "/step-1-unavailable.gif")
+        picSyncButton.Image = Image.FromFile(currAppPath & "\step-1-unavailable.gif")
         picSyncButton.Enabled = False
         lblSyncStatus.Update()
     End Sub
