@@ -151,11 +151,10 @@ Public Class SyncTests
     Dim pids As New List(Of Integer)
     For Each p As String In Directory.GetDirectories("/proc")
       Dim pid As Integer
-      If Integer.TryParse(Path.GetFileName(p), pid) AndAlso pid <> Process.GetCurrentProcess().Id Then
+      If Integer.TryParse(Path.GetFileName(p), pid) Then
         Try
           Dim cmd As String = File.ReadAllText(Path.Combine(p, "cmdline")).Replace(ChrW(0), " ")
-          Dim env As String = ChrW(0) & File.ReadAllText(Path.Combine(p, "environ"))
-          If (cmd.Contains(dev) OrElse env.Contains(ChrW(0) & "DEVICE_ROOT=" & dev & ChrW(0))) AndAlso exes.Any(Function(x) cmd.Contains(x)) Then pids.Add(pid)
+          If exes.Any(Function(x) cmd.Contains(x)) AndAlso (cmd.Contains(dev) OrElse (ChrW(0) & File.ReadAllText(Path.Combine(p, "environ"))).Contains(ChrW(0) & "DEVICE_ROOT=" & dev & ChrW(0))) Then pids.Add(pid)
         Catch
         End Try
       End If
