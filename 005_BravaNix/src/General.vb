@@ -40,6 +40,7 @@ Public Module General
     Public fEditProfile As frmEditProfile
 
     ' Mono's own dllmap, through which the program's GDI+ entries reach gdipluspaths.
+    Private gdiplusMapped As Boolean = False
     <System.Runtime.InteropServices.DllImport("__Internal", CharSet:=System.Runtime.InteropServices.CharSet.Ansi)>
     Private Sub mono_dllmap_insert(ByVal assembly As IntPtr, ByVal dll As String, ByVal func As String, ByVal tdll As String, ByVal tfunc As String)
     End Sub
@@ -63,8 +64,13 @@ Public Module General
     ''' </summary>
     Public Sub LoadSettings(ByVal AppPath As String)
         currAppPath = AppPath
-        ' Mono's GDI+ opens image files by the name as given: the stand-in reads the "\" paths.
-        If File.Exists(currAppPath & "/libgdipluspaths.so") Then mono_dllmap_insert(IntPtr.Zero, "gdiplus", Nothing, currAppPath & "/libgdipluspaths.so", Nothing)
+        ' Mono's GDI+ opens image files by the name as given: the stand-in beside the program reads
+        ' the "\" paths.
+        Dim gdiplusPaths As String = Path.Combine(Path.GetDirectoryName(GetType(General).Assembly.Location), "libgdipluspaths.so")
+        If Not gdiplusMapped AndAlso File.Exists(gdiplusPaths) Then
+            mono_dllmap_insert(IntPtr.Zero, "gdiplus", Nothing, gdiplusPaths, Nothing)
+            gdiplusMapped = True
+        End If
         DataFilePath = currAppPath & "\CustomerFile"
         dbConnStr = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & currAppPath & "\caldero.mdb"
         If File.Exists(currAppPath & "\Lang.txt") Then
