@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # ./start.sh Sync|Optimizer|DalviLor|BravaNix : runs a built program (./test.sh or dotnet build
 # Enterprise.sln -c Release builds them) under mono with MONO_IOMAP=all. The device programs
-# Sync and DalviLor are first copied into ${DEVICE_ROOT:-/}/Program Files/CaldeRo, as the
+# Sync and DalviLor (both, whichever is started) are first copied into ${DEVICE_ROOT:-/}/Program Files/CaldeRo, as the
 # device's installer did, and run there.
 set -eu
 cd "$(dirname "$0")"
@@ -19,7 +19,10 @@ case "$1" in
   Sync|DalviLor)
     dev="${DEVICE_ROOT:-/}/Program Files/CaldeRo"
     mkdir -p "$dev"
-    cp -r "$bin"/. "$dev"/
+    # The device's installer put CaldeRo.exe and Sync.exe side by side.
+    for b in 001_Sync/src/bin/Release/net48 004_DalviLor/src/bin/Release/net48; do
+      [ -d "$b" ] && cp -r "$b"/. "$dev"/
+    done
     cd "$dev" ;;
   *) cd "$bin" ;;
 esac
