@@ -35,8 +35,10 @@ Friend Module PdfPrinter
     Directory.CreateDirectory(Folder)
   End Sub
 
+  ' The PDFs there, each as its path and time of writing (a restarted cupsd may number a job as
+  ' an earlier one, and cups-pdf then writes the same file again).
   Public Function PdfFiles() As HashSet(Of String)
-    Return New HashSet(Of String)(If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf"), New String() {}))
+    Return New HashSet(Of String)(If(Directory.Exists(Folder), Directory.GetFiles(Folder, "*.pdf"), New String() {}).Select(Function(p) p & "|" & File.GetLastWriteTimeUtc(p).Ticks))
   End Function
 
   ' The PDFs written since before (a snapshot of PdfFiles), once count of them are complete, at most 60 s.
@@ -44,7 +46,7 @@ Friend Module PdfPrinter
     Dim sw As Stopwatch = Stopwatch.StartNew()
     Dim found As New List(Of String)
     Do
-      found = PdfFiles().Where(Function(p) Not before.Contains(p)).ToList()
+      found = PdfFiles().Where(Function(p) Not before.Contains(p)).Select(Function(p) p.Substring(0, p.LastIndexOf("|"c))).Distinct().ToList()
       If found.Count >= count AndAlso found.All(Function(p) Complete(p)) Then Exit Do
       Threading.Thread.Sleep(250)
     Loop Until sw.ElapsedMilliseconds > 60000
@@ -63,8 +65,9 @@ Friend Module PdfPrinter
   Public Sub StopCups()
     If cupsd Is Nothing Then Return
     Try
-      cupsd.Kill()
-      cupsd.WaitForExit(10000)
+      ' SIGTERM, so that cupsd keeps its job numbers for the next start.
+      Process.Start("kill", "-TERM " & cupsd.Id).WaitForExit(10000)
+      If Not cupsd.WaitForExit(10000) Then cupsd.Kill()
     Catch
     End Try
     cupsd = Nothing
