@@ -12,22 +12,9 @@ Public Class BravaNixTests
   Private ReadOnly f As frmMain
 
   Public Sub New()
-    dir = Path.Combine(Path.GetTempPath(), "bravanix" & Guid.NewGuid().ToString("N"))
-    Directory.CreateDirectory(dir)
-    ' The program's folder as built: databases, placeholder images and pages, native stand-ins.
-    Dim here As New DirectoryInfo(Path.GetDirectoryName(GetType(BravaNixTests).Assembly.Location))
-    Dim bin As String = Path.Combine(here.FullName, "..", "..", "..", "..", "..", "005_BravaNix", "src", "bin", here.Parent.Name, "net48")
-    For Each ext As String In {"*.mdb", "*.jpg", "*.gif", "*.png", "*.bmp", "*.html", "*.so"}
-      For Each src As String In Directory.GetFiles(bin, ext)
-        File.Copy(src, Path.Combine(dir, Path.GetFileName(src)))
-      Next
-    Next
-    ' The shipped sample device gives way to the test's own two.
-    Exec("DELETE FROM Profile")
-    Exec("DELETE FROM Customer")
-    Exec("DELETE FROM Distributor")
-    Exec("INSERT INTO Distributor (UUID, Name, DateOfLastSync) VALUES (@p0, @p1, @p2)", "U1", "Desk One", "2007-03-05 10:00:00")
-    Exec("INSERT INTO Distributor (UUID, Name, DateOfLastSync) VALUES (@p0, @p1, @p2)", "U2", "Desk Two", "2007-04-09 10:00:00")
+    dir = ProgramCopy("bravanix")
+    Exec(dir, "INSERT INTO Distributor (UUID, Name, DateOfLastSync) VALUES (@p0, @p1, @p2)", "U1", "Desk One", "2007-03-05 10:00:00")
+    Exec(dir, "INSERT INTO Distributor (UUID, Name, DateOfLastSync) VALUES (@p0, @p1, @p2)", "U2", "Desk Two", "2007-04-09 10:00:00")
     AddCustomer("U1", 1, "Alice Smith", "555-0101", "3")
     AddCustomer("U1", 2, "Bob Jones", "555-0202", "5")
     AddCustomer("U1", 3, "Carol White", "555-0303", "1")
@@ -64,32 +51,8 @@ Public Class BravaNixTests
     End Try
   End Sub
 
-  Private Sub Exec(ByVal sql As String, ByVal ParamArray values() As Object)
-    Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "caldero.mdb"))
-      cn.Open()
-      Using cmd As New SqliteCommand(sql, cn)
-        For i As Integer = 0 To values.Length - 1
-          cmd.Parameters.AddWithValue("@p" & i, values(i))
-        Next
-        cmd.ExecuteNonQuery()
-      End Using
-    End Using
-  End Sub
-
-  Private Function Scalar(ByVal sql As String, ByVal ParamArray values() As Object) As Object
-    Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "caldero.mdb"))
-      cn.Open()
-      Using cmd As New SqliteCommand(sql, cn)
-        For i As Integer = 0 To values.Length - 1
-          cmd.Parameters.AddWithValue("@p" & i, values(i))
-        Next
-        Return cmd.ExecuteScalar()
-      End Using
-    End Using
-  End Function
-
   Private Sub AddCustomer(ByVal uuid As String, ByVal id As Integer, ByVal name As String, ByVal phone As String, ByVal ranking As String)
-    Exec("INSERT INTO Customer (UUID, ID, Name, Phone, Email, DistributorID, Ranking, RecordStatus, SyncStatus, NotUsed1) VALUES (@p0, @p1, @p2, @p3, @p4, 'D-100', @p5, 'Completed', 'Normal', 'N')",
+    Exec(dir, "INSERT INTO Customer (UUID, ID, Name, Phone, Email, DistributorID, Ranking, RecordStatus, SyncStatus, NotUsed1) VALUES (@p0, @p1, @p2, @p3, @p4, 'D-100', @p5, 'Completed', 'Normal', 'N')",
          uuid, id, name, phone, name.Split(" "c)(0).ToLower() & "@example.org", ranking)
     ' The photo the sync brings with each customer.
     Dim folder As String = Path.Combine(dir, "CustomerFile", uuid, id.ToString())
@@ -101,30 +64,12 @@ Public Class BravaNixTests
   End Sub
 
   Private Sub AddProfile(ByVal uuid As String, ByVal customer As Integer, ByVal profile As Integer, ByVal created As Date, ByVal upload As String, ByVal print As String, ByVal score As Integer)
-    Exec("INSERT INTO Profile (UUID, ProfileID, CustomerID, CreateDateTime, scoreDiscoloration1, scoreDiscoloration2, scoreDiscoloration3, scoreTotal, ADPOrder, PrintNotes, PrintStatus, UploadStatus, RecordStatus, SyncStatus) VALUES (@p0, @p1, @p2, @p3, 30, 20, 40, @p4, 'N', 'notes', @p5, @p6, 'Completed', 'Normal')",
+    Exec(dir, "INSERT INTO Profile (UUID, ProfileID, CustomerID, CreateDateTime, scoreDiscoloration1, scoreDiscoloration2, scoreDiscoloration3, scoreTotal, ADPOrder, PrintNotes, PrintStatus, UploadStatus, RecordStatus, SyncStatus) VALUES (@p0, @p1, @p2, @p3, 30, 20, 40, @p4, 'N', 'notes', @p5, @p6, 'Completed', 'Normal')",
          uuid, profile, customer, created.ToString("yyyy-MM-dd HH:mm:ss"), score, print, upload)
   End Sub
 
-  ' Runs the form's events until check holds, at most 20 s.
-  Private Shared Function PumpUntil(ByVal check As Func(Of Boolean)) As Boolean
-    Dim sw As Stopwatch = Stopwatch.StartNew()
-    While sw.ElapsedMilliseconds < 20000
-      Application.DoEvents()
-      If check() Then Return True
-      Threading.Thread.Sleep(20)
-    End While
-    Return False
-  End Function
-
-  ' A handler or method of frmMain, as the control's event would run it.
   Private Sub Run(ByVal name As String, ByVal ParamArray args() As Object)
-    Dim m As MethodInfo = GetType(frmMain).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
-    Try
-      m.Invoke(f, If(args.Length = 0 AndAlso m.GetParameters().Length = 2, New Object() {f, EventArgs.Empty}, args))
-    Catch ex As TargetInvocationException
-      Throw ex.InnerException
-    End Try
-    Application.DoEvents()
+    RunOn(f, name, args)
   End Sub
 
   Private Function ListNames() As List(Of String)
@@ -230,8 +175,8 @@ Public Class BravaNixTests
     Application.DoEvents()
     Assert.Null(General.fDelete)
     Assert.True(f.Enabled)
-    Assert.Equal("Inactive", Scalar("SELECT RecordStatus FROM Customer WHERE UUID = 'U1' AND ID = 1"))
-    Assert.Equal(2L, Scalar("SELECT COUNT(*) FROM Profile WHERE UUID = 'U1' AND CustomerID = 1 AND RecordStatus = 'Inactive' AND SyncStatus = 'Deleted'"))
+    Assert.Equal("Inactive", Scalar(dir, "SELECT RecordStatus FROM Customer WHERE UUID = 'U1' AND ID = 1"))
+    Assert.Equal(2L, Scalar(dir, "SELECT COUNT(*) FROM Profile WHERE UUID = 'U1' AND CustomerID = 1 AND RecordStatus = 'Inactive' AND SyncStatus = 'Deleted'"))
     Assert.Equal(New List(Of String) From {"Bob Jones"}, ListNames())
   End Sub
 
@@ -345,36 +290,36 @@ Public Class BravaNixTests
 
   <Fact>
   Public Sub DeletingMarksSyncStatusAndLastProfileTakesCustomer()
-    Exec("UPDATE Profile SET SyncStatus = 'Updated' WHERE UUID = 'U1' AND ProfileID = 1")
-    Exec("UPDATE Profile SET SyncStatus = 'New' WHERE UUID = 'U1' AND ProfileID = 3")
-    Exec("UPDATE Customer SET SyncStatus = 'Updated' WHERE UUID = 'U1' AND ID = 1")
+    Exec(dir, "UPDATE Profile SET SyncStatus = 'Updated' WHERE UUID = 'U1' AND ProfileID = 1")
+    Exec(dir, "UPDATE Profile SET SyncStatus = 'New' WHERE UUID = 'U1' AND ProfileID = 3")
+    Exec(dir, "UPDATE Customer SET SyncStatus = 'Updated' WHERE UUID = 'U1' AND ID = 1")
     Run("LoadDataSet")
     ' Alice's newest profile (2) from the profile view: she keeps profile 1 and stays.
     f.GridEX1.Row = 0
     Run("GridEX1_DoubleClick", f.GridEX1, Nothing)
     f.DeleteRecord()
-    Assert.Equal("Deleted", Scalar("SELECT SyncStatus FROM Profile WHERE UUID = 'U1' AND ProfileID = 2"))
-    Assert.Equal("Completed", Scalar("SELECT RecordStatus FROM Profile WHERE UUID = 'U1' AND ProfileID = 1"))
-    Assert.Equal("Completed", Scalar("SELECT RecordStatus FROM Customer WHERE UUID = 'U1' AND ID = 1"))
+    Assert.Equal("Deleted", Scalar(dir, "SELECT SyncStatus FROM Profile WHERE UUID = 'U1' AND ProfileID = 2"))
+    Assert.Equal("Completed", Scalar(dir, "SELECT RecordStatus FROM Profile WHERE UUID = 'U1' AND ProfileID = 1"))
+    Assert.Equal("Completed", Scalar(dir, "SELECT RecordStatus FROM Customer WHERE UUID = 'U1' AND ID = 1"))
     ' Then her last one: the customer goes too, Updated becoming "Updated,Deleted".
     f.GridEX1.Row = 0
     Run("GridEX1_DoubleClick", f.GridEX1, Nothing)
     Assert.Equal(1, General.currProfileID)
     f.DeleteRecord()
-    Assert.Equal("Updated,Deleted", Scalar("SELECT SyncStatus FROM Profile WHERE UUID = 'U1' AND ProfileID = 1"))
-    Assert.Equal("Inactive", Scalar("SELECT RecordStatus FROM Customer WHERE UUID = 'U1' AND ID = 1"))
-    Assert.Equal("Updated,Deleted", Scalar("SELECT SyncStatus FROM Customer WHERE UUID = 'U1' AND ID = 1"))
+    Assert.Equal("Updated,Deleted", Scalar(dir, "SELECT SyncStatus FROM Profile WHERE UUID = 'U1' AND ProfileID = 1"))
+    Assert.Equal("Inactive", Scalar(dir, "SELECT RecordStatus FROM Customer WHERE UUID = 'U1' AND ID = 1"))
+    Assert.Equal("Updated,Deleted", Scalar(dir, "SELECT SyncStatus FROM Customer WHERE UUID = 'U1' AND ID = 1"))
     ' A status other than Normal or Updated stays as it is.
     f.GridEX1.GetRow(0).IsChecked = True
     f.DeleteRecord()
-    Assert.Equal("New", Scalar("SELECT SyncStatus FROM Profile WHERE UUID = 'U1' AND ProfileID = 3"))
-    Assert.Equal("Deleted", Scalar("SELECT SyncStatus FROM Customer WHERE UUID = 'U1' AND ID = 2"))
+    Assert.Equal("New", Scalar(dir, "SELECT SyncStatus FROM Profile WHERE UUID = 'U1' AND ProfileID = 3"))
+    Assert.Equal("Deleted", Scalar(dir, "SELECT SyncStatus FROM Customer WHERE UUID = 'U1' AND ID = 2"))
   End Sub
 
   <Fact>
   Public Sub HomeCountsInactiveAsNotUploadedButNotAsNotPrinted()
-    Exec("UPDATE Profile SET RecordStatus = 'Inactive' WHERE UUID = 'U1' AND ProfileID = 2")
-    Exec("UPDATE Profile SET PrintStatus = 'Y', UploadStatus = 'Y' WHERE UUID = 'U1' AND ProfileID = 3")
+    Exec(dir, "UPDATE Profile SET RecordStatus = 'Inactive' WHERE UUID = 'U1' AND ProfileID = 2")
+    Exec(dir, "UPDATE Profile SET PrintStatus = 'Y', UploadStatus = 'Y' WHERE UUID = 'U1' AND ProfileID = 3")
     Run("LoadDataSet")
     Run("LoadHomeLabel")
     Assert.Equal(General.GetLanguage("0013").Replace("(NumOfNotUploaded)", "1"), f.lblDescNotUpload.Text)

@@ -27,23 +27,16 @@ Public Class SyncTests
     Dim bin As String = Path.GetDirectoryName(GetType(SyncTests).Assembly.Location)
     root = Path.GetFullPath(Path.Combine(bin, "..", "..", "..", "..", ".."))
     Dim id As String = Guid.NewGuid().ToString("N")
-    dir = Path.Combine(Path.GetTempPath(), "bravasync" & id)
+    dir = ProgramCopy("bravasync")
     dev = Path.Combine(Path.GetTempPath(), "bravadev" & id)
     app = Path.Combine(dev, "Program Files", "CaldeRo")
     pics = Path.Combine(dev, "Built-in Storage", "CustomerFile")
     Directory.CreateDirectory(Path.Combine(dir, "PPC_Installer"))
     Directory.CreateDirectory(app)
     Directory.CreateDirectory(pics)
-    ' The desktop program's folder as its build leaves it (databases, images, PPC_Installer).
+    ' The desktop program's folder as its build leaves it, with the bundled device version.
     Dim prog As String = Path.Combine(root, "005_BravaNix", "src", "bin", "Release", "net48")
-    For Each ext As String In {"*.mdb", "*.jpg", "*.gif", "*.png", "*.bmp", "*.html"}
-      For Each src As String In Directory.GetFiles(prog, ext)
-        File.Copy(src, Path.Combine(dir, Path.GetFileName(src)))
-      Next
-    Next
     File.Copy(Path.Combine(prog, "PPC_Installer", "ppc_version.txt"), Path.Combine(dir, "PPC_Installer", "ppc_version.txt"))
-    ' The shipped caldero.mdb holds a sample distributor with customers and profiles; these tests start without them.
-    Desk("DELETE FROM Profile") : Desk("DELETE FROM Customer") : Desk("DELETE FROM Distributor")
     ' The device as the installer leaves it: CaldeRo's build, then Sync.exe beside it.
     CopyAll(Path.Combine(root, "004_DalviLor", "src", "bin", "Release", "net48"), app)
     CopyAll(Path.Combine(root, "001_Sync", "src", "bin", "Release", "net48"), app)
@@ -107,22 +100,8 @@ Public Class SyncTests
     Next
   End Sub
 
-  Private Shared Function PumpUntil(ByVal check As Func(Of Boolean), ByVal ms As Integer) As Boolean
-    Dim sw As Stopwatch = Stopwatch.StartNew()
-    While sw.ElapsedMilliseconds < ms
-      Application.DoEvents()
-      If check() Then Return True
-      Thread.Sleep(20)
-    End While
-    Return False
-  End Function
-
   Private Function Run(ByVal name As String, ByVal ParamArray args() As Object) As Object
-    Try
-      Return GetType(frmMain).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, args)
-    Catch ex As TargetInvocationException
-      Throw ex.InnerException
-    End Try
+    Return RunOn(f, name, args)
   End Function
 
   ' The sync button as the user clicks it; returns once the sync's last dialog was answered.
@@ -308,15 +287,6 @@ Public Class SyncTests
     End Using
   End Sub
 
-  Private Function Desk(ByVal sql As String) As Object
-    Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "caldero.mdb"))
-      cn.Open()
-      Using cmd As New SqliteCommand(sql, cn)
-        Return cmd.ExecuteScalar()
-      End Using
-    End Using
-  End Function
-
   Private Function Stages() As Boolean
     Return CBool(Run("SyncDistributor")) AndAlso CBool(Run("MergedCustomer")) AndAlso CBool(Run("SyncCustomerAndProfile"))
   End Function
@@ -329,9 +299,9 @@ Public Class SyncTests
       DeviceFile("1/1/" & n & ".bmp")
     Next
     Assert.True(Stages())
-    Assert.Equal("Device Nine", Desk("SELECT Name FROM Distributor WHERE UUID = 'DEV9'"))
-    Assert.Equal("Eve New", Desk("SELECT Name FROM Customer WHERE UUID = 'DEV9' AND ID = 1"))
-    Assert.Equal("NewRecord", Desk("SELECT PrintStatus FROM Profile WHERE UUID = 'DEV9' AND ProfileID = 1"))
+    Assert.Equal("Device Nine", Scalar(dir, "SELECT Name FROM Distributor WHERE UUID = 'DEV9'"))
+    Assert.Equal("Eve New", Scalar(dir, "SELECT Name FROM Customer WHERE UUID = 'DEV9' AND ID = 1"))
+    Assert.Equal("NewRecord", Scalar(dir, "SELECT PrintStatus FROM Profile WHERE UUID = 'DEV9' AND ProfileID = 1"))
     Dim files As String = Path.Combine(dir, "CustomerFile", "DEV9", "1")
     Assert.True(File.Exists(Path.Combine(files, "Photo.bmp")))
     Assert.Equal(8, Directory.GetFiles(Path.Combine(files, "1")).Length)
@@ -349,38 +319,38 @@ Public Class SyncTests
                Cust(2, "Bob Device", "Updated", "2007-05-01 10:00:00"), Cust(3, "Cy Gone", "New,Updated,Deleted", "2007-05-01 10:00:00"),
                Prof(3, 3, "Normal", "N"))
     DeviceFile("1/Photo.bmp")
-    Desk("INSERT INTO Distributor (UUID, Name, DateOfLastSync) VALUES ('DEV9', 'Old Name', '2007-01-01')")
+    Scalar(dir, "INSERT INTO Distributor (UUID, Name, DateOfLastSync) VALUES ('DEV9', 'Old Name', '2007-01-01')")
     For Each c As Object() In {New Object() {1, "Ann Desk", "2007-05-02 10:00:00"}, New Object() {2, "Bob Desk", "2007-05-02 10:00:00"}, New Object() {3, "Cy Desk", "2007-05-02 10:00:00"}}
-      Desk("INSERT INTO Customer (UUID, ID, Name, RecordStatus, LastUpdate, SyncStatus) VALUES ('DEV9', " & c(0) & ", '" & c(1) & "', 'Completed', '" & c(2) & "', 'Updated')")
+      Scalar(dir, "INSERT INTO Customer (UUID, ID, Name, RecordStatus, LastUpdate, SyncStatus) VALUES ('DEV9', " & c(0) & ", '" & c(1) & "', 'Completed', '" & c(2) & "', 'Updated')")
       ' Each one's folder, as the sync that brought it left it.
       Directory.CreateDirectory(Path.Combine(dir, "CustomerFile", "DEV9", CStr(c(0))))
     Next
-    Desk("INSERT INTO Profile (UUID, ProfileID, CustomerID, CreateDateTime, RecordStatus, SyncStatus) VALUES ('DEV9', 3, 3, '2007-05-01 09:00:00', 'Completed', 'Normal')")
+    Scalar(dir, "INSERT INTO Profile (UUID, ProfileID, CustomerID, CreateDateTime, RecordStatus, SyncStatus) VALUES ('DEV9', 3, 3, '2007-05-01 09:00:00', 'Completed', 'Normal')")
     Run("LoadDataSet")
     Assert.True(Stages())
-    Assert.Equal("Device Nine", Desk("SELECT Name FROM Distributor WHERE UUID = 'DEV9'"))
+    Assert.Equal("Device Nine", Scalar(dir, "SELECT Name FROM Distributor WHERE UUID = 'DEV9'"))
     ' The device's newer copy replaced the desktop's, photo included.
-    Assert.Equal("Ann Device", Desk("SELECT Name FROM Customer WHERE UUID = 'DEV9' AND ID = 1"))
+    Assert.Equal("Ann Device", Scalar(dir, "SELECT Name FROM Customer WHERE UUID = 'DEV9' AND ID = 1"))
     Assert.True(File.Exists(Path.Combine(dir, "CustomerFile", "DEV9", "1", "Photo.bmp")))
     ' The desktop's newer copy stays; pushing it to the device is refused by the licence.
-    Assert.Equal("Bob Desk", Desk("SELECT Name FROM Customer WHERE UUID = 'DEV9' AND ID = 2"))
+    Assert.Equal("Bob Desk", Scalar(dir, "SELECT Name FROM Customer WHERE UUID = 'DEV9' AND ID = 2"))
     Assert.Contains("UpdatePPCCustomer() - Can not connect to PPC", LogText())
-    Assert.Equal("Inactive", Desk("SELECT RecordStatus FROM Customer WHERE UUID = 'DEV9' AND ID = 3"))
-    Assert.Equal("Inactive", Desk("SELECT RecordStatus FROM Profile WHERE UUID = 'DEV9' AND ProfileID = 3"))
+    Assert.Equal("Inactive", Scalar(dir, "SELECT RecordStatus FROM Customer WHERE UUID = 'DEV9' AND ID = 3"))
+    Assert.Equal("Inactive", Scalar(dir, "SELECT RecordStatus FROM Profile WHERE UUID = 'DEV9' AND ProfileID = 3"))
     Assert.Contains("DeletePPCCustomer() - can not connection to ppc", LogText())
   End Sub
 
   <Fact>
   Public Sub NewDeviceOnAKnownUuidIsRenumberedFirstAndStopsAtTheLicence()
     DeviceRows(Dist("New"), Cust(1, "Eve New", "New", "2007-05-01 09:00:00"))
-    Desk("INSERT INTO Distributor (UUID, Name, CurrentCustomerID, CurrentProfileID) VALUES ('DEV9', 'Old Name', 10, 20)")
+    Scalar(dir, "INSERT INTO Distributor (UUID, Name, CurrentCustomerID, CurrentProfileID) VALUES ('DEV9', 'Old Name', 10, 20)")
     Run("LoadDataSet")
     Assert.False(CBool(Run("SyncDistributor")))
     ' ResignPPCID numbered the device customer after the desktop's (10 + 2) before its UPDATE was refused.
     Assert.Equal(12, CInt(f.CaldeRoPPC_ds.Tables("Customer").Rows(0)("ID")))
     Assert.Contains("Location: ResignPPCID()", LogText())
     Assert.Contains("[Serious Error] Some customer can not be found on CaldeRo PPC", f.SyncErrMsg)
-    Assert.Equal("Old Name", Desk("SELECT Name FROM Distributor WHERE UUID = 'DEV9'"))
+    Assert.Equal("Old Name", Scalar(dir, "SELECT Name FROM Distributor WHERE UUID = 'DEV9'"))
   End Sub
 
   <Fact>
@@ -388,18 +358,18 @@ Public Class SyncTests
     DeviceRows(Dist("Normal"), Cust(1, "Keep", "Normal", "2007-05-01 09:00:00"), Cust(2, "Merged Away", "Normal", "2007-05-01 09:00:00"), Prof(5, 2, "Normal", "N"))
     DeviceFile("1/Photo.bmp")
     DeviceFile("2/5/Pores.bmp")
-    Desk("INSERT INTO MergeTable (UUID, MergeOrder, MergedCustomer, DeletedCustomer) VALUES ('DEV9', 1, 1, 2)")
+    Scalar(dir, "INSERT INTO MergeTable (UUID, MergeOrder, MergedCustomer, DeletedCustomer) VALUES ('DEV9', 1, 1, 2)")
     Assert.False(CBool(Run("MergedCustomer")))
     Assert.True(File.Exists(Path.Combine(pics, "1", "5", "Pores.bmp")))
     Assert.Contains("MergedCustomer() - Can not update profile", LogText())
-    Assert.Equal(1L, CLng(Desk("SELECT COUNT(*) FROM MergeTable")))
+    Assert.Equal(1L, CLng(Scalar(dir, "SELECT COUNT(*) FROM MergeTable")))
   End Sub
 
   <Fact>
   Public Sub ProfileImagesStayOnTheDeviceWhenOneCannotBeCopied()
     DeviceRows(Dist("Normal"), Cust(1, "Eve", "Normal", "2007-05-01 09:00:00"), Prof(1, 1, "New", "N"))
-    Desk("INSERT INTO Distributor (UUID, Name) VALUES ('DEV9', 'Device Nine')")
-    Desk("INSERT INTO Customer (UUID, ID, Name, RecordStatus, SyncStatus) VALUES ('DEV9', 1, 'Eve', 'Completed', 'Normal')")
+    Scalar(dir, "INSERT INTO Distributor (UUID, Name) VALUES ('DEV9', 'Device Nine')")
+    Scalar(dir, "INSERT INTO Customer (UUID, ID, Name, RecordStatus, SyncStatus) VALUES ('DEV9', 1, 'Eve', 'Completed', 'Normal')")
     Run("LoadDataSet")
     DeviceFile("1/1/Pores.bmp")
     DeviceFile("1/1/Texture.bmp")
@@ -416,7 +386,7 @@ Public Class SyncTests
     DeviceRows(Dist("NotReady"))
     Assert.False(CBool(Run("SyncDistributor")))
     Assert.Contains("No information is needed to synchronize", f.SyncErrMsg)
-    Assert.Null(Desk("SELECT Name FROM Distributor WHERE UUID = 'DEV9'"))
+    Assert.Null(Scalar(dir, "SELECT Name FROM Distributor WHERE UUID = 'DEV9'"))
   End Sub
 
 End Class

@@ -1,0 +1,67 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Mono.Data.Sqlite
+
+' What the desktop tests share: a temporary copy of BravaNix's folder as its build leaves it, with
+' its desktop database, and the form's handlers run as their controls' events run them.
+Friend Module Desktop
+
+  ' A new folder holding the program's databases, images, pages and native stand-ins, without the
+  ' shipped sample device (each test brings its own).
+  Function ProgramCopy(ByVal prefix As String) As String
+    Dim here As New DirectoryInfo(Path.GetDirectoryName(GetType(Desktop).Assembly.Location))
+    Dim bin As String = Path.Combine(here.FullName, "..", "..", "..", "..", "..", "005_BravaNix", "src", "bin", here.Parent.Name, "net48")
+    Dim dir As String = Path.Combine(Path.GetTempPath(), prefix & Guid.NewGuid().ToString("N"))
+    Directory.CreateDirectory(dir)
+    For Each ext As String In {"*.mdb", "*.jpg", "*.gif", "*.png", "*.bmp", "*.html", "*.so"}
+      For Each src As String In Directory.GetFiles(bin, ext)
+        File.Copy(src, Path.Combine(dir, Path.GetFileName(src)))
+      Next
+    Next
+    Exec(dir, "DELETE FROM Profile")
+    Exec(dir, "DELETE FROM Customer")
+    Exec(dir, "DELETE FROM Distributor")
+    Return dir
+  End Function
+
+  ' Runs sql with the values as @p0, @p1, … on the desktop database (caldero.mdb) in dir.
+  Sub Exec(ByVal dir As String, ByVal sql As String, ByVal ParamArray values() As Object)
+    Scalar(dir, sql, values)
+  End Sub
+
+  Function Scalar(ByVal dir As String, ByVal sql As String, ByVal ParamArray values() As Object) As Object
+    Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "caldero.mdb"))
+      cn.Open()
+      Using cmd As New SqliteCommand(sql, cn)
+        For i As Integer = 0 To values.Length - 1
+          cmd.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        Return cmd.ExecuteScalar()
+      End Using
+    End Using
+  End Function
+
+  ' Runs the forms' events until check holds, at most ms milliseconds.
+  Function PumpUntil(ByVal check As Func(Of Boolean), Optional ByVal ms As Integer = 20000) As Boolean
+    Dim sw As Stopwatch = Stopwatch.StartNew()
+    While sw.ElapsedMilliseconds < ms
+      Application.DoEvents()
+      If check() Then Return True
+      Threading.Thread.Sleep(20)
+    End While
+    Return False
+  End Function
+
+  ' A handler or method of a form, as the control's event would run it (a handler given no
+  ' arguments gets the form and empty event arguments).
+  Function RunOn(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
+    Dim m As MethodInfo = target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+    Try
+      RunOn = m.Invoke(target, If(args.Length = 0 AndAlso m.GetParameters().Length = 2, New Object() {target, EventArgs.Empty}, args))
+    Catch ex As TargetInvocationException
+      Throw ex.InnerException
+    End Try
+    Application.DoEvents()
+  End Function
+
+End Module
