@@ -192,8 +192,10 @@ Public Class Sftp
     Public Sub Upload(ByVal file As FileInfo, ByVal remoteFile As String)
         Dim total As Long = file.Length
         Using stream As FileStream = file.OpenRead()
-            Client.UploadFile(stream, remoteFile, Sub(done As ULong) RaiseEvent SftpProgressEvent(Me, New SftpProgressEventArgs(remoteFile, CLng(done), total)))
+            Client.UploadFile(stream, remoteFile)
         End Using
+        ' SSH.NET calls its progress callback on another thread; the events come on the caller's.
+        RaiseEvent SftpProgressEvent(Me, New SftpProgressEventArgs(remoteFile, total, total))
         RaiseEvent SftpUploadEvent(Me, New SftpUploadEventArgs(remoteFile, total))
     End Sub
 
@@ -202,7 +204,8 @@ Public Class Sftp
         Dim remotePath As String = Client.WorkingDirectory.TrimEnd("/"c) & "/" & remoteFile
         Dim total As Long = Client.GetAttributes(remotePath).Size
         Using stream As FileStream = System.IO.File.Create(Path.Combine(Environment.CurrentDirectory, remoteFile))
-            Client.DownloadFile(remotePath, stream, Sub(done As ULong) RaiseEvent SftpProgressEvent(Me, New SftpProgressEventArgs(remotePath, CLng(done), total)))
+            Client.DownloadFile(remotePath, stream)
         End Using
+        RaiseEvent SftpProgressEvent(Me, New SftpProgressEventArgs(remotePath, total, total))
     End Sub
 End Class
