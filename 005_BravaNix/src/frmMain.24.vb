@@ -302,27 +302,6 @@ Partial Public Class frmMain
                             drNewProfile.Item("show_rec") = "NoShowRec"
                             ProfileXMlDs.Tables("profile").Rows.Add(drNewProfile)
 
-                            ' The in-memory row and the Profile table in caldero.mdb are both set
-                            ' to "Y" here, one profile at a time. This happens while the file is
-                            ' being built and before the customer's XML is written and uploaded.
-                            drProfile.Item("UploadStatus") = "Y"
-
-                            ' A new connection is opened and closed for each profile. The ?
-                            ' markers are positional, so the parameters must stay in UUID,
-                            ' CustomerID, ProfileID order.
-                            Dim myDBCon As New OleDbConnection
-                            myDBCon.ConnectionString = "Provider = Microsoft.Jet.OLEDB.4.0 ; Data Source = " & currAppPath & "\caldero.mdb"
-                            myDBCon.Open()
-                            Dim strSQL As String = "Update Profile Set "
-                            strSQL &= "UploadStatus = 'Y'"
-                            strSQL &= " Where UUID = ? And CustomerID = ? And ProfileID = ?"
-                            Dim myOleDbCmd1 As New OleDbCommand(strSQL, myDBCon)
-                            myOleDbCmd1.Parameters.AddWithValue("@UUID", currUUID)
-                            myOleDbCmd1.Parameters.AddWithValue("@CustomerID", tmpCustID)
-                            myOleDbCmd1.Parameters.AddWithValue("@ProfileID", drProfile.Item("ProfileID"))
-                            myOleDbCmd1.ExecuteNonQuery()
-                            myDBCon.Close()
-                            myDBCon.Dispose()
                         End If
                     Next
 
@@ -351,6 +330,30 @@ Partial Public Class frmMain
                         Dim tDir As String = "/home/syncuser/" & xmlString
                         Dim fi As New FileInfo(fDir)
                         sftp.Upload(fi, tDir)
+                        For cntr = 0 To Profile_ds.Profile.Rows.Count - 1
+                            drProfile = Profile_ds.Profile.Rows(cntr)
+                            If drProfile.Item("UUID") = currUUID And drProfile.Item("CustomerID") = tmpCustID And drProfile.Item("UploadStatus") = "N" Then
+                                ' Once the customer's file is uploaded, its profiles are set to "Y" in memory
+                                ' and in the Profile table of caldero.mdb, one profile at a time.
+                                drProfile.Item("UploadStatus") = "Y"
+                                ' A new connection is opened and closed for each profile. The ?
+                                ' markers are positional, so the parameters must stay in UUID,
+                                ' CustomerID, ProfileID order.
+                                Dim myDBCon As New OleDbConnection
+                                myDBCon.ConnectionString = "Provider = Microsoft.Jet.OLEDB.4.0 ; Data Source = " & currAppPath & "\caldero.mdb"
+                                myDBCon.Open()
+                                Dim strSQL As String = "Update Profile Set "
+                                strSQL &= "UploadStatus = 'Y'"
+                                strSQL &= " Where UUID = ? And CustomerID = ? And ProfileID = ?"
+                                Dim myOleDbCmd1 As New OleDbCommand(strSQL, myDBCon)
+                                myOleDbCmd1.Parameters.AddWithValue("@UUID", currUUID)
+                                myOleDbCmd1.Parameters.AddWithValue("@CustomerID", tmpCustID)
+                                myOleDbCmd1.Parameters.AddWithValue("@ProfileID", drProfile.Item("ProfileID"))
+                                myOleDbCmd1.ExecuteNonQuery()
+                                myDBCon.Close()
+                                myDBCon.Dispose()
+                            End If
+                        Next
                         ' The local XML is removed only after Upload returns. If the upload
                         ' throws, the outer Catch is reached, the file stays in the application
                         ' folder, and no further customers are processed.

@@ -206,6 +206,40 @@ Public Class SftpTests
     Assert.Equal(New List(Of String) From {General.GetLanguage("0123"), General.GetLanguage("0125")}, shown)
   End Sub
 
+  ' ---- the rules the jobs rest on ----
+
+  <Fact>
+  Public Sub UnreachableServerGivesTheFailureMessagesAndChangesNothing()
+    File.WriteAllText(Path.Combine(dir, "log.txt"), "entry" & vbLf)
+    Environment.SetEnvironmentVariable("SFTP_SERVER", srv.User & ":pw" & srv.User & "@127.0.0.1:1")
+    Try
+      Click("picUploadButton_Click")
+      Click("picSendLog_Click")
+      Click("PictureBox74_Click")
+    Finally
+      Environment.SetEnvironmentVariable("SFTP_SERVER", srv.SftpServer)
+    End Try
+    Assert.Equal(New List(Of String) From {General.GetLanguage("0092"), General.GetLanguage("0092"), General.GetLanguage("0091")}, shown)
+    Assert.Equal("U11N U12N U13Y U14N U21N", UploadStatuses())
+    Assert.Equal("1/2/2007", File.ReadAllLines(Path.Combine(dir, "LastUploadDate.txt"))(0))
+    Assert.Equal("1/2/2007", File.ReadAllLines(Path.Combine(dir, "LastCheckDate.txt"))(0))
+    Assert.Empty(Directory.GetFiles(srv.Local("/home"), "*", SearchOption.AllDirectories))
+    Assert.True(f.PictureBox74.Enabled)
+  End Sub
+
+  <Fact>
+  Public Sub ProfilesStayUnsentWhenTheirUploadFails()
+    LocalServers.Sh("chmod 555 " & srv.Local("/home/syncuser"))
+    Try
+      Click("picUploadButton_Click")
+    Finally
+      LocalServers.Sh("chmod 755 " & srv.Local("/home/syncuser"))
+    End Try
+    Assert.Equal(1, shown.Count)
+    Assert.Equal("U11N U12N U13Y U14N U21N", UploadStatuses())
+    Assert.Equal("1/2/2007", File.ReadAllLines(Path.Combine(dir, "LastUploadDate.txt"))(0))
+  End Sub
+
   ' A .NET program LanveFenCaldeRoInstaller.exe in folder that, when run, writes the file started.
   Private Shared Sub Installer(ByVal folder As String, ByVal started As String)
     Dim ab As AssemblyBuilder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("LanveFenCaldeRoInstaller"), AssemblyBuilderAccess.Save, folder)
