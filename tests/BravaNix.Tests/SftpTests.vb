@@ -14,7 +14,7 @@ Public Class SftpTests
   Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "bravasftp" & Guid.NewGuid().ToString("N"))
   Private ReadOnly oldDir As String = Environment.CurrentDirectory
   Private ReadOnly f As frmMain
-  ' Texts of the message boxes shown (each answered with its first button), in order.
+  ' Texts of the message boxes shown (each closed as its OK would), in order.
   Private ReadOnly shown As New List(Of String)
   Private ReadOnly answered As New HashSet(Of Form)
 
@@ -96,7 +96,7 @@ Public Class SftpTests
     End Using
   End Function
 
-  ' Answers each message box, on whichever thread the code showed it, with its first button.
+  ' Closes each message box shown on this thread, noting its text.
   Private Sub Answer(ByVal sender As Object, ByVal e As EventArgs)
     For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
       If frm.GetType().Name = "MessageBoxForm" AndAlso frm.Visible AndAlso answered.Add(frm) Then
@@ -136,7 +136,7 @@ Public Class SftpTests
   End Sub
 
   ' The software update as SoftwareUpdate connects for it, then its thread's work (WorkOnFTP) on this
-  ' thread: a Mono message box shown on another thread does not see its answer.
+  ' thread, where this test's timer can close its message boxes (it cannot close another thread's).
   Private Sub RunUpdate()
     f.sftp = New Jscape.Sftp.Sftp(New Jscape.Ssh.SshParameters("localhost", "swupdate", ""))
     AddHandler f.sftp.SftpDisconnectedEvent, AddressOf f.OnDisconnected_2
