@@ -1,6 +1,5 @@
 Imports System.Reflection
 Imports System.Windows.Forms
-Imports Mono.Data.Sqlite
 Imports BravaNix
 
 ' BravaNix.exe's frmMain as General.Main builds it, on a temporary copy of the shipped desktop

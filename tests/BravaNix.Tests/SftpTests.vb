@@ -2,7 +2,6 @@ Imports System.Reflection
 Imports System.Reflection.Emit
 Imports System.Threading
 Imports System.Windows.Forms
-Imports Mono.Data.Sqlite
 Imports BravaNix
 
 ' B15-B17: upload data, send the log file and software update, from frmMain's buttons against the
@@ -11,7 +10,7 @@ Public Class SftpTests
   Implements IDisposable, IClassFixture(Of LocalServers)
 
   Private ReadOnly srv As LocalServers
-  Private ReadOnly dir As String = Path.Combine(Path.GetTempPath(), "bravasftp" & Guid.NewGuid().ToString("N"))
+  Private ReadOnly dir As String = ProgramCopy("bravasftp")
   Private ReadOnly oldDir As String = Environment.CurrentDirectory
   Private ReadOnly f As frmMain
   ' Texts of the message boxes shown (each closed as its OK would), in order.
@@ -22,22 +21,16 @@ Public Class SftpTests
     srv = servers
     Directory.CreateDirectory(Path.Combine(dir, "PPC_Installer"))
     Dim bin As String = Path.GetDirectoryName(GetType(SftpTests).Assembly.Location)
-    For Each ext As String In {"*.mdb", "*.jpg", "*.gif", "*.png", "*.bmp", "*.html", "*.so"}
-      For Each src As String In Directory.GetFiles(bin, ext)
-        File.Copy(src, Path.Combine(dir, Path.GetFileName(src)))
-      Next
-    Next
     File.Copy(Path.Combine(bin, "PPC_Installer", "ppc_version.txt"), Path.Combine(dir, "PPC_Installer", "ppc_version.txt"))
-    Exec("DELETE FROM Profile") : Exec("DELETE FROM Customer") : Exec("DELETE FROM Distributor")
-    Exec("INSERT INTO Distributor (UUID, Name, MarketID, LanguageID, Email, Phone, DateOfLastSync) VALUES ('U1', 'Desk One', 'M1', 'en', 'one@example.org', '555-0100', '2007-03-05')")
-    Exec("INSERT INTO Distributor (UUID, Name, MarketID, DateOfLastSync) VALUES ('U2', 'Desk Two', 'M1', '2007-03-05')")
+    Exec(dir, "INSERT INTO Distributor (UUID, Name, MarketID, LanguageID, Email, Phone, DateOfLastSync) VALUES ('U1', 'Desk One', 'M1', 'en', 'one@example.org', '555-0100', '2007-03-05')")
+    Exec(dir, "INSERT INTO Distributor (UUID, Name, MarketID, DateOfLastSync) VALUES ('U2', 'Desk Two', 'M1', '2007-03-05')")
     For Each c As Object() In {New Object() {"U1", 1, "Alice Smith"}, New Object() {"U1", 2, "Bob Jones"}, New Object() {"U1", 3, "Carol White"}, New Object() {"U2", 1, "Dan Other"}}
-      Exec("INSERT INTO Customer (UUID, ID, Name, Gender, RecordStatus, SyncStatus) VALUES (@p0, @p1, @p2, 'F', 'Completed', 'Normal')", c)
+      Exec(dir, "INSERT INTO Customer (UUID, ID, Name, Gender, RecordStatus, SyncStatus) VALUES (@p0, @p1, @p2, 'F', 'Completed', 'Normal')", c)
       Blank(Path.Combine(dir, "CustomerFile", CStr(c(0)), CStr(c(1)), "Photo.bmp"))
     Next
     ' U1: Alice has two profiles not uploaded, Bob none, Carol one; U2's Dan one.
     For Each p As Object() In {New Object() {"U1", 1, 1, "N"}, New Object() {"U1", 1, 2, "N"}, New Object() {"U1", 2, 3, "Y"}, New Object() {"U1", 3, 4, "N"}, New Object() {"U2", 1, 1, "N"}}
-      Exec("INSERT INTO Profile (UUID, CustomerID, ProfileID, UploadStatus, CreateDateTime, scoreDiscoloration1, scoreDiscoloration2, scoreDiscoloration3, scoreTotal, PrintStatus, RecordStatus, SyncStatus) VALUES (@p0, @p1, @p2, @p3, '2007-02-01 10:00:00', 30, 20, 40, 61, 'Y', 'Completed', 'Normal')", p)
+      Exec(dir, "INSERT INTO Profile (UUID, CustomerID, ProfileID, UploadStatus, CreateDateTime, scoreDiscoloration1, scoreDiscoloration2, scoreDiscoloration3, scoreTotal, PrintStatus, RecordStatus, SyncStatus) VALUES (@p0, @p1, @p2, @p3, '2007-02-01 10:00:00', 30, 20, 40, 61, 'Y', 'Completed', 'Normal')", p)
       For Each img As String In {"discGraph1", "discGraph2", "discGraph3", "wrinkleGraph", "textureGraph", "PoresGraph"}
         Blank(Path.Combine(dir, "CustomerFile", CStr(p(0)), CStr(p(1)), CStr(p(2)), img & ".bmp"))
       Next
@@ -75,25 +68,8 @@ Public Class SftpTests
     End Using
   End Sub
 
-  Private Sub Exec(ByVal sql As String, ByVal ParamArray values() As Object)
-    Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "caldero.mdb"))
-      cn.Open()
-      Using cmd As New SqliteCommand(sql, cn)
-        For i As Integer = 0 To values.Length - 1
-          cmd.Parameters.AddWithValue("@p" & i, values(i))
-        Next
-        cmd.ExecuteNonQuery()
-      End Using
-    End Using
-  End Sub
-
   Private Function UploadStatuses() As String
-    Using cn As New SqliteConnection("Data Source=" & Path.Combine(dir, "caldero.mdb"))
-      cn.Open()
-      Using cmd As New SqliteCommand("SELECT group_concat(UUID || ProfileID || UploadStatus, ' ') FROM (SELECT * FROM Profile ORDER BY UUID, ProfileID)", cn)
-        Return CStr(cmd.ExecuteScalar())
-      End Using
-    End Using
+    Return CStr(Scalar(dir, "SELECT group_concat(UUID || ProfileID || UploadStatus, ' ') FROM (SELECT * FROM Profile ORDER BY UUID, ProfileID)"))
   End Function
 
   ' Closes each message box shown on this thread, noting its text.
@@ -105,16 +81,6 @@ Public Class SftpTests
       End If
     Next
   End Sub
-
-  Private Shared Function PumpUntil(ByVal check As Func(Of Boolean), ByVal ms As Integer) As Boolean
-    Dim sw As Stopwatch = Stopwatch.StartNew()
-    While sw.ElapsedMilliseconds < ms
-      Application.DoEvents()
-      If check() Then Return True
-      Thread.Sleep(20)
-    End While
-    Return False
-  End Function
 
   ' The button's Click handler as a click runs it.
   Private Sub Click(ByVal name As String)
