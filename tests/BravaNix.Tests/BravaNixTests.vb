@@ -236,35 +236,14 @@ Public Class BravaNixTests
 
   ' ---- the rules the jobs rest on ----
 
-  ' Runs action while closing any message box it shows; returns the message boxes' captions.
-  Private Function Dismissing(ByVal action As Action) As List(Of String)
-    Dim shown As New List(Of String)
-    Dim t As New Timer With {.Interval = 100}
-    AddHandler t.Tick, Sub()
-                         For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-                           If frm IsNot f AndAlso frm.Modal Then
-                             shown.Add(frm.Text)
-                             frm.Close()
-                           End If
-                         Next
-                       End Sub
-    t.Start()
-    Try
-      action()
-    Finally
-      t.Dispose()
-    End Try
-    Return shown
-  End Function
-
   <Fact>
   Public Sub SearchMatchesNameOrPhoneAndSaysWhenNothingMatches()
     f.txtSearch.Text = "Smith"
-    Assert.Empty(Dismissing(Sub() Run("SearchRecord")))
+    Assert.Empty(Dismissing(f, Sub() Run("SearchRecord")))
     Assert.Equal(New List(Of String) From {"Alice Smith"}, ListNames())
     ' Carol matches by name but her only profile is before the date range; Dan belongs to U2.
     f.txtSearch.Text = "Carol"
-    Assert.Equal(New List(Of String) From {"LanveFen CaldeRo"}, Dismissing(Sub() Run("SearchRecord")))
+    Assert.Equal(New List(Of String) From {"LanveFen CaldeRo"}, Dismissing(f, Sub() Run("SearchRecord")))
     Assert.Empty(ListNames())
     ' Empty text leaves the last filter as it is.
     f.txtSearch.Text = ""
@@ -283,7 +262,7 @@ Public Class BravaNixTests
     Assert.Equal(New List(Of String) From {"Alice Smith", "Carol White"}, ListNames())
     f.DateTimePicker1.Value = New Date(2007, 2, 21)
     f.DateTimePicker2.Value = New Date(2007, 3, 1)
-    Assert.Equal(New List(Of String) From {"LanveFen CaldeRo"}, Dismissing(Sub() Run("SortProfileByDate")))
+    Assert.Equal(New List(Of String) From {"LanveFen CaldeRo"}, Dismissing(f, Sub() Run("SortProfileByDate")))
     Assert.Empty(ListNames())
   End Sub
 

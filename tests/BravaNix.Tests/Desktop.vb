@@ -64,4 +64,26 @@ Friend Module Desktop
     Application.DoEvents()
   End Function
 
+  ' Runs action while closing every dialog it shows over main (as its default button would);
+  ' returns their captions.
+  Function Dismissing(ByVal main As Form, ByVal action As Action) As List(Of String)
+    Dim shown As New List(Of String)
+    Dim t As New Timer With {.Interval = 100}
+    AddHandler t.Tick, Sub()
+                         For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+                           If frm IsNot main AndAlso frm.Modal Then
+                             shown.Add(frm.Text)
+                             If frm.AcceptButton IsNot Nothing Then frm.AcceptButton.PerformClick() Else frm.Close()
+                           End If
+                         Next
+                       End Sub
+    t.Start()
+    Try
+      action()
+    Finally
+      t.Dispose()
+    End Try
+    Return shown
+  End Function
+
 End Module
