@@ -54,12 +54,7 @@ Public Class BravaNixTests
     Exec(dir, "INSERT INTO Customer (UUID, ID, Name, Phone, Email, DistributorID, Ranking, RecordStatus, SyncStatus, NotUsed1) VALUES (@p0, @p1, @p2, @p3, @p4, 'D-100', @p5, 'Completed', 'Normal', 'N')",
          uuid, id, name, phone, name.Split(" "c)(0).ToLower() & "@example.org", ranking)
     ' The photo the sync brings with each customer.
-    Dim folder As String = Path.Combine(dir, "CustomerFile", uuid, id.ToString())
-    Directory.CreateDirectory(folder)
-    Using bmp As New Drawing.Bitmap(120, 90), ms As New MemoryStream()
-      bmp.Save(ms, Drawing.Imaging.ImageFormat.Bmp)
-      File.WriteAllBytes(Path.Combine(folder, "Photo.bmp"), ms.ToArray())
-    End Using
+    Picture(Path.Combine(dir, "CustomerFile", uuid, id.ToString(), "Photo.bmp"), Drawing.Color.White)
   End Sub
 
   Private Sub AddProfile(ByVal uuid As String, ByVal customer As Integer, ByVal profile As Integer, ByVal created As Date, ByVal upload As String, ByVal print As String, ByVal score As Integer)

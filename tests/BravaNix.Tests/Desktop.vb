@@ -24,6 +24,22 @@ Friend Module Desktop
     Return dir
   End Function
 
+  ' A plain picture of the colour at file. Written through a stream: an Image.Save(file) before
+  ' General.LoadSettings maps GDI+ to the stand-in that reads the program's "\" paths would bind
+  ' GDI+'s save entry for the whole test process.
+  Sub Picture(ByVal file As String, ByVal colour As Drawing.Color)
+    Directory.CreateDirectory(Path.GetDirectoryName(file))
+    Using bmp As New Drawing.Bitmap(64, 48)
+      Using g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
+        g.Clear(colour)
+      End Using
+      Using ms As New MemoryStream()
+        bmp.Save(ms, Drawing.Imaging.ImageFormat.Bmp)
+        IO.File.WriteAllBytes(file, ms.ToArray())
+      End Using
+    End Using
+  End Sub
+
   ' Runs sql with the values as @p0, @p1, … on the desktop database (caldero.mdb) in dir.
   Sub Exec(ByVal dir As String, ByVal sql As String, ByVal ParamArray values() As Object)
     Scalar(dir, sql, values)

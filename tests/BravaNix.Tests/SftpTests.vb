@@ -26,13 +26,13 @@ Public Class SftpTests
     Exec(dir, "INSERT INTO Distributor (UUID, Name, MarketID, DateOfLastSync) VALUES ('U2', 'Desk Two', 'M1', '2007-03-05')")
     For Each c As Object() In {New Object() {"U1", 1, "Alice Smith"}, New Object() {"U1", 2, "Bob Jones"}, New Object() {"U1", 3, "Carol White"}, New Object() {"U2", 1, "Dan Other"}}
       Exec(dir, "INSERT INTO Customer (UUID, ID, Name, Gender, RecordStatus, SyncStatus) VALUES (@p0, @p1, @p2, 'F', 'Completed', 'Normal')", c)
-      Blank(Path.Combine(dir, "CustomerFile", CStr(c(0)), CStr(c(1)), "Photo.bmp"))
+      Picture(Path.Combine(dir, "CustomerFile", CStr(c(0)), CStr(c(1)), "Photo.bmp"), Drawing.Color.White)
     Next
     ' U1: Alice has two profiles not uploaded, Bob none, Carol one; U2's Dan one.
     For Each p As Object() In {New Object() {"U1", 1, 1, "N"}, New Object() {"U1", 1, 2, "N"}, New Object() {"U1", 2, 3, "Y"}, New Object() {"U1", 3, 4, "N"}, New Object() {"U2", 1, 1, "N"}}
       Exec(dir, "INSERT INTO Profile (UUID, CustomerID, ProfileID, UploadStatus, CreateDateTime, scoreDiscoloration1, scoreDiscoloration2, scoreDiscoloration3, scoreTotal, PrintStatus, RecordStatus, SyncStatus) VALUES (@p0, @p1, @p2, @p3, '2007-02-01 10:00:00', 30, 20, 40, 61, 'Y', 'Completed', 'Normal')", p)
       For Each img As String In {"discGraph1", "discGraph2", "discGraph3", "wrinkleGraph", "textureGraph", "PoresGraph"}
-        Blank(Path.Combine(dir, "CustomerFile", CStr(p(0)), CStr(p(1)), CStr(p(2)), img & ".bmp"))
+        Picture(Path.Combine(dir, "CustomerFile", CStr(p(0)), CStr(p(1)), CStr(p(2)), img & ".bmp"), Drawing.Color.White)
       Next
     Next
     ' The program runs in its own folder (start.sh), where Download leaves its files.
@@ -59,13 +59,6 @@ Public Class SftpTests
       Next
     Next
     Directory.Delete(dir, True)
-  End Sub
-
-  Private Shared Sub Blank(ByVal file As String)
-    Directory.CreateDirectory(Path.GetDirectoryName(file))
-    Using b As New Drawing.Bitmap(8, 8)
-      b.Save(file, Drawing.Imaging.ImageFormat.Bmp)
-    End Using
   End Sub
 
   Private Function UploadStatuses() As String

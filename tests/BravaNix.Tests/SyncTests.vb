@@ -280,11 +280,7 @@ Public Class SyncTests
   End Function
 
   Private Sub DeviceFile(ByVal rel As String)
-    Dim p As String = Path.Combine(pics, rel)
-    Directory.CreateDirectory(Path.GetDirectoryName(p))
-    Using b As New System.Drawing.Bitmap(4, 4)
-      b.Save(p, System.Drawing.Imaging.ImageFormat.Bmp)
-    End Using
+    Picture(Path.Combine(pics, rel), Drawing.Color.White)
   End Sub
 
   Private Function Stages() As Boolean
