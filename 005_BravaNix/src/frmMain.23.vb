@@ -113,10 +113,10 @@ Partial Public Class frmMain
 
                     ' Handlers are attached before Connect so that the connect event reaches
                     ' OnConnected.
-                    AddHandler sftp.SftpConnected, AddressOf Me.OnConnected
-                    AddHandler sftp.SftpDisconnected, AddressOf Me.OnDisconnected
-                    AddHandler sftp.SftpUpload, AddressOf Me.OnUpload
-                    AddHandler sftp.SftpProgress, AddressOf Me.OnProgress
+                    AddHandler sftp.SftpConnectedEvent, AddressOf Me.OnConnected
+                    AddHandler sftp.SftpDisconnectedEvent, AddressOf Me.OnDisconnected
+                    AddHandler sftp.SftpUploadEvent, AddressOf Me.OnUpload
+                    AddHandler sftp.SftpProgressEvent, AddressOf Me.OnProgress
                     sftp.Connect()
 
                     blnSSHSuccess = True

@@ -79,55 +79,6 @@ Public Class Sftp
     Public Event SftpUploadEvent As EventHandler(Of SftpUploadEventArgs)
     Public Event SftpProgressEvent As EventHandler(Of SftpProgressEventArgs)
 
-    ' The same events under their shorter names (callers attach to either).
-    Public Custom Event SftpConnected As EventHandler(Of SftpConnectedEventArgs)
-        AddHandler(ByVal value As EventHandler(Of SftpConnectedEventArgs))
-            AddHandler SftpConnectedEvent, value
-        End AddHandler
-        RemoveHandler(ByVal value As EventHandler(Of SftpConnectedEventArgs))
-            RemoveHandler SftpConnectedEvent, value
-        End RemoveHandler
-        RaiseEvent(ByVal sender As Object, ByVal e As SftpConnectedEventArgs)
-            RaiseEvent SftpConnectedEvent(sender, e)
-        End RaiseEvent
-    End Event
-
-    Public Custom Event SftpDisconnected As EventHandler(Of SftpDisconnectedEventArgs)
-        AddHandler(ByVal value As EventHandler(Of SftpDisconnectedEventArgs))
-            AddHandler SftpDisconnectedEvent, value
-        End AddHandler
-        RemoveHandler(ByVal value As EventHandler(Of SftpDisconnectedEventArgs))
-            RemoveHandler SftpDisconnectedEvent, value
-        End RemoveHandler
-        RaiseEvent(ByVal sender As Object, ByVal e As SftpDisconnectedEventArgs)
-            RaiseEvent SftpDisconnectedEvent(sender, e)
-        End RaiseEvent
-    End Event
-
-    Public Custom Event SftpUpload As EventHandler(Of SftpUploadEventArgs)
-        AddHandler(ByVal value As EventHandler(Of SftpUploadEventArgs))
-            AddHandler SftpUploadEvent, value
-        End AddHandler
-        RemoveHandler(ByVal value As EventHandler(Of SftpUploadEventArgs))
-            RemoveHandler SftpUploadEvent, value
-        End RemoveHandler
-        RaiseEvent(ByVal sender As Object, ByVal e As SftpUploadEventArgs)
-            RaiseEvent SftpUploadEvent(sender, e)
-        End RaiseEvent
-    End Event
-
-    Public Custom Event SftpProgress As EventHandler(Of SftpProgressEventArgs)
-        AddHandler(ByVal value As EventHandler(Of SftpProgressEventArgs))
-            AddHandler SftpProgressEvent, value
-        End AddHandler
-        RemoveHandler(ByVal value As EventHandler(Of SftpProgressEventArgs))
-            RemoveHandler SftpProgressEvent, value
-        End RemoveHandler
-        RaiseEvent(ByVal sender As Object, ByVal e As SftpProgressEventArgs)
-            RaiseEvent SftpProgressEvent(sender, e)
-        End RaiseEvent
-    End Event
-
     Public Sub New(ByVal params As SshParameters)
         m_params = params
     End Sub
