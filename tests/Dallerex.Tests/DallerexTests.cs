@@ -159,5 +159,18 @@ namespace Dallerex.Tests
 			Assert.Null(adapter.SelectCommand);
 			Assert.Throws<NullReferenceException>(() => adapter.UpdateCommand = null);
 		}
+
+		[Fact]
+		public void DatabaseCalls_WithoutOpenPipe_Fail()
+		{
+			SqlCeConnection conn = LicensedConnection(BravaNixConnection);
+			Assert.Equal("0", conn.ServerVersion);
+			SqlCeDatabase db = conn.SqlCeDatabase;
+			Assert.False(db.Open());
+			Assert.False(db.Create(true));
+			Assert.False(db.TrackChanges(1));
+			Assert.False(db.AlterIdentity("Customer", "ID", 1, 1));
+			Assert.False(db.IsOpen);
+		}
 	}
 }
