@@ -9,7 +9,8 @@ Partial Class frmMain
 
     Private ReadOnly ProductIDs() As String = {"Discoloration", "LinesWrinkles", "Texture", "Pores"}
     Private imgPage As New TabPage With {.Tag = "0301", .AutoScroll = True}
-    Private imgProfileID, imgProfileIDs As TextBox
+    Private imgProfileID As TextBox
+    Private imgProfileIDs As CheckedListBox
     Private imgTarget, imgWearMakeUp, imgSystem As ComboBox
     Private imgPicture As PictureBox
     Private imgScores, imgSystemDesc, imgStatus, imgRemaining As Label
@@ -23,11 +24,10 @@ Partial Class frmMain
             Dim y As Integer = 4
             imgProfileID = AddField(imgPage, "0311", y)
             imgProfileID.Width = 124
-            imgProfileIDs = New TextBox With {.Location = New Point(74, 0), .Width = 66}
-            For Each t As TextBox In New TextBox() {imgProfileID, imgProfileIDs}
-                AddHandler t.GotFocus, Sub() Safer_Inputpanel(imgInputPanel, True)
-                AddHandler t.LostFocus, Sub() Safer_Inputpanel(imgInputPanel, False)
-            Next
+            imgProfileIDs = New CheckedListBox With {.Location = New Point(74, 0), .Size = New Size(66, 48), .CheckOnClick = True}
+            AddHandler imgProfileID.GotFocus, Sub() Safer_Inputpanel(imgInputPanel, True)
+            AddHandler imgProfileID.LostFocus, Sub() Safer_Inputpanel(imgInputPanel, False)
+            AddHandler tabMain.SelectedIndexChanged, AddressOf ShowProfileList
             ImgButton("0218", 4, y, AddressOf LoadProfile_Click)
             ImgButton("0217", 74, y, AddressOf NewProfile_Click)
             ImgButton("0211", 144, y, AddressOf SaveProfile_Click)
@@ -63,7 +63,7 @@ Partial Class frmMain
             imgProfileIDs.Top = y
             imgPage.Controls.Add(imgProfileIDs)
             ImgButton("0307", 144, y, AddressOf PrintList_Click)
-            y += 26
+            y += 50
             ImgButton("0308", 4, y, AddressOf Help_Click)
             imgFullScreen = AddCheck(imgPage, "0309", 74, y)
             AddHandler imgFullScreen.CheckedChanged, AddressOf FullScreen_Changed
@@ -104,6 +104,7 @@ Partial Class frmMain
         General.Profile = New classProfile
         classProfile.WearMakeUp = imgWearMakeUp.Text
         classProfile.Add(classCustomer.ID)
+        imgTarget.SelectedIndex = 0
         ShowProfile()
     End Sub
 
@@ -122,6 +123,7 @@ Partial Class frmMain
         classProfile.WearMakeUp = imgWearMakeUp.Text
         If imgSystem.SelectedIndex >= 0 Then classProfile.RecommendedSystem = ProductIDs(imgSystem.SelectedIndex)
         classProfile.LastUpdate = Now
+        AdvanceStatus(classProfile.RecordStatus, classProfile.SyncStatus, False)
         classProfile.UpdateProfileRecord()
         imgStatus.Text = GetLanguage("0222")
     End Sub
@@ -163,6 +165,7 @@ Partial Class frmMain
             classProfile.scoreTexture = texture(LoadPicture(f & TextureImageFileName), f & TextureImageFileName, "", f & "textureGraph.bmp", "", "")
             classProfile.RemoveImage()
             classProfile.CountingFiveTotalScore()
+            AdvanceStatus(classProfile.RecordStatus, classProfile.SyncStatus)
             SaveProfile_Click(sender, e)
             ShowProfile()
             imgPicture.Image = LoadPicture(f & "wrinkleGraph.bmp")
@@ -182,6 +185,25 @@ Partial Class frmMain
             GetLanguage("0147") & ": " & classProfile.scoreTexture & " -> " & classProfile.scoreFinalTexture & " (" & classProfile.GroupingScore(classProfile.scoreFinalTexture) & ")" & vbCrLf & _
             GetLanguage("0148") & ": " & classProfile.scorePores & " -> " & classProfile.scoreFinalPores & " (" & classProfile.GroupingScore(classProfile.scoreFinalPores) & ")" & vbCrLf & _
             GetLanguage("0313") & ": " & classProfile.scoreTotal
+        ShowProfileList()
+    End Sub
+
+    ' The loaded customer's profiles, to choose from for the list report.
+    Private Sub ShowProfileList()
+        Try
+            imgProfileIDs.Items.Clear()
+            Using conn As New SqlServerCe.SqlCeConnection("Data Source=" & General.db_location)
+                conn.Open()
+                Dim command As New SqlServerCe.SqlCeCommand("Select ProfileID From Profile Where CustomerID = @CustomerID Order By ProfileID", conn)
+                command.Parameters.Add(New SqlServerCe.SqlCeParameter("@CustomerID", classCustomer.ID))
+                Dim records As SqlServerCe.SqlCeDataReader = command.ExecuteReader()
+                While records.Read()
+                    imgProfileIDs.Items.Add(records.GetInt32(0))
+                End While
+            End Using
+        Catch ex As Exception
+            WriteLog("Location: frmMain.Imaging.vb --- ShowProfileList()", ex.Message)
+        End Try
     End Sub
 
     Private Sub System_Changed(ByVal sender As Object, ByVal e As EventArgs)
@@ -196,8 +218,13 @@ Partial Class frmMain
         calderoReport.printReport()
     End Sub
 
+    ' Prints the chosen profiles, then puts the one on the screen back for Save.
     Private Sub PrintList_Click(ByVal sender As Object, ByVal e As EventArgs)
-        calderoReport.printReports(imgProfileIDs.Text)
+        If imgProfileIDs.CheckedItems.Count = 0 Then Return
+        Dim shown As Integer = classProfile.ProfileID
+        calderoReport.printReports(String.Join(",", imgProfileIDs.CheckedItems.Cast(Of Integer)()))
+        General.Profile = New classProfile
+        classProfile.LoadProfile(shown)
     End Sub
 
     Private Sub Help_Click(ByVal sender As Object, ByVal e As EventArgs)

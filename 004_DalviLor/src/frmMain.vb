@@ -109,12 +109,24 @@ Public Class frmMain
         classDistributor.DisplayGWP = If(chkDisplayGWP.Checked, "Y", "N")
         classDistributor.DisplayEmail = If(chkDisplayEmail.Checked, "Y", "N")
         classDistributor.DisplayPhone = If(chkDisplayPhone.Checked, "Y", "N")
+        AdvanceStatus(classDistributor.RecordStatus, classDistributor.SyncStatus)
         classDistributor.UpdateDistributorInfo()
         classDistributor.SetUUID()
         Distributor = New classDistributor
         ShowDistributor()
         ShowTexts(Me)
         lblDistStatus.Text = GetLanguage("0222")
+    End Sub
+
+    ' A record saved while still New/NotReady is complete and New to the next sync; one synchronised
+    ' before (Normal) is Updated. A profile is complete only once its analysis is saved.
+    Private Shared Sub AdvanceStatus(ByRef record As String, ByRef sync As String, Optional ByVal complete As Boolean = True)
+        If complete And record = AllStatusClass.RecordStatus.NewRecord And sync = AllStatusClass.SyncStatus.NotReady Then
+            record = AllStatusClass.RecordStatus.Completed
+            sync = AllStatusClass.SyncStatus.NewRecord
+        ElseIf sync = AllStatusClass.SyncStatus.Normal Then
+            sync = AllStatusClass.SyncStatus.Updated
+        End If
     End Sub
 
     Private Sub ShowCustomer()
@@ -155,6 +167,7 @@ Public Class frmMain
     Private Sub cmdCustSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdCustSave.Click
         If Not TakeCustomer() Then Return
         classCustomer.LastUpdate = Now
+        AdvanceStatus(classCustomer.RecordStatus, classCustomer.SyncStatus)
         classCustomer.UpdateCustomerRecord()
         ShowCustomer()
         lblCustStatus.Text = GetLanguage("0222")

@@ -100,7 +100,7 @@ Public Class DalviLorTests
       f.cmdDistSave.PerformClick()
       Assert.Equal(File.ReadAllText("/etc/machine-id").Trim(), f.lblUUID.Text)
     End Using
-    Assert.Equal(File.ReadAllText("/etc/machine-id").Trim() & "|D-42|Dora's Shop|N", Sql(Path.Combine(app, "caldero_db.sdf"), "SELECT UUID, DistributorID, Name, DisplayPhone FROM Distributor;"))
+    Assert.Equal(File.ReadAllText("/etc/machine-id").Trim() & "|D-42|Dora's Shop|N|Completed|New", Sql(Path.Combine(app, "caldero_db.sdf"), "SELECT UUID, DistributorID, Name, DisplayPhone, RecordStatus, SyncStatus FROM Distributor;"))
   End Sub
 
   <Fact>
@@ -128,7 +128,7 @@ Public Class DalviLorTests
       Assert.Equal("L", f.cboFaceSide.Text)
       Assert.Equal("Photo taken", f.lblPhoto.Text)
     End Using
-    Assert.Equal("1|Ann O'Neil|+1 (555) 123-4567 x9|New|NotReady", Sql(Path.Combine(app, "caldero_db.sdf"), "SELECT ID, Name, Phone, RecordStatus, SyncStatus FROM Customer;"))
+    Assert.Equal("1|Ann O'Neil|+1 (555) 123-4567 x9|Completed|New", Sql(Path.Combine(app, "caldero_db.sdf"), "SELECT ID, Name, Phone, RecordStatus, SyncStatus FROM Customer;"))
   End Sub
 
   <Fact>

@@ -198,6 +198,65 @@ Public Class ImagingTests
     End Using
   End Sub
 
+  ' A customer synchronised before (Normal) is Updated when saved; a new profile is Completed/New
+  ' once its analysis is saved.
+  <Fact>
+  Public Sub StatusesMoveOnWhenTheScreensSave()
+    NewProfile("Anna", 3, 10, 2)
+    Dim id As Integer = classProfile.ProfileID
+    CoreDB.UpdateDB("Customer", "RecordStatus = 'Completed', SyncStatus = 'Normal'", "ID = '" & classCustomer.ID & "'")
+    Using f As New frmMain
+      f.Show()
+      Application.DoEvents()
+      f.tabMain.SelectedTab = f.tabCustomer
+      f.txtCustomerID.Text = classCustomer.ID.ToString
+      f.cmdCustLoad.PerformClick()
+      f.cmdCustSave.PerformClick()
+      f.tabMain.SelectedTab = FindByTag(Of TabPage)(f, "0301")
+      FindByTag(Of Button)(f.tabMain.SelectedTab, "0305").PerformClick()
+    End Using
+    classCustomer.LoadCustomer(classCustomer.ID)
+    Assert.Equal("Completed|Updated", classCustomer.RecordStatus & "|" & classCustomer.SyncStatus)
+    General.Profile = New classProfile
+    classProfile.LoadProfile(id)
+    Assert.Equal("Completed|New", classProfile.RecordStatus & "|" & classProfile.SyncStatus)
+  End Sub
+
+  ' The list report offers only the loaded customer's profiles, prints those chosen, and leaves
+  ' the profile on the screen for Save.
+  <Fact>
+  Public Sub D7_ListReportPrintsTheChosenProfilesOfTheLoadedCustomer()
+    Dim out As String = Path.Combine(root, "printer")
+    Environment.SetEnvironmentVariable("PRINTERCE_OUT", out)
+    NewProfile("Other", 0, 0, 0)
+    NewProfile("Anna", 3, 10, 2)
+    Dim chosen As Integer = classProfile.ProfileID
+    classProfile.Add(classCustomer.ID)
+    Using f As New frmMain
+      f.Show()
+      Application.DoEvents()
+      f.tabMain.SelectedTab = FindByTag(Of TabPage)(f, "0301")
+      Dim list As CheckedListBox = f.tabMain.SelectedTab.Controls.OfType(Of CheckedListBox)().Single()
+      Assert.Equal(New Object() {chosen, chosen + 1}, list.Items.Cast(Of Object)())
+      list.SetItemChecked(0, True)
+      FindByTag(Of Button)(f, "0307").PerformClick()
+    End Using
+    Assert.Single(Directory.GetFiles(out, "*.png"))
+    Assert.Equal(chosen + 1, classProfile.ProfileID)
+  End Sub
+
+  <Fact>
+  Public Sub D7_ListReportWithNothingChosenPrintsNothing()
+    Dim out As String = Path.Combine(root, "printer")
+    Environment.SetEnvironmentVariable("PRINTERCE_OUT", out)
+    Using f As New frmMain
+      f.Show()
+      f.tabMain.SelectedTab = FindByTag(Of TabPage)(f, "0301")
+      FindByTag(Of Button)(f, "0307").PerformClick()
+    End Using
+    Assert.False(Directory.Exists(out))
+  End Sub
+
   ' The tab's full-screen box moves the shown window to the top and gives it the taskbar's
   ' 26 pixels; clearing it moves the window down under the taskbar again.
   <Fact>
