@@ -669,12 +669,12 @@ Public Class frmQuestion
     End Sub
 
     ''' <summary>
-    ''' The labels sit inside the panel, and the event coordinates are relative to the panel like
-    ''' the label bounds, so no conversion is needed.
+    ''' The labels sit inside the panel. A tap on one reaches the panel on the device but the label
+    ''' itself on the desktop, so the point is taken in panel coordinates, like the label bounds.
     ''' </summary>
-    Private Sub panelQuestion_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles panelQuestion.MouseUp
+    Private Sub panelQuestion_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles panelQuestion.MouseUp, lblAnswer1.MouseUp, lblAnswer2.MouseUp, lblAnswer3.MouseUp, lblAnswer4.MouseUp, lblAnswer5.MouseUp, lblAnswer6.MouseUp
         For Each ctl As Control In panelQuestion.Controls
-            If ctl.Bounds.Contains(e.X, e.Y) Then
+            If ctl.Bounds.Contains(panelQuestion.PointToClient(CType(sender, Control).PointToScreen(e.Location))) Then
                 Dim message As String = "LanveFen Optimizer"
                 If ctl Is lblAnswer1 Then
                     MsgBox(chkAnswer1.Text, MsgBoxStyle.Information, message)

@@ -243,6 +243,17 @@ Public Class OptimizerTests
   End Sub
 
   <Fact>
+  Public Sub O3_TapOnDotsShowsTheWholeAnswer()
+    Start()
+    Dim q As frmQuestion = NewProfile("Ann")
+    Answer(q, 1, 1)
+    ' The tap lands on the label itself, as under desktop Windows Forms.
+    GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(q.lblAnswer3, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+    Pump()
+    Assert.Equal({"Shiny or oily in places, especially the forehead and nose"}, boxes)
+  End Sub
+
+  <Fact>
   Public Sub O4_PrimaryAndSecondaryConcernAreChosenAndSaved()
     Start()
     Dim c As frmConcern = ToConcern("Ann")
