@@ -227,7 +227,8 @@ Partial Public Class frmConcern
             cn.Close()
             cn.Dispose()
 
-            Me.Hide()
+            ' A Hide inside Load has no effect on the desktop, so the screen is hidden once shown.
+            AddHandler Me.Shown, Sub() Me.Hide()
 
             Dim Form8 As frmRecommend = New frmRecommend()
             Form8.Show()

@@ -443,7 +443,7 @@ Public Class OptimizerTests
 
   <Fact>
   Public Sub NoCandidateTakesGeneralCareAndGoesOn()
-    ConcernFor("skn019|182,skn003|41,skn001|11,")
+    Assert.False(ConcernFor("skn019|182,skn003|41,skn001|11,").Visible)
     Assert.Equal({"199", ""}, {general.userProfile.Primary, general.userProfile.Secondary})
     Assert.Equal("199", Profile("Ann")(2))
     Assert.NotNull(Shown(Of frmRecommend)())
