@@ -8,8 +8,8 @@ Namespace OpenNETCF.Diagnostics
             If Not file.Contains("/") AndAlso Not System.IO.File.Exists("/" & file) Then file = "/Windows/" & file
             If Not file.Contains("/") Then file = "/" & file
             If Not System.IO.File.Exists(file) Then Throw New System.ComponentModel.Win32Exception(2)
-            ' Mono splits the arguments as a shell would, so a backslash of a device path is kept by doubling it.
-            arguments = arguments.Replace("\", "\\")
+            ' Mono splits the arguments as a shell would; the device hands them on whole, so they go quoted, a backslash kept by doubling it.
+            arguments = """" & arguments.Replace("\", "\\") & """"
             Dim info As New System.Diagnostics.ProcessStartInfo(file, arguments)
             Try
                 System.Reflection.AssemblyName.GetAssemblyName(file)

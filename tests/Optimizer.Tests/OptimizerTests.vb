@@ -399,7 +399,7 @@ Public Class OptimizerTests
       b.bBeam.PerformClick()
       Pump()
       Assert.Equal({"Pocket PC Beam software can not be found"}, boxes)
-      File.WriteAllText("/Windows/beam.exe", "#!/bin/sh" & vbLf & "printf '%s' ""$*"" > '" & out & "'" & vbLf)
+      File.WriteAllText("/Windows/beam.exe", "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > '" & out & "'" & vbLf)
       made.Insert(0, "/Windows/beam.exe")
       Process.Start("chmod", "+x /Windows/beam.exe").WaitForExit()
       b.bBeam.PerformClick()
