@@ -243,6 +243,17 @@ Public Class OptimizerTests
   End Sub
 
   <Fact>
+  Public Sub O3_TapOnDotsShowsTheWholeAnswer()
+    Start()
+    Dim q As frmQuestion = NewProfile("Ann")
+    Answer(q, 1, 1)
+    ' The tap lands on the label itself, as under desktop Windows Forms.
+    GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(q.lblAnswer3, {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+    Pump()
+    Assert.Equal({"Shiny or oily in places, especially the forehead and nose"}, boxes)
+  End Sub
+
+  <Fact>
   Public Sub O4_PrimaryAndSecondaryConcernAreChosenAndSaved()
     Start()
     Dim c As frmConcern = ToConcern("Ann")
@@ -388,7 +399,7 @@ Public Class OptimizerTests
       b.bBeam.PerformClick()
       Pump()
       Assert.Equal({"Pocket PC Beam software can not be found"}, boxes)
-      File.WriteAllText("/Windows/beam.exe", "#!/bin/sh" & vbLf & "printf '%s' ""$*"" > '" & out & "'" & vbLf)
+      File.WriteAllText("/Windows/beam.exe", "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > '" & out & "'" & vbLf)
       made.Insert(0, "/Windows/beam.exe")
       Process.Start("chmod", "+x /Windows/beam.exe").WaitForExit()
       b.bBeam.PerformClick()
@@ -432,7 +443,7 @@ Public Class OptimizerTests
 
   <Fact>
   Public Sub NoCandidateTakesGeneralCareAndGoesOn()
-    ConcernFor("skn019|182,skn003|41,skn001|11,")
+    Assert.False(ConcernFor("skn019|182,skn003|41,skn001|11,").Visible)
     Assert.Equal({"199", ""}, {general.userProfile.Primary, general.userProfile.Secondary})
     Assert.Equal("199", Profile("Ann")(2))
     Assert.NotNull(Shown(Of frmRecommend)())
