@@ -85,6 +85,7 @@ Partial Public Class frmMain
         Me.RichTextBox1.Name = "RichTextBox1"
         Me.RichTextBox1.Size = New System.Drawing.Size(570, 300)
         Me.RichTextBox1.TabIndex = 0
+        Me.RichTextBox1.Text = "Contact Us" & vbCrLf & vbCrLf & "LanveFen CaldeRo Customer Support" & vbCrLf & "E-mail: support@example.org" & vbCrLf & "Phone: 555-0100"
         '
         'picFAQs
         '

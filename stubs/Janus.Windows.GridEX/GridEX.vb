@@ -1,7 +1,8 @@
 ' Stand-in for Janus.Windows.GridEX.GridEX (Janus GridEX grid control), built on a WinForms
 ' DataGridView. It binds to a DataSet table through DataSource/DataMember, lays its columns out as
 ' the designer's layout string says (column sets, captions, image and checkbox columns), raises
-' LoadingRow for every record so the code fills the unbound cells, then filters and sorts the rows.
+' LoadingRow for every record so the code fills the unbound cells (again whenever a filter is
+' applied), then filters and sorts the rows.
 Imports System.ComponentModel
 Imports System.Data
 Imports System.Windows.Forms
@@ -203,7 +204,7 @@ Namespace Janus.Windows.GridEX
             RecordsChanged()
         End Sub
 
-        Private Sub RecordsChanged()
+        Friend Sub RecordsChanged()
             dirtyRecords = True
             ViewChanged()
         End Sub

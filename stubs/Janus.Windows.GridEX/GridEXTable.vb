@@ -303,9 +303,10 @@ Namespace Janus.Windows.GridEX
             End Set
         End Property
 
+        ''' <summary>As in Janus, a new filter loads the rows again (LoadingRow runs for each) and filters them.</summary>
         Public Sub ApplyFilter(ByVal filterCondition As GridEXFilterCondition)
             Filter = filterCondition
-            Changed()
+            If Owner IsNot Nothing Then Owner.RecordsChanged()
         End Sub
 
         Friend Sub Changed()

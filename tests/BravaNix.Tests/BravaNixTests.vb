@@ -98,6 +98,10 @@ Public Class BravaNixTests
     Assert.Equal("U2", General.currUUID)
     Assert.Equal(General.GetLanguage("0013").Replace("(NumOfNotUploaded)", "1"), f.lblDescNotUpload.Text)
     Assert.Equal(New List(Of String) From {"Dan Other"}, ListNames())
+    ' Dan's own newest profile and count, not those of U1's customer 1 (Alice).
+    Assert.Equal(General.FormattingDate(New Date(2007, 4, 1)), f.GridEX1.GetRow(0).Cells(4).Text)
+    Assert.Equal(1, CInt(f.GridEX1.GetRow(0).Cells(5).Value))
+    Assert.Equal("1 Profiles", f.GridEX2.GetRow(0).Cells(10).Text)
   End Sub
 
   <Fact>
@@ -175,16 +179,24 @@ Public Class BravaNixTests
   End Sub
 
   <Fact>
-  Public Sub B8_EditProfileAndMergeFormsOpenAndGiveTheWindowBack()
+  Public Sub B8_EditProfileSavesAndShowsItsValuesAndMergeFormOpens()
     f.GridEX1.Row = 0
     Run("GridEX1_DoubleClick", f.GridEX1, Nothing)
     Run("picEdit_Click")
     Assert.NotNull(General.fEditProfile)
     Assert.False(f.Enabled)
-    General.fEditProfile.Close()
+    Assert.Equal("555-0101", General.fEditProfile.Boxes("Phone").Text)
+    General.fEditProfile.Boxes("Name").Text = "Alice Brown"
+    General.fEditProfile.Boxes("ADPOrder").Text = "Y"
+    General.fEditProfile.Boxes("PlaceOrderItem").Text = "TPW"
+    General.fEditProfile.cmdSave.PerformClick()
     Application.DoEvents()
     Assert.Null(General.fEditProfile)
     Assert.True(f.Enabled)
+    Assert.Equal("Alice Brown", f.lblCustomerName.Text)
+    Assert.Equal("Automatic Reorder", f.lblADP.Text)
+    Assert.Equal("Alice Brown|555-0101|Updated|" & Today.ToString("yyyy-MM-dd"), Scalar(dir, "SELECT Name || '|' || Phone || '|' || SyncStatus || '|' || date(LastUpdate) FROM Customer WHERE UUID = 'U1' AND ID = 1"))
+    Assert.Equal("Y|TPW|Updated", Scalar(dir, "SELECT ADPOrder || '|' || PlaceOrderItem || '|' || SyncStatus FROM Profile WHERE UUID = 'U1' AND ProfileID = 2"))
     Run("picExitProfile_Click")
     f.GridEX1.GetRow(0).IsChecked = True
     f.GridEX1.GetRow(1).IsChecked = True

@@ -7,7 +7,7 @@ Imports BravaNix
 ' B14: frmMain's sync against a device folder (DEVICE_ROOT) holding the builds of Sync.exe and
 ' CaldeRo.exe under Program Files\CaldeRo, as the device's installer left them. The device database
 ' is refused by the Dallerex licence, so the stages behind it are called as Sync() joins them, with
-' the device's rows put into CaldeRoPPC_ds.
+' the device's rows put into CaldeRoPPC_ds. B13: the Profiler installer puts those builds there.
 Public Class SyncTests
   Implements IDisposable
 
@@ -31,12 +31,10 @@ Public Class SyncTests
     dev = Path.Combine(Path.GetTempPath(), "bravadev" & id)
     app = Path.Combine(dev, "Program Files", "CaldeRo")
     pics = Path.Combine(dev, "Built-in Storage", "CustomerFile")
-    Directory.CreateDirectory(Path.Combine(dir, "PPC_Installer"))
     Directory.CreateDirectory(app)
     Directory.CreateDirectory(pics)
-    ' The desktop program's folder as its build leaves it, with the bundled device version.
-    Dim prog As String = Path.Combine(root, "005_BravaNix", "src", "bin", "Release", "net48")
-    File.Copy(Path.Combine(prog, "PPC_Installer", "ppc_version.txt"), Path.Combine(dir, "PPC_Installer", "ppc_version.txt"))
+    ' The desktop program's folder as its build leaves it, with the Profiler's installers and version.
+    CopyAll(Path.Combine(root, "005_BravaNix", "src", "bin", "Release", "net48", "PPC_Installer"), Path.Combine(dir, "PPC_Installer"))
     ' The device as the installer leaves it: CaldeRo's build, then Sync.exe beside it.
     CopyAll(Path.Combine(root, "004_DalviLor", "src", "bin", "Release", "net48"), app)
     CopyAll(Path.Combine(root, "001_Sync", "src", "bin", "Release", "net48"), app)
@@ -203,6 +201,13 @@ Public Class SyncTests
     Assert.True(Wait(Function() DeviceProcesses("CaldeRo.exe").Count = 1, 20000))
     Assert.True(Wait(Function() CaldeRoWindowOpen(), 60000))
     Assert.Empty(Markers())
+  End Sub
+
+  <Fact>
+  Public Sub B13_InstallPutsCaldeRoAndSyncExeOnTheDevice()
+    Directory.Delete(app, True)
+    Run("picSimplyInstall_Click")
+    Assert.True(PumpUntil(Function() File.Exists(Path.Combine(app, "CaldeRo.exe")) AndAlso File.Exists(Path.Combine(app, "Sync.exe")) AndAlso DeviceProcesses("LanveFenCaldeRoInstaller").Count = 0))
   End Sub
 
   ' ---- the rules the handshake rests on ----
