@@ -408,7 +408,7 @@ Partial Public Class frmMain
             End If
 
             ' Index 0 is the plain list and shows the no-result message only when the MyProfiles
-            ' tab is selected. Indexes 1 to 6 reload the matching chart.
+            ' tab is selected. Indexes 1 to 5 reload the matching chart.
             If cboReports.SelectedIndex = 0 Then
                 If GridEX1.RowCount = 0 And SelectedTab = "MyProfiles" Then
                     MessageBox.Show(GetLanguage("0067"), "LanveFen CaldeRo", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -422,8 +422,6 @@ Partial Public Class frmMain
             ElseIf cboReports.SelectedIndex = 4 Then
                 LoadChart4()
             ElseIf cboReports.SelectedIndex = 5 Then
-                LoadChart5()
-            ElseIf cboReports.SelectedIndex = 6 Then
                 LoadChart6()
             End If
 

@@ -242,7 +242,7 @@ Partial Public Class frmMain
                 ' made.
                 If TargetProfileCount <> 0 Then
                     Dim strFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\CaldeRo\"
-                    Process.Start("Explorer", strFolder)
+                    Process.Start("Explorer", strFolder.Replace("\", "/"))
                 End If
                 ' 0204 means nothing was checked. 0205 means rows were checked but none had a
                 ' usable profile.
@@ -275,7 +275,7 @@ Partial Public Class frmMain
                 Next
                 If TargetProfileCount <> 0 Then
                     Dim strFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\CaldeRo\"
-                    Process.Start("Explorer", strFolder)
+                    Process.Start("Explorer", strFolder.Replace("\", "/"))
                 End If
                 If FirstProfile = True Then
                     MessageBox.Show(General.GetLanguage("0204"), "LanveFen CaldeRo", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -291,7 +291,7 @@ Partial Public Class frmMain
                 Dim strFileName As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\CaldeRo\" & CustomerName & ".jpg"
 
                 ' Here Explorer is given the customer's file path rather than the folder.
-                Process.Start("Explorer", strFileName)
+                Process.Start("Explorer", strFileName.Replace("\", "/"))
             End If
         Catch ex As Exception
             ' A failure on one row ends the run, so no later PDFs are made and the folder is not

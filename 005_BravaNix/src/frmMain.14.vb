@@ -326,7 +326,7 @@ Partial Public Class frmMain
                     ErrMaker = "18"
                     ' Explorer opens on the attachment's folder so the file can be dragged into
                     ' the mail.
-                    System.Diagnostics.Process.Start("Explorer", fpath)
+                    System.Diagnostics.Process.Start("Explorer", fpath.Replace("\", "/"))
                     ErrMaker = "19"
                     MailAttachmentPath = MailAttachmentPath.Substring(MailAttachmentPath.LastIndexOf("\") + 1)
                     ErrMaker = "20"

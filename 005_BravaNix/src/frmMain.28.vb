@@ -395,6 +395,7 @@ Partial Public Class frmMain
 
                             If objDirInfo.Exists = True Then
                                 objDirInfo.Delete(True)
+                                objDirInfo.Refresh()
                             End If
 
                             If objDirInfo.Exists = False Then
@@ -424,6 +425,7 @@ Partial Public Class frmMain
 
 
                                 PictureBox74.Enabled = True
+                                LocalVerReader.Close()
 
                                 Exit Sub
                             End If
@@ -491,6 +493,7 @@ Partial Public Class frmMain
                                     MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
                                 PictureBox74.Enabled = True
+                                LocalVerReader.Close()
 
                                 Exit Sub
                             End If

@@ -165,6 +165,40 @@ Public Class SftpTests
     Assert.Equal(New List(Of String) From {General.GetLanguage("0123"), General.GetLanguage("0125")}, shown)
   End Sub
 
+  <Fact>
+  Public Sub SecondUpdateCheckAfterAFailedDownloadFetchesTheInstaller()
+    Dim updates As String = srv.Local("/home/swupdate/software_update")
+    File.WriteAllText(Path.Combine(updates, "ServerVersion.txt"), "Country=M1" & vbLf & "PPC" & vbLf & "2.01" & vbLf & "ppc201" & vbLf)
+    Directory.CreateDirectory(Path.Combine(updates, "ppc201"))
+    ' The installer is not there yet: the download fails.
+    RunUpdate()
+    Assert.Equal(General.GetLanguage("0121"), shown(0))
+    Dim started As String = Path.Combine(dir, "installer-started")
+    Installer(Path.Combine(updates, "ppc201"), started)
+    RunUpdate()
+    Assert.True(PumpUntil(Function() File.Exists(started), 20000))
+    Assert.Equal(General.GetLanguage("0123"), shown.Last())
+  End Sub
+
+  <Fact>
+  Public Sub DesktopUpdateOverTheFolderOfAnEarlierTryStartsItsSetup()
+    Dim updates As String = srv.Local("/home/swupdate/software_update")
+    File.WriteAllText(Path.Combine(updates, "ServerVersion.txt"), "Country=M1" & vbLf & "Desktop" & vbLf & "1.1" & vbLf & "desk11" & vbLf)
+    Dim desk As String = Directory.CreateDirectory(Path.Combine(updates, "desk11")).FullName
+    ' Each at least 1 KB: OnProgress_2 stops the downloads after a smaller file (0 KB).
+    Dim msi As New String("m"c, 1024)
+    File.WriteAllText(Path.Combine(desk, "Installer.msi"), msi)
+    File.WriteAllText(Path.Combine(desk, "Setup.Ini"), msi)
+    Dim started As String = Path.Combine(dir, "setup-started")
+    Installer(desk, started, "Setup.Exe")
+    ' The version's folder, left by an earlier try.
+    Directory.CreateDirectory(Path.Combine(dir, "DesktopInstall", "desk11"))
+    RunUpdate()
+    Assert.True(PumpUntil(Function() File.Exists(started), 20000))
+    Assert.Equal(msi, File.ReadAllText(Path.Combine(dir, "DesktopInstall", "desk11", "Installer.msi")))
+    Assert.Equal(New List(Of String) From {General.GetLanguage("0124")}, shown)
+  End Sub
+
   ' ---- the rules the jobs rest on ----
 
   <Fact>
@@ -199,10 +233,10 @@ Public Class SftpTests
     Assert.Equal("1/2/2007", File.ReadAllLines(Path.Combine(dir, "LastUploadDate.txt"))(0))
   End Sub
 
-  ' A .NET program LanveFenCaldeRoInstaller.exe in folder that, when run, writes the file started.
-  Private Shared Sub Installer(ByVal folder As String, ByVal started As String)
+  ' A .NET program LanveFenCaldeRoInstaller.exe (or name) in folder that, when run, writes the file started.
+  Private Shared Sub Installer(ByVal folder As String, ByVal started As String, Optional ByVal name As String = "LanveFenCaldeRoInstaller.exe")
     Dim ab As AssemblyBuilder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("LanveFenCaldeRoInstaller"), AssemblyBuilderAccess.Save, folder)
-    Dim tb As TypeBuilder = ab.DefineDynamicModule("LanveFenCaldeRoInstaller", "LanveFenCaldeRoInstaller.exe").DefineType("Installer")
+    Dim tb As TypeBuilder = ab.DefineDynamicModule("LanveFenCaldeRoInstaller", name).DefineType("Installer")
     Dim main As MethodBuilder = tb.DefineMethod("Main", MethodAttributes.Public Or MethodAttributes.Static, GetType(Void), Type.EmptyTypes)
     Dim il As ILGenerator = main.GetILGenerator()
     il.Emit(OpCodes.Ldstr, started)
@@ -211,7 +245,7 @@ Public Class SftpTests
     il.Emit(OpCodes.Ret)
     tb.CreateType()
     ab.SetEntryPoint(main, PEFileKinds.ConsoleApplication)
-    ab.Save("LanveFenCaldeRoInstaller.exe")
+    ab.Save(name)
   End Sub
 
 End Class

@@ -165,7 +165,7 @@ INSERT INTO Language VALUES
  ('en', '0067', 'No customer matches your search.'),
  ('en', '0068', 'Please select a customer with a profile to print a report.'),
  ('en', '0069', 'None of the selected customers has a profile to print.'),
- ('en', '0071', 'The e-mail program could not be opened. Please attach the report yourself: (fileName)'),
+ ('en', '0071', 'Your e-mail program opens next. Please attach the file (fileName) to the e-mail.'),
  ('en', '0072', 'Please select a customer to e-mail a report.'),
  ('en', '0073', 'None of the selected customers has a profile to e-mail.'),
  ('en', '0074', 'Please select a customer or a profile to delete.'),
