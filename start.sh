@@ -27,7 +27,7 @@ case "$1" in
   *) cd "$bin" ;;
 esac
 # The device's shell activated the screen below a closed one; Optimizer's screens rely on it.
-if [ "$1" = Optimizer ] && ! xwininfo -id "$(xprop -root _NET_SUPPORTING_WM_CHECK 2>/dev/null | grep -o '0x[0-9a-f]*')" >/dev/null 2>&1; then
+if [ "$1" = Optimizer ] && ! { wm=$(xprop -root _NET_SUPPORTING_WM_CHECK 2>/dev/null | grep -o '0x[0-9a-f]*') && xwininfo -id "$wm" >/dev/null 2>&1; }; then
   matchbox-window-manager >/dev/null 2>&1 &
 fi
 shift
