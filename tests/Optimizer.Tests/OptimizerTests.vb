@@ -170,6 +170,13 @@ Public Class OptimizerTests
     Assert.Equal({"Nuevo perfil", "Ver perfiles", "Mercado / Idioma", "Enviar Optimizer"}, {main.bNewProfile.Text, main.bReviewProfile.Text, main.bChangeMarket.Text, main.bBeam.Text})
     Assert.Equal("5", general.userMarket)
     Assert.True(File.Exists(Path.Combine(app, "profile_db.sdf")))
+    main.bChangeMarket.PerformClick()
+    Pump()
+    Dim m As frmMarket = Shown(Of frmMarket)()
+    Assert.Equal({"Mercado e idioma", "Mercado", "Idioma", "Canadá"}, {m.Label1.Text, m.Label3.Text, m.Label6.Text, m.lblMarket.Text})
+    m.Close()
+    Pump()
+    Assert.Equal("¿Es usted mujer u hombre?", NewProfile("Ana").lblQuestion.Text)
   End Sub
 
   <Fact>
@@ -369,7 +376,7 @@ Public Class OptimizerTests
     main.bChangeMarket.PerformClick()
     Pump()
     Dim m As frmMarket = Shown(Of frmMarket)()
-    Assert.Equal({"Canada", "United States"}, Rows(m.lstMarket))
+    Assert.Equal({"Canada", "Mexico", "United States"}, Rows(m.lstMarket))
     Assert.Equal("United States", m.lblMarket.Text)
     m.lstMarket.Items(0).Selected = True
     Pump()

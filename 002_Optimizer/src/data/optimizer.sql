@@ -35,7 +35,23 @@ INSERT INTO message (message_key, alert_type, message) VALUES
  ('1020', '', 'Delete this profile?'), ('1031', '', 'Please enter a profile name.'),
  ('1034', '', 'A profile with this name exists already. Replace it?'), ('1036', '', 'No profiles have been saved yet.'),
  ('1524es', 'Enviar', ''), ('1657es', 'Nuevo perfil', ''), ('1658es', 'Ver perfiles', ''), ('1659es', 'Mercado / Idioma', ''),
- ('1002es', '', 'Idioma cambiado a [ARG1].');
+ ('1002es', '', 'Idioma cambiado a [ARG1].'),
+ ('1622es', 'Nombre del perfil', ''), ('1642es', 'Nota', ''), ('1740es', 'Perfil', ''),
+ ('1636es', 'Toque un perfil para abrirlo', ''),
+ ('1602es', 'Mercado e idioma', ''), ('1611es', 'Mercado', ''), ('1645es', 'Idioma', ''),
+ ('1639es', 'Su régimen', ''), ('1743es', 'Producto', ''), ('1664es', 'Resumen', ''), ('1663es', 'Productos', ''), ('1739es', 'Notas', ''),
+ ('1643es', 'El cuestionario aún no está terminado. Responda todas las preguntas para ver su recomendación.', ''),
+ ('1654es', 'Gracias por completar el cuestionario.', ''),
+ ('1679es', 'Su régimen se elige según su tipo de piel y su preocupación principal.', ''),
+ ('1683es', 'Use los productos en el orden que muestra la ficha Productos.', ''),
+ ('1681es', 'Su régimen trata las imperfecciones.', ''),
+ ('1682es', 'Cuide su rostro por la mañana y por la noche.', ''),
+ ('1684es', 'Proteja su piel del sol todos los días.', ''),
+ ('1685es', 'Exfolie suavemente una o dos veces por semana.', ''),
+ ('1714es', 'Preparando su recomendación...', ''),
+ ('1001es', '', 'Mercado cambiado a [ARG1].'),
+ ('1020es', '', '¿Desea borrar este perfil?'), ('1031es', '', 'Escriba un nombre para el perfil.'),
+ ('1034es', '', 'Ya existe un perfil con este nombre. ¿Desea reemplazarlo?'), ('1036es', '', 'Aún no se ha guardado ningún perfil.');
 
 INSERT INTO question VALUES
  ('skn001', '001', '', 'skn', 'Are you female or male?', '2', 'Female', 'Male', '', '', '', '', '', '', '', '', '', ''),
@@ -47,7 +63,17 @@ INSERT INTO question VALUES
  ('skn022', '022', '', 'skn', 'How many products would you use each day?', '3', 'One or two', 'Three or four', 'Five or more', '', '', '', '', '', '', '', '', ''),
  ('skn020', '020', '', 'skn', 'What is your main concern for your body?', '0', '', '', '', '', '', '', '', '', '', '', '', ''),
  ('skn023', '023', '', 'skn', 'What is your main concern for your face?', '0', '', '', '', '', '', '', '', '', '', '', '', ''),
- ('skn021', '021', '', 'skn', 'What else would you like to improve?', '0', '', '', '', '', '', '', '', '', '', '', '', '');
+ ('skn021', '021', '', 'skn', 'What else would you like to improve?', '0', '', '', '', '', '', '', '', '', '', '', '', ''),
+ ('skn001es', '001', 'es', 'skn', '¿Es usted mujer u hombre?', '2', 'Mujer', 'Hombre', '', '', '', '', '', '', '', '', '', ''),
+ ('skn003es', '003', 'es', 'skn', '¿Qué zona desea cuidar?', '2', 'Mi rostro', 'Mi cuerpo', '', '', '', '', 'n003', '', '', '', '', ''),
+ ('skn008es', '008', 'es', 'skn', '¿Cómo siente la piel a mediodía?', '3', 'Seca o tirante', 'Cómoda', 'Brillante o grasa en algunas zonas, sobre todo la frente y la nariz', '', '', '', '', '', '', '', '', ''),
+ ('skn009es', '009', 'es', 'skn', '¿Cómo es el clima donde vive?', '2', 'Cálido y húmedo', 'Fresco o seco', '', '', '', '', '', '', '', '', '', ''),
+ ('skn011es', '011', 'es', 'skn', '¿Qué tan sensible es su piel?', '3', 'Muy sensible', 'Algo sensible', 'Nada sensible', '', '', '', '', '', '', '', '', ''),
+ ('skn019es', '019', 'es', 'skn', '¿Ve líneas finas o arrugas?', '2', 'Sí', 'No', '', '', '', '', '', '', '', '', '', ''),
+ ('skn022es', '022', 'es', 'skn', '¿Cuántos productos usaría cada día?', '3', 'Uno o dos', 'Tres o cuatro', 'Cinco o más', '', '', '', '', '', '', '', '', ''),
+ ('skn020es', '020', 'es', 'skn', '¿Cuál es su principal preocupación para el cuerpo?', '0', '', '', '', '', '', '', '', '', '', '', '', ''),
+ ('skn023es', '023', 'es', 'skn', '¿Cuál es su principal preocupación para el rostro?', '0', '', '', '', '', '', '', '', '', '', '', '', ''),
+ ('skn021es', '021', 'es', 'skn', '¿Qué más le gustaría mejorar?', '0', '', '', '', '', '', '', '', '', '', '', '', '');
 
 INSERT INTO answer (answer_key, answer_id, next_ques, note_id) VALUES
  ('skn001xooooo', '11', 'skn003', ''), ('skn001oxoooo', '12', 'skn003', ''),
@@ -60,32 +86,47 @@ INSERT INTO answer (answer_key, answer_id, next_ques, note_id) VALUES
 
 INSERT INTO note (note_key, description) VALUES
  ('n003', 'Face care covers the face, neck and eye area.'),
- ('n008', 'Oily skin benefits from a light, oil-free moisturizer.');
+ ('n008', 'Oily skin benefits from a light, oil-free moisturizer.'),
+ ('n003es', 'El cuidado del rostro abarca la cara, el cuello y el contorno de ojos.'),
+ ('n008es', 'A la piel grasa le conviene una crema hidratante ligera y sin aceite.');
 
 INSERT INTO concern (primary_id, secondary_id, Language, description) VALUES
  ('141', '', '', 'Sun damage'), ('191', '', '', 'Blemishes'), ('192', '', '', 'Dull, rough skin'),
  ('193', '', '', 'Fine lines and wrinkles'), ('194', '', '', 'Dryness'), ('199', '', '', 'General care'),
  ('', '151', '', 'Dark circles'), ('', '205', '', 'Redness'), ('', '206', '', 'Fine lines'),
- ('', '207', '', 'Uneven tone'), ('', '208', '', 'Enlarged pores');
+ ('', '207', '', 'Uneven tone'), ('', '208', '', 'Enlarged pores'),
+ ('141', '', 'es', 'Daño solar'), ('191', '', 'es', 'Imperfecciones'), ('192', '', 'es', 'Piel opaca y áspera'),
+ ('193', '', 'es', 'Líneas finas y arrugas'), ('194', '', 'es', 'Sequedad'), ('199', '', 'es', 'Cuidado general'),
+ ('', '151', 'es', 'Ojeras'), ('', '205', 'es', 'Enrojecimiento'), ('', '206', 'es', 'Líneas finas'),
+ ('', '207', 'es', 'Tono desigual'), ('', '208', 'es', 'Poros dilatados');
 
 INSERT INTO country (country_id, language, description) VALUES
- ('32', '', 'United States'), ('05', '', 'Canada'), ('32', 'es', 'Estados Unidos'), ('41', 'es', 'Mexico');
+ ('32', '', 'United States'), ('05', '', 'Canada'), ('41', '', 'Mexico'),
+ ('32', 'es', 'Estados Unidos'), ('05', 'es', 'Canadá'), ('41', 'es', 'Mexico');
 
 INSERT INTO language (language_key, for_desc) VALUES ('en', 'English'), ('es', 'Espanol');
 
 INSERT INTO prodtype (prodtype_key, prodtype_id, language, usage_order, description) VALUES
- ('01', '1', '', 1, 'Cleanse'), ('02', '2', '', 2, 'Treat'), ('03', '3', '', 3, 'Moisturize');
+ ('01', '1', '', 1, 'Cleanse'), ('02', '2', '', 2, 'Treat'), ('03', '3', '', 3, 'Moisturize'),
+ ('01es', '1', 'es', 1, 'Limpiar'), ('02es', '2', 'es', 2, 'Tratar'), ('03es', '3', 'es', 3, 'Hidratar');
 
 INSERT INTO regprod (product_key, prod_id, language, description) VALUES
  ('101', '101', '', 'Daily Moisture Lotion'), ('102', '102', '', 'Oil-Free Gel Moisturizer'), ('107', '107', '', 'E-Gel'),
- ('108', '108', '', 'Gel Foaming Cleanser'), ('109', '109', '', 'Cream Cleanser'), ('110', '110', '', 'Lip Care'), ('115', '115', '', 'Edge Dome');
+ ('108', '108', '', 'Gel Foaming Cleanser'), ('109', '109', '', 'Cream Cleanser'), ('110', '110', '', 'Lip Care'), ('115', '115', '', 'Edge Dome'),
+ ('101es', '101', 'es', 'Loción hidratante diaria'), ('102es', '102', 'es', 'Gel hidratante sin aceite'), ('107es', '107', 'es', 'E-Gel'),
+ ('108es', '108', 'es', 'Gel limpiador espumoso'), ('109es', '109', 'es', 'Crema limpiadora'), ('110es', '110', 'es', 'Cuidado de labios'), ('115es', '115', 'es', 'Edge Dome');
 
 INSERT INTO blurb (blurb_key, blurb_id, language, description) VALUES
  ('00001', '00001', '', 'Massage onto damp skin morning and evening, then rinse.'),
  ('00002', '00002', '', 'Smooth a thin layer over the face after cleansing.'),
  ('00003', '00003', '', 'Apply to face and neck after treatment.'),
  ('00020', '00020', '', 'Use on the T-zone in humid weather.'),
- ('00024', '00024', '', 'Apply to lips as often as needed.');
+ ('00024', '00024', '', 'Apply to lips as often as needed.'),
+ ('00001es', '00001', 'es', 'Masajee sobre la piel húmeda por la mañana y por la noche; luego enjuague.'),
+ ('00002es', '00002', 'es', 'Extienda una capa fina sobre el rostro después de la limpieza.'),
+ ('00003es', '00003', 'es', 'Aplique en el rostro y el cuello después del tratamiento.'),
+ ('00020es', '00020', 'es', 'Úselo en la zona T cuando el clima es húmedo.'),
+ ('00024es', '00024', 'es', 'Aplique en los labios cuantas veces sea necesario.');
 
 INSERT INTO recommend (prod_id, prodtype_id, blurb_id, gender, skin_type, prim_con, sec_con) VALUES
  ('108', '1', '00001', '', '', '193', ''), ('109', '1', '00001', '12', '', '193', ''), ('107', '2', '00002', '', '', '193', ''),
