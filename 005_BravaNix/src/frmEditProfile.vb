@@ -12,9 +12,10 @@ Public Class frmEditProfile
 
     Friend WithEvents cmdSave As New System.Windows.Forms.Button
     Friend WithEvents cmdClose As New System.Windows.Forms.Button
-    ' The fields by table, and a box for each field.
+    ' The fields by table, and a box for each field: the ranking is a choice of the star counts
+    ' the profile view draws (1 to 5), the others text boxes.
     Private ReadOnly Fields As New Dictionary(Of String, String()) From {{"Customer", {"Name", "Phone", "Email", "Ranking"}}, {"Profile", {"ADPOrder", "PlaceOrderItem"}}}
-    Friend ReadOnly Boxes As New Dictionary(Of String, System.Windows.Forms.TextBox)
+    Friend ReadOnly Boxes As New Dictionary(Of String, System.Windows.Forms.Control)
     Private ReadOnly Rows As New Dictionary(Of String, DataRow)
 
     Public Sub New()
@@ -25,7 +26,16 @@ Public Class frmEditProfile
         For Each table As String In Fields.Keys
             For Each field As String In Fields(table)
                 Me.Controls.Add(New System.Windows.Forms.Label With {.Text = field, .ForeColor = System.Drawing.Color.White, .Location = New System.Drawing.Point(10, y + 3), .Size = New System.Drawing.Size(120, 20)})
-                Boxes(field) = New System.Windows.Forms.TextBox With {.Text = Rows(table)(field).ToString, .Location = New System.Drawing.Point(140, y), .Size = New System.Drawing.Size(250, 20)}
+                If field = "Ranking" Then
+                    Dim choice As New System.Windows.Forms.ComboBox With {.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList}
+                    choice.Items.AddRange(New Object() {"1", "2", "3", "4", "5"})
+                    Boxes(field) = choice
+                Else
+                    Boxes(field) = New System.Windows.Forms.TextBox
+                End If
+                Boxes(field).Text = Rows(table)(field).ToString
+                Boxes(field).Location = New System.Drawing.Point(140, y)
+                Boxes(field).Size = New System.Drawing.Size(250, 20)
                 Me.Controls.Add(Boxes(field))
                 y += 28
             Next

@@ -189,13 +189,16 @@ Public Class BravaNixTests
     General.fEditProfile.Boxes("Name").Text = "Alice Brown"
     General.fEditProfile.Boxes("ADPOrder").Text = "Y"
     General.fEditProfile.Boxes("PlaceOrderItem").Text = "TPW"
+    Dim ranking As ComboBox = CType(General.fEditProfile.Boxes("Ranking"), ComboBox)
+    Assert.Equal({"1", "2", "3", "4", "5"}, ranking.Items.Cast(Of String)())
+    ranking.SelectedItem = "5"
     General.fEditProfile.cmdSave.PerformClick()
     Application.DoEvents()
     Assert.Null(General.fEditProfile)
     Assert.True(f.Enabled)
     Assert.Equal("Alice Brown", f.lblCustomerName.Text)
     Assert.Equal("Automatic Reorder", f.lblADP.Text)
-    Assert.Equal("Alice Brown|555-0101|Updated|" & Today.ToString("yyyy-MM-dd"), Scalar(dir, "SELECT Name || '|' || Phone || '|' || SyncStatus || '|' || date(LastUpdate) FROM Customer WHERE UUID = 'U1' AND ID = 1"))
+    Assert.Equal("Alice Brown|555-0101|5|Updated|" & Today.ToString("yyyy-MM-dd"), Scalar(dir, "SELECT Name || '|' || Phone || '|' || Ranking || '|' || SyncStatus || '|' || date(LastUpdate) FROM Customer WHERE UUID = 'U1' AND ID = 1"))
     Assert.Equal("Y|TPW|Updated", Scalar(dir, "SELECT ADPOrder || '|' || PlaceOrderItem || '|' || SyncStatus FROM Profile WHERE UUID = 'U1' AND ProfileID = 2"))
     Run("picExitProfile_Click")
     f.GridEX1.GetRow(0).IsChecked = True
