@@ -248,17 +248,17 @@ Partial Public Class frmMain
         Label12.Text = ""
 
         'load ranking
-        If customerRow.Item("Ranking") = 1 Then
+        If Val(customerRow.Item("Ranking")) = 1 Then
             ' Only rankings 1 to 5 have a star image. Any other value leaves PictureBox1
             ' showing whatever it held before.
             PictureBox1.Image = LoadImageFile(currAppPath & "\star1.bmp")
-        ElseIf customerRow.Item("Ranking") = 2 Then
+        ElseIf Val(customerRow.Item("Ranking")) = 2 Then
             PictureBox1.Image = LoadImageFile(currAppPath & "\star2.bmp")
-        ElseIf customerRow.Item("Ranking") = 3 Then
+        ElseIf Val(customerRow.Item("Ranking")) = 3 Then
             PictureBox1.Image = LoadImageFile(currAppPath & "\star3.bmp")
-        ElseIf customerRow.Item("Ranking") = 4 Then
+        ElseIf Val(customerRow.Item("Ranking")) = 4 Then
             PictureBox1.Image = LoadImageFile(currAppPath & "\star4.bmp")
-        ElseIf customerRow.Item("Ranking") = 5 Then
+        ElseIf Val(customerRow.Item("Ranking")) = 5 Then
             PictureBox1.Image = LoadImageFile(currAppPath & "\star5.bmp")
         End If
 

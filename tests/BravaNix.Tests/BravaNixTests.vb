@@ -150,6 +150,9 @@ Public Class BravaNixTests
 
   <Fact>
   Public Sub B6_OpenNewestProfileStepAndLeave()
+    ' With no ranking, as the device makes customers: no stars, and the profile still opens.
+    Exec(dir, "UPDATE Customer SET Ranking = '' WHERE UUID = 'U1' AND ID = 1")
+    Run("LoadDataSet")
     f.GridEX1.Row = 0
     Run("GridEX1_DoubleClick", f.GridEX1, Nothing)
     Assert.Equal("Report", f.MyProfilesView)
