@@ -40,10 +40,7 @@ Public Class BravaNixTests
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
-    For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-      frm.Dispose()
-    Next
-    Application.DoEvents()
+    DisposeForms()
     Try
       Directory.Delete(dir, True)
     Catch

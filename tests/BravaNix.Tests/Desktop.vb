@@ -68,6 +68,14 @@ Friend Module Desktop
     Return False
   End Function
 
+  ' Disposes every form a test left open, then runs what that queued.
+  Sub DisposeForms()
+    For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
+      frm.Dispose()
+    Next
+    Application.DoEvents()
+  End Sub
+
   ' A handler or method of a form, as the control's event would run it (a handler given no
   ' arguments gets the form and empty event arguments).
   Function RunOn(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object

@@ -48,10 +48,7 @@ Public Class SftpTests
   End Sub
 
   Public Sub Dispose() Implements IDisposable.Dispose
-    For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-      frm.Dispose()
-    Next
-    Application.DoEvents()
+    DisposeForms()
     Environment.CurrentDirectory = oldDir
     For Each d As String In {dir, srv.Local("/home/syncuser"), srv.Local("/home/sftpuser/log"), srv.Local("/home/swupdate/software_update")}
       For Each fl As String In Directory.GetFiles(d, "*", SearchOption.AllDirectories)

@@ -60,10 +60,7 @@ Public Class SyncTests
       Catch
       End Try
     Next
-    For Each frm As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
-      frm.Dispose()
-    Next
-    Application.DoEvents()
+    DisposeForms()
     Environment.SetEnvironmentVariable("DEVICE_ROOT", Nothing)
     For Each d As String In {dir, dev}
       Try
