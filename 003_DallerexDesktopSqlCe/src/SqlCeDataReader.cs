@@ -82,6 +82,7 @@ namespace Dallerex.DesktopSqlCe
 				else
 				{
 					bResult = m_rowset.MoveFirst();
+					m_bRead = true;
 				}
 			}
 			else
