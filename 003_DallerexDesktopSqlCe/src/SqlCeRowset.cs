@@ -368,12 +368,13 @@ namespace Dallerex.DesktopSqlCe
 		/// </summary>
 		public void SetValue(int iColumn, object objVal)
 		{
-			if(iColumn < 0 || iColumn >= m_rowsetInfo.nColumns)
+			int nBookmark = this.HasBookmark ? 0 : 1;
+			if(iColumn - nBookmark < 0 || iColumn - nBookmark >= m_rowsetInfo.nColumns)
 				throw new ArgumentOutOfRangeException("iColumn", iColumn, "Column index out of range.");
 				
 			byte[] data;
 			
-			OleDbType oleDbType = m_arrCol[iColumn].Type.OleDbType;
+			OleDbType oleDbType = m_arrCol[iColumn - nBookmark].Type.OleDbType;
 		
 			data = SqlCeConvert.GetBytes(objVal, oleDbType);
 			
@@ -541,7 +542,7 @@ namespace Dallerex.DesktopSqlCe
 			int nRetVal = 0;
 			for(i = 0; i < values.Length && i < m_rowsetInfo.nColumns; ++i)
 			{
-				values[i] = this.GetObject(i);
+				values[i] = this.GetObject(m_arrCol[i].Ordinal);
 				++nRetVal;
 			}
 			
