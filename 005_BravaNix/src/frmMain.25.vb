@@ -341,21 +341,21 @@ Partial Public Class frmMain
     ''' month. The chart values themselves are not recomputed.
     ''' </summary>
     Private Sub c1ChartTotalProfiles_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles c1ChartTotalProfiles.MouseUp
-        Dim About As Integer = -1
-        Dim Group As Integer = -1
-        Dim Series As Integer = -1
-        c1ChartTotalProfiles.ChartGroups(0).CoordToDataIndex(e.X, e.Y, CoordinateFocusEnum.YCoord, About, Group, Series)
-        If About >= 0 And About <= 11 And Group = 0 And Series = 0 Then
+        Dim SeriesIndex As Integer = -1
+        Dim PointIndex As Integer = -1
+        Dim Distance As Integer = -1
+        c1ChartTotalProfiles.ChartGroups(0).CoordToDataIndex(e.X, e.Y, CoordinateFocusEnum.YCoord, SeriesIndex, PointIndex, Distance)
+        If SeriesIndex >= 0 And SeriesIndex <= 11 And PointIndex = 0 And Distance = 0 Then
             Dim str As String = ""
-            str &= "Data Series Index = " & About.ToString & vbCrLf
-            str &= "Month Index = Month " & (About + 1).ToString & vbCrLf
-            str &= "Month Label = " & c1ChartTotalProfiles.ChartArea.AxisX.ValueLabels(About).Text & vbCrLf
-            str &= "Month Value = " & c1ChartTotalProfiles.ChartGroups(0).ChartData(About).Y(0)
+            str &= "Data Series Index = " & SeriesIndex.ToString & vbCrLf
+            str &= "Month Index = Month " & (SeriesIndex + 1).ToString & vbCrLf
+            str &= "Month Label = " & c1ChartTotalProfiles.ChartArea.AxisX.ValueLabels(SeriesIndex).Text & vbCrLf
+            str &= "Month Value = " & c1ChartTotalProfiles.ChartGroups(0).ChartData(SeriesIndex).Y(0)
 
             Dim s As ChartDataSeries
             For i As Integer = 0 To 11
                 s = c1ChartTotalProfiles.ChartGroups(0).ChartData(i)
-                If About <> i Then
+                If SeriesIndex <> i Then
                     s.LineStyle.Color = System.Drawing.Color.FromArgb(232, 219, 166)
                 Else
 
@@ -382,7 +382,7 @@ Partial Public Class frmMain
                     '10 Means Select Values
                     'Round (11-10)=1
                     'So Eleventh-1= Tenth month
-                    EndMonth = EndMonth - (11 - About)
+                    EndMonth = EndMonth - (11 - SeriesIndex)
                     If EndMonth <= 0 Then
                         EndMonth = EndMonth + 12
                         EndYear = EndYear - 1
@@ -540,7 +540,7 @@ Partial Public Class frmMain
         Dim s1 As ChartDataSeries
         Dim X1, Y1 As Integer
         ' Series 0 holds the single-profile count and series 1 the multiple one; the click handler
-        ' maps About 0 and 1 in the same order.
+        ' maps SeriesIndex 0 and 1 in the same order.
         s1 = c1ChartFollowUpProfile.ChartGroups(0).ChartData(0)
         ' The X position is read from the series already on the chart; only Y is replaced.
         X1 = c1ChartFollowUpProfile.ChartGroups(0).ChartData(0).X(0)
@@ -583,15 +583,15 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub c1ChartFollowUpProfile_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles c1ChartFollowUpProfile.MouseUp
-        Dim About As Integer = -1
-        Dim Group As Integer = -1
-        Dim Series As Integer = -1
-        c1ChartFollowUpProfile.ChartGroups(0).CoordToDataIndex(e.X, e.Y, CoordinateFocusEnum.YCoord, About, Group, Series)
-        If About >= 0 And About <= 1 And Group = 0 And Series = 0 Then
+        Dim SeriesIndex As Integer = -1
+        Dim PointIndex As Integer = -1
+        Dim Distance As Integer = -1
+        c1ChartFollowUpProfile.ChartGroups(0).CoordToDataIndex(e.X, e.Y, CoordinateFocusEnum.YCoord, SeriesIndex, PointIndex, Distance)
+        If SeriesIndex >= 0 And SeriesIndex <= 1 And PointIndex = 0 And Distance = 0 Then
             Dim str As String = ""
-            str &= "Data Series Index = " & About.ToString & vbCrLf
-            str &= "Type = " & c1ChartFollowUpProfile.ChartGroups(0).ChartData(About).Label & vbCrLf
-            str &= "Value = " & c1ChartFollowUpProfile.ChartGroups(0).ChartData(About).Y(0)
+            str &= "Data Series Index = " & SeriesIndex.ToString & vbCrLf
+            str &= "Type = " & c1ChartFollowUpProfile.ChartGroups(0).ChartData(SeriesIndex).Label & vbCrLf
+            str &= "Value = " & c1ChartFollowUpProfile.ChartGroups(0).ChartData(SeriesIndex).Y(0)
 
             Dim SingleUser, MultipleUser As Integer
             SingleUser = 0
@@ -623,15 +623,15 @@ Partial Public Class frmMain
                     Next
                     If RecCount >= 2 Then
                         MultipleUser = MultipleUser + 1
-                        ' Only customers in the clicked bucket are flagged: About 1 for two or
-                        ' more profiles, About 0 for exactly one. The chart itself is left as it
+                        ' Only customers in the clicked bucket are flagged: SeriesIndex 1 for two or
+                        ' more profiles, SeriesIndex 0 for exactly one. The chart itself is left as it
                         ' was.
-                        If About = 1 Then
+                        If SeriesIndex = 1 Then
                             FlagCountedCustomer = True
                         End If
                     ElseIf RecCount = 1 Then
                         SingleUser = SingleUser + 1
-                        If About = 0 Then
+                        If SeriesIndex = 0 Then
                             FlagCountedCustomer = True
                         End If
                     End If

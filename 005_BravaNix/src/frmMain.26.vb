@@ -193,12 +193,12 @@ Partial Public Class frmMain
     Private Sub c1ChartOrdered_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles c1ChartOrdered.MouseUp
         Dim SeriesIndex As Integer = -1
         Dim PointIndex As Integer = -1
-        Dim LabelIndex As Integer = -1
+        Dim Distance As Integer = -1
         ' Hits are located by Y coordinate. Only a hit on the single point of series 0-11
-        ' (PointIndex 0, LabelIndex 0) is acted on; clicks elsewhere leave flags and filters
+        ' (PointIndex 0, Distance 0) is acted on; clicks elsewhere leave flags and filters
         ' unchanged.
-        c1ChartOrdered.ChartGroups(0).CoordToDataIndex(e.X, e.Y, C1.Win.C1Chart.CoordinateFocusEnum.YCoord, SeriesIndex, PointIndex, LabelIndex)
-        If SeriesIndex >= 0 And SeriesIndex <= 11 And PointIndex = 0 And LabelIndex = 0 Then
+        c1ChartOrdered.ChartGroups(0).CoordToDataIndex(e.X, e.Y, C1.Win.C1Chart.CoordinateFocusEnum.YCoord, SeriesIndex, PointIndex, Distance)
+        If SeriesIndex >= 0 And SeriesIndex <= 11 And PointIndex = 0 And Distance = 0 Then
             Dim s As String = ""
             s &= "Data Series Index = " + SeriesIndex.ToString + vbCrLf
             s &= "Month Index = Month " + (SeriesIndex + 1).ToString + vbCrLf
@@ -425,11 +425,11 @@ Partial Public Class frmMain
     Private Sub c1ChartADPOrder1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles c1ChartADPOrder1.MouseUp
         Dim SeriesIndex As Integer = -1
         Dim PointIndex As Integer = -1
-        Dim LabelIndex As Integer = -1
-        c1ChartADPOrder1.ChartGroups(0).CoordToDataIndex(e.X, e.Y, C1.Win.C1Chart.CoordinateFocusEnum.YCoord, SeriesIndex, PointIndex, LabelIndex)
+        Dim Distance As Integer = -1
+        c1ChartADPOrder1.ChartGroups(0).CoordToDataIndex(e.X, e.Y, C1.Win.C1Chart.CoordinateFocusEnum.YCoord, SeriesIndex, PointIndex, Distance)
         ' Only series 0 and 1 at point 0 are acted on; other hits leave flags and grid filters as
         ' they are.
-        If SeriesIndex >= 0 And SeriesIndex <= 1 And PointIndex = 0 And LabelIndex = 0 Then
+        If SeriesIndex >= 0 And SeriesIndex <= 1 And PointIndex = 0 And Distance = 0 Then
             Dim s As String = ""
             s &= "Data Series Index = " + SeriesIndex.ToString + vbCrLf
             s &= "Type = " + c1ChartADPOrder1.ChartGroups(0).ChartData(SeriesIndex).Label + vbCrLf

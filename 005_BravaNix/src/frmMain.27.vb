@@ -14,21 +14,21 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub c1ChartADPOrder2_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles c1ChartADPOrder2.MouseUp
 
-        Dim groupIndex As Integer = -1
         Dim seriesIndex As Integer = -1
         Dim pointIndex As Integer = -1
+        Dim distance As Integer = -1
 
-        c1ChartADPOrder2.ChartGroups(0).CoordToDataIndex(e.X, e.Y, C1.Win.C1Chart.CoordinateFocusEnum.YCoord, groupIndex, seriesIndex, pointIndex)
+        c1ChartADPOrder2.ChartGroups(0).CoordToDataIndex(e.X, e.Y, C1.Win.C1Chart.CoordinateFocusEnum.YCoord, seriesIndex, pointIndex, distance)
 
         ' Only the two bars of this chart, series 0 and 1, react, and the other two outputs must
         ' both be 0.
-        If (groupIndex >= 0) And (groupIndex <= 1) And (seriesIndex = 0) And (pointIndex = 0) Then
+        If (seriesIndex >= 0) And (seriesIndex <= 1) And (pointIndex = 0) And (distance = 0) Then
 
             Dim MessageStr As String = ""
 
-            MessageStr += "Data Series Index = " + groupIndex.ToString + vbCrLf
-            MessageStr += "Type = " + c1ChartADPOrder2.ChartGroups(0).ChartData(groupIndex).Label + vbCrLf
-            MessageStr = MessageStr & "Value = " & c1ChartADPOrder2.ChartGroups(0).ChartData(groupIndex).Y(0)
+            MessageStr += "Data Series Index = " + seriesIndex.ToString + vbCrLf
+            MessageStr += "Type = " + c1ChartADPOrder2.ChartGroups(0).ChartData(seriesIndex).Label + vbCrLf
+            MessageStr = MessageStr & "Value = " & c1ChartADPOrder2.ChartGroups(0).ChartData(seriesIndex).Y(0)
 
             Dim custTable As DataTable = Customer_ds.Customer
             Dim profTable As DataTable = Profile_ds.Profile
@@ -62,11 +62,11 @@ Partial Public Class frmMain
                                 ' One matching profile is enough to flag the customer, and more
                                 ' profiles do not change the flag.
                                 If (RowT2.Item("ADPOrder") = "Y") Then
-                                    If (groupIndex = 0) Then
+                                    If (seriesIndex = 0) Then
                                         ProfOKF = True
                                     End If
                                 Else
-                                    If (groupIndex = 1) Then
+                                    If (seriesIndex = 1) Then
                                         ProfOKF = True
                                     End If
                                 End If
@@ -302,22 +302,22 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub c1ChartCertifiedProducts_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles c1ChartCertifiedProducts.MouseUp
 
-        Dim groupIndex As Integer = -1
         Dim seriesIndex As Integer = -1
         Dim pointIndex As Integer = -1
+        Dim distance As Integer = -1
 
-        c1ChartCertifiedProducts.ChartGroups(0).CoordToDataIndex(e.X, e.Y, C1.Win.C1Chart.CoordinateFocusEnum.YCoord, groupIndex, seriesIndex, pointIndex)
+        c1ChartCertifiedProducts.ChartGroups(0).CoordToDataIndex(e.X, e.Y, C1.Win.C1Chart.CoordinateFocusEnum.YCoord, seriesIndex, pointIndex, distance)
 
         ' There are five bars, series 0 to 4. Clicks off a bar leave colors and filters as they
         ' were.
-        If (groupIndex >= 0) And (groupIndex <= 4) And (seriesIndex = 0) And (pointIndex = 0) Then
+        If (seriesIndex >= 0) And (seriesIndex <= 4) And (pointIndex = 0) And (distance = 0) Then
 
             Dim mySeries As C1.Win.C1Chart.ChartDataSeries
             For i As Integer = 0 To 4 Step 1
                 mySeries = Me.c1ChartCertifiedProducts.ChartGroups(0).ChartData(i)
 
                 ' The customer scan runs only for the clicked series, so it runs once per click.
-                If (i <> groupIndex) Then
+                If (i <> seriesIndex) Then
                     mySeries.LineStyle.Color = Color.FromArgb(232, 219, 166)
                 Else
                     mySeries.LineStyle.Color = Color.FromArgb(165, 187, 234)

@@ -122,13 +122,13 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub c1ChartConversionRate_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles c1ChartConversionRate.MouseUp
-        Dim ptIndex As Integer = -1, gIndex As Integer = -1, sIndex As Integer = -1
-        c1ChartConversionRate.ChartGroups(0).CoordToDataIndex(e.X, e.Y, CoordinateFocusEnum.YCoord, ptIndex, gIndex, sIndex)
-        If ptIndex >= 0 And ptIndex <= 1 And gIndex = 0 And sIndex = 0 Then
+        Dim seriesIndex As Integer = -1, pointIndex As Integer = -1, distance As Integer = -1
+        c1ChartConversionRate.ChartGroups(0).CoordToDataIndex(e.X, e.Y, CoordinateFocusEnum.YCoord, seriesIndex, pointIndex, distance)
+        If seriesIndex >= 0 And seriesIndex <= 1 And pointIndex = 0 And distance = 0 Then
             Dim Message As String = ""
-            Message &= "Data Series Index = " + ptIndex.ToString + vbCrLf
-            Message &= "Type = " + c1ChartConversionRate.ChartGroups(0).ChartData(ptIndex).Label + vbCrLf
-            Message = Message & "Value = " & c1ChartConversionRate.ChartGroups(0).ChartData(ptIndex).Y(0)
+            Message &= "Data Series Index = " + seriesIndex.ToString + vbCrLf
+            Message &= "Type = " + c1ChartConversionRate.ChartGroups(0).ChartData(seriesIndex).Label + vbCrLf
+            Message = Message & "Value = " & c1ChartConversionRate.ChartGroups(0).ChartData(seriesIndex).Y(0)
 
             Dim i, NewProfileCount, NonNewProfileCount As Integer
             Dim EnrollCustomer As Boolean
@@ -149,12 +149,12 @@ Partial Public Class frmMain
                                             If CustCreateDate >= ChartStartDate And CustCreateDate <= ChartEndDate Then
                                                 If .Item("PlaceOrderItem") <> "" And .Item("PlaceOrderItem") <> "N" Then
                                                     NewProfileCount = NewProfileCount + 1
-                                                    If ptIndex = 0 Then
+                                                    If seriesIndex = 0 Then
                                                         EnrollCustomer = True
                                                     End If
                                                 Else
                                                     NonNewProfileCount = NonNewProfileCount + 1
-                                                    If ptIndex = 1 Then
+                                                    If seriesIndex = 1 Then
                                                         EnrollCustomer = True
                                                     End If
                                                 End If
