@@ -32,7 +32,7 @@ Public Class frmMain
     ''' <summary>
     ''' Runs on every activation, so CloseForm is cleared whenever the user returns to this screen.
     ''' </summary>
-    Private Sub Main_Closed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+    Private Sub frmMain_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
         general.CloseForm = False
     End Sub
 #End Region
