@@ -10,7 +10,7 @@ namespace Dallerex.Tests
 {
 	public class DallerexTests
 	{
-		// BravaNix's connection string and licence (frmMain.2.vb, frmMain.20.vb).
+		// BravaNix's connection string and licence (frmMain.Fields.vb, frmMain.SyncProfile.vb).
 		const string BravaNixConnection = "Data source=\\Program Files\\CaldeRo\\caldero_db.sdf";
 
 		static SqlCeConnection LicensedConnection(string strConnection)

@@ -3,8 +3,8 @@
 -- the device; MergeTable the customer merges still to send to the device; LanguageType and
 -- Language the screen texts read by General.GetLanguage.
 -- The sync inserts rows without a column list, so the column order below follows its value
--- lists (frmMain.17.vb InsertDistributorRecordIntoDesktop, frmMain.19.vb InsertCustomerIntoDesktop,
--- frmMain.20.vb InsertProfileIntoDesktop).
+-- lists (frmMain.SyncDistributor.vb InsertDistributorRecordIntoDesktop, frmMain.SyncCustomer.vb InsertCustomerIntoDesktop,
+-- frmMain.SyncProfile.vb InsertProfileIntoDesktop).
 -- Declared types pick the .NET types Mono.Data.Sqlite returns: TEXT/MEMO -> String,
 -- INT -> Int32 (a Jet Long Integer), DATETIME -> DateTime (dates are stored as ISO text).
 

@@ -1,5 +1,5 @@
 -- The desktop's second database caldero_s.mdb (an SQLite file here): the market names that the
--- report prints for the distributor's MarketID (frmMain.23.vb and frmPrint.vb GetMarketDesc).
+-- report prints for the distributor's MarketID (frmMain.DataUpload.vb and frmPrint.vb GetMarketDesc).
 CREATE TABLE Country (
   CountryKey VARCHAR(10) NOT NULL PRIMARY KEY,
   CountryName VARCHAR(50) NOT NULL);
