@@ -22,6 +22,10 @@ Partial Public Class frmConcern
     'Dim a variable to be used outside the form
     Public ConcernScreen As String = "Primary"
 
+    ' True while a message box from this form is open, so its deactivation does not mark the form
+    ' for closing.
+    Private ShowingMessage As Boolean = False
+
     Private Sub frmConcern_OnClose(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Closed
         CloseForm = True
     End Sub
@@ -31,7 +35,9 @@ Partial Public Class frmConcern
     ''' closing. Coming back to it then closes it instead of resuming it.
     ''' </summary>
     Private Sub frmConcern_Inactive(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Deactivate
-        CloseForm = True
+        If Not ShowingMessage Then
+            CloseForm = True
+        End If
     End Sub
 
     Private Sub frmConcern_OnActive(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Activated
@@ -218,10 +224,12 @@ Partial Public Class frmConcern
                 End Try
             End If
 
-        ElseIf PrimaryConcernSelection = "Skip" And SecondaryConcernSelection = "Skip" Then
-            ' Both screens were skipped, so store the derived primary, clear the secondary, save
-            ' and move on.
-            userProfile.Primary = PrimaryConcern
+        ElseIf SecondaryConcernSelection = "Skip" And ConcernScreen = "Secondary" Then
+            ' The secondary screen is skipped, so store the derived primary if any, clear the
+            ' secondary, save and move on.
+            If PrimaryConcern <> "" Then
+                userProfile.Primary = PrimaryConcern
+            End If
             userProfile.Secondary = ""
             SaveConcern(cn)
             cn.Close()
@@ -448,6 +456,8 @@ Partial Public Class frmConcern
 
         'Create a connection to the SQLServerCE database
         cn = New SqlServerCe.SqlCeConnection("Data Source=" & currAppPath & "\optimizer.sdf")
+        profileCN = Nothing
+        Try
         cn.Open()
 
 
@@ -456,7 +466,9 @@ Partial Public Class frmConcern
         profileCN.Open()
 
         Msg = GetOneValue(cn, "message", "message", "message_key='1020" & userLanguage & "'")
+        ShowingMessage = True
         userAnswer = MsgBox(Msg, MsgBoxStyle.YesNo, "LanveFen Optimizer")
+        ShowingMessage = False
 
         ' The profile row is removed only after the user confirms.
         If userAnswer = MsgBoxResult.Yes Then
@@ -465,8 +477,15 @@ Partial Public Class frmConcern
             Me.Hide()
 
         End If
-        cn.Close()
-        profileCN.Close()
+        Finally
+            ShowingMessage = False
+            cn.Close()
+            cn.Dispose()
+            If profileCN IsNot Nothing Then
+                profileCN.Close()
+                profileCN.Dispose()
+            End If
+        End Try
 
     End Sub
 

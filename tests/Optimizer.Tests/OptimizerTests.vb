@@ -465,6 +465,13 @@ Public Class OptimizerTests
     Assert.NotNull(Shown(Of frmRecommend)())
   End Sub
 
+  <Fact>
+  Public Sub PrimaryChosenWithoutSecondaryCandidatesIsSavedAndGoesOn()
+    TapRow(ConcernFor("skn014|132,skn003|41,skn001|11,").lstConcern, 0)
+    Assert.Equal({"192", ""}, {Profile("Ann")(2), Profile("Ann")(3)})
+    Assert.NotNull(Shown(Of frmRecommend)())
+  End Sub
+
   ' Recommendation rules (frmRecommend.RecommendDB/RecommendLogic).
 
   <Fact>
