@@ -18,7 +18,7 @@ Public Class frmEditProfile
         appDBConn.Open()
 
         Dim msg, note, newProfileID, orgProfielID As String
-        If txtProfileID.Text = "" Then
+        If Trim(txtProfileID.Text) = "" Then
             ' Message keys are the numeric key followed by the user's language code.
             msg = general.GetOneValue(appDBConn, "message", "message", "message_key='1031" & general.userLanguage & "'")
             MsgBox(msg, MsgBoxStyle.Information, "LanveFen Optimizer")
