@@ -59,9 +59,11 @@ Public Class frmMarket
                 item.SubItems.Add(dr.GetString(1))
                 lstMarket.Items.Add(item)
             End While
+            dr.Close()
         Catch ex As SqlCeException
             Call DisplaySQLCEErrors(ex)
         End Try
+        cmd.Dispose()
 
         'populate current market
         lblMarket.Text = GetOneValue(cn, "country", "description", "language = '" & userLanguage & "' and country_id = '" & userMarket.PadLeft(2, "0"c) & "'")
@@ -94,9 +96,11 @@ Public Class frmMarket
                 item.SubItems.Add(dr.GetString(1))
                 lstLanguage.Items.Add(item)
             End While
+            dr.Close()
         Catch ex As SqlCeException
             Call DisplaySQLCEErrors(ex)
         End Try
+        cmd.Dispose()
 
         'populate current language
         If userLanguage = "" Then

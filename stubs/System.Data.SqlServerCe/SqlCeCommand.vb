@@ -79,5 +79,9 @@ Namespace System.Data.SqlServerCe
                 Throw New SqlCeException(ex)
             End Try
         End Function
+
+        ' Each run builds its own SQLite command, so the command holds nothing to release.
+        Public Sub Dispose()
+        End Sub
     End Class
 End Namespace
