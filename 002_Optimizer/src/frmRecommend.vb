@@ -154,9 +154,12 @@ Public Class frmRecommend
         ' The bar runs from 20 to 80, and adding Minimum steps it by 20, so it shows 20, 40 and
         ' then 60.
         progressBar.Value += progressBar.Minimum
+        MarketDB()
+        CoreDB()
 
         GC.Collect()
         progressBar.Value += progressBar.Minimum
+        LevelDB()
 
         RecommendLogic()
 
@@ -180,7 +183,7 @@ Public Class frmRecommend
         ' the primary concern must match exactly. Sorting by usage_order places rows with the same
         ' order together. DisplayRecommendation groups only consecutive rows with the same type
         ' name.
-        SQL = "SELECT regprod.prod_id, regprod.description, blurb.description, prodtype.prodtype_id, prodtype.description, prodtype.usage_order FROM ((regprod INNER JOIN recommend ON regprod.prod_id = recommend.prod_id) INNER JOIN prodtype ON recommend.prodtype_id = prodtype.prodtype_id) LEFT JOIN blurb ON recommend.blurb_id = blurb.blurb_id WHERE (((regprod.language)='" & userLanguage & "') AND ((blurb.language)='" & userLanguage & "') AND ((prodtype.language)='" & userLanguage & "') AND ((recommend.gender)='" & userProfile.Gender & "' OR (recommend.gender)='') AND ((recommend.skin_type)='" & userProfile.SkinType & "' OR (recommend.skin_type)='') AND ((recommend.prim_con)='" & userProfile.Primary & "') AND ((recommend.sec_con)='" & userProfile.Secondary & "' OR (recommend.sec_con)='')) order by usage_order ASC"
+        SQL = "SELECT regprod.prod_id, regprod.description, blurb.description, prodtype.prodtype_id, prodtype.description, prodtype.usage_order FROM ((regprod INNER JOIN recommend ON regprod.prod_id = recommend.prod_id) INNER JOIN prodtype ON recommend.prodtype_id = prodtype.prodtype_id) LEFT JOIN blurb ON (recommend.blurb_id = blurb.blurb_id AND blurb.language = '" & userLanguage & "') WHERE (((regprod.language)='" & userLanguage & "') AND ((prodtype.language)='" & userLanguage & "') AND ((recommend.gender)='" & userProfile.Gender & "' OR (recommend.gender)='') AND ((recommend.skin_type)='" & userProfile.SkinType & "' OR (recommend.skin_type)='') AND ((recommend.prim_con)='" & userProfile.Primary & "') AND ((recommend.sec_con)='" & userProfile.Secondary & "' OR (recommend.sec_con)='')) order by usage_order ASC"
 
         bufferProdID.Clear()
         bufferProdDesc.Clear()
@@ -206,7 +209,11 @@ Public Class frmRecommend
             Do While dtr.Read
                 bufferProdID.Add(dtr.GetString(0))
                 bufferProdDesc.Add(dtr.GetString(1))
-                bufferBlurbDesc.Add(dtr.GetString(2))
+                If dtr.IsDBNull(2) Then
+                    bufferBlurbDesc.Add("")
+                Else
+                    bufferBlurbDesc.Add(dtr.GetString(2))
+                End If
                 bufferProdTypeID.Add(dtr.GetString(3))
                 bufferProdTypeDesc.Add(dtr.GetString(4))
                 bufferUsageOrder.Add(dtr.GetValue(5))
@@ -234,9 +241,9 @@ Public Class frmRecommend
 
         buffer_tot = bufferProdID.Count
         key = 1
-        ' The body runs before the test, so at least one row beyond the placeholder must be
-        ' present. The loop ends when key reaches the current count, after the last row.
-        Do
+        ' The test runs before the body, so a list holding only the placeholder is skipped.
+        ' The loop ends when key reaches the current count, after the last row.
+        Do While key < buffer_tot
             'Gel Foaming Cleanser
             If bufferProdID(key) = "108" Then
                 ' Dropped when skn011 is answered 101 or 103, or when Gender is "12".
@@ -310,9 +317,9 @@ Public Class frmRecommend
 
             'Recommend Lip Care
             If InStr(userProfile.Answers, "skn016|151") > 0 And brecommend = False Then
-                ' Triggered by answer skn016|151 at the first row whose type id compares as a
-                ' string at or above "3". brecommend limits this to one insertion per run.
-                If bufferProdTypeID(key) >= "3" Then
+                ' Triggered by answer skn016|151 at the first real row whose type id is
+                ' numerically 3 or above. brecommend limits this to one insertion per run.
+                If key >= 1 And Val(bufferProdTypeID(key)) >= 3 Then
                     x = 1
                     Do
                         If bufferProdID(x) = "110" Then
@@ -343,7 +350,7 @@ Public Class frmRecommend
             End If
 
             key += 1
-        Loop Until key = buffer_tot
+        Loop
 
         myConnection.Close()
         myConnection.Dispose()
@@ -355,7 +362,7 @@ Public Class frmRecommend
 
         buffer_tot = bufferProdTypeID.Count
         key = 1
-        Do
+        Do While key < buffer_tot
 
             Dim market_key, newprod_id, blurb_key As String
             ' Lookups go from most to least specific: primary plus secondary concern, then skin
@@ -405,7 +412,7 @@ Public Class frmRecommend
             ' The replacement row is not checked again, so one pass applies at most one
             ' substitution per row.
             key += 1
-        Loop Until key = buffer_tot
+        Loop
         myConnection.Close()
         myConnection.Dispose()
     End Sub
@@ -417,7 +424,7 @@ Public Class frmRecommend
 
         buffer_tot = bufferProdID.Count
         key = 1
-        Do
+        Do While key < buffer_tot
             If InStr(bufferProdDesc(key), "Core") > 0 Then
                 Dim blurb_desc, prod_desc As String
                 Dim rc As SqlCeDataReader
@@ -432,6 +439,7 @@ Public Class frmRecommend
                     bufferProdDesc(key) = prod_desc
                     blurb_desc = GetOneValue(myConnection, "blurb", "description", "blurb_key='" & rc.GetString(6) & userLanguage & "'")
                     bufferBlurbDesc(key) = blurb_desc
+                    rc.Close()
                 End If
 
                 'No Skin Specific
@@ -469,11 +477,12 @@ Public Class frmRecommend
                                 prodtype_desc = GetOneValue(myConnection, "prodtype", "description", "prodtype_key = '" & prodtype_key.PadLeft(2, "0"c) & userLanguage & "'")
                                 bufferProdTypeDesc.Insert(key, prodtype_desc)
                                 bufferUsageOrder.Insert(key, bufferUsageOrder(key))
-                                key = key + x
+                                key = key + 1
                                 buffer_tot = bufferProdTypeID.Count
                                 x = x + 1
                             End If
                         Loop
+                        dtr.Close()
                     Catch ex As SqlCeException
                         DisplaySQLCEErrors(ex)
                     End Try
@@ -481,7 +490,7 @@ Public Class frmRecommend
             End If
 
             key += 1
-        Loop Until key = buffer_tot
+        Loop
         myConnection.Close()
         myConnection.Dispose()
     End Sub
@@ -498,7 +507,7 @@ Public Class frmRecommend
             Dim prodtype As String
             buffer_tot = bufferProdTypeID.Count
             key = 1
-            Do
+            Do While key < buffer_tot
                 prodtype_key = bufferProdTypeID(key)
                 ' Type ids are padded to two digits and wrapped in commas, so "3" becomes ",03,"
                 ' and cannot match inside ",13," or ",30,". The list read from the level table
@@ -516,7 +525,7 @@ Public Class frmRecommend
                     buffer_tot = bufferProdTypeID.Count
                 End If
                 key += 1
-            Loop Until key = buffer_tot
+            Loop
 
             myConnection.Close()
             myConnection.Dispose()
@@ -539,7 +548,7 @@ Public Class frmRecommend
 
         treeProducts.Nodes.Clear()
 
-        Do
+        Do While key < x
             ' A type header is added only when the type name differs from the previous row. If a
             ' name reappears after another type, a second header is created and later rows of that
             ' name go under the newer one.
@@ -560,7 +569,7 @@ Public Class frmRecommend
             prodtypeNode.Nodes.Add(prodNode)
 
             key += 1
-        Loop Until key = x
+        Loop
 
     End Sub
 
@@ -623,7 +632,9 @@ Public Class frmRecommend
             BuildRecommendation()
             DisplayRecommendation()
             treeProducts.ExpandAll()
-            treeProducts.SelectedNode = treeProducts.Nodes(0)
+            If treeProducts.Nodes.Count > 0 Then
+                treeProducts.SelectedNode = treeProducts.Nodes(0)
+            End If
             ' picAll is shown only while ShowAll is off.
             If ShowAll Then
                 picAll.Visible = False
@@ -647,7 +658,9 @@ Public Class frmRecommend
                 BuildRecommendation()
                 DisplayRecommendation()
                 treeProducts.ExpandAll()
-                treeProducts.SelectedNode = treeProducts.Nodes(0)
+                If treeProducts.Nodes.Count > 0 Then
+                    treeProducts.SelectedNode = treeProducts.Nodes(0)
+                End If
             End If
         Else
             outstr = GetOneValueDB("message", "alert_type", "message_key='1757" & userLanguage & "'")
@@ -658,7 +671,9 @@ Public Class frmRecommend
                 BuildRecommendation()
                 DisplayRecommendation()
                 treeProducts.ExpandAll()
-                treeProducts.SelectedNode = treeProducts.Nodes(0)
+                If treeProducts.Nodes.Count > 0 Then
+                    treeProducts.SelectedNode = treeProducts.Nodes(0)
+                End If
             End If
         End If
 

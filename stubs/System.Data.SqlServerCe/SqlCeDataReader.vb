@@ -29,6 +29,10 @@ Namespace System.Data.SqlServerCe
             Return DateTime.Parse(inner.GetString(ordinal), Globalization.CultureInfo.InvariantCulture)
         End Function
 
+        Public Function IsDBNull(ByVal ordinal As Integer) As Boolean
+            Return inner.IsDBNull(ordinal)
+        End Function
+
         Public Function GetValue(ByVal ordinal As Integer) As Object
             Return inner.GetValue(ordinal)
         End Function

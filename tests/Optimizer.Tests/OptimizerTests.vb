@@ -486,4 +486,9 @@ Public Class OptimizerTests
     Assert.Equal({"Cleanse: Gel Foaming Cleanser", "Moisturize: Daily Moisture Lotion, Lip Care..."}, Tree(r))
   End Sub
 
+  <Fact>
+  Public Sub ConcernWithoutProductsLeavesTheTreeEmpty()
+    Assert.Empty(Tree(RecommendFor("skn015|141,skn003|41,skn001|11,", "141")))
+  End Sub
+
 End Class
