@@ -28,8 +28,9 @@ Module general
 
         Dim sqlString As String = "SELECT " & dbField & " FROM " & dbTable & " WHERE " & dbWhere
         Dim cmd As New System.Data.SqlServerCe.SqlCeCommand(sqlString, dbConnection)
+        Dim data_reader As System.Data.SqlServerCe.SqlCeDataReader = Nothing
         Try
-            Dim data_reader As System.Data.SqlServerCe.SqlCeDataReader = cmd.ExecuteReader()
+            data_reader = cmd.ExecuteReader()
             While data_reader.Read()
                 ' Only the first row is used, and GetString needs the field to be a string column.
                 Dim returnValue As String = data_reader.GetString(0)
@@ -40,6 +41,13 @@ Module general
             End While
         Catch ex As SqlCeException
             DisplaySQLCEErrors(ex)
+        Catch ex As Exception
+            If Not data_reader Is Nothing Then
+                data_reader.Close()
+            End If
+            dbConnection.Close()
+            dbConnection.Dispose()
+            Throw
         End Try
         dbConnection.Close()
         dbConnection.Dispose()
@@ -59,6 +67,7 @@ Module general
                 data_reader.Close()
                 Return returnValue
             End While
+            data_reader.Close()
             Return False
         Catch ex As SqlCeException
             DisplaySQLCEErrors(ex)
@@ -80,6 +89,7 @@ Module general
                 returnValue = data_reader
                 Return returnValue
             End While
+            data_reader.Close()
             Return Nothing
         Catch ex As SqlCeException
             DisplaySQLCEErrors(ex)
