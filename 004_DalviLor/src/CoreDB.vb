@@ -82,11 +82,12 @@ Public Class CoreDB
       ' happened.
       Dim StrTestSQL As String = ""
 
+      Dim mycn As SqlCeConnection = Nothing
+
       Try
          'Declare local variables.
          Dim mycmd As SqlCeCommand
          Dim myreader As SqlCeDataReader
-         Dim mycn As SqlCeConnection
          Dim sql As String
          Dim ReturnVal As Boolean = True
 
@@ -108,6 +109,7 @@ Public Class CoreDB
             Exit While
          End While
          StrTestSQL = StrTestSQL & "While Loop Success" & vbNewLine
+         myreader.Close()
 
          'Close the connection.
          mycn.Close()
@@ -127,6 +129,8 @@ Public Class CoreDB
          ErrMessage = "Location: CoreDB.vb --- IsNoCustomer()" & vbNewLine
          ErrMessage = ErrMessage & StrTestSQL
          CoreLibrary.WriteLog(ErrMessage, ex.Message)
+      Finally
+         If mycn IsNot Nothing Then mycn.Dispose()
       End Try
 
    End Function
@@ -145,9 +149,10 @@ Public Class CoreDB
       ' was written.
       Dim StrTestSQL As String = ""
 
+      Dim cn As SqlCeConnection = Nothing
+
       Try
          'Declare local variables.
-         Dim cn As SqlCeConnection
          Dim strSql As String
          Dim cmd As SqlCeCommand
 
@@ -183,6 +188,8 @@ Public Class CoreDB
          ErrMessage = "Location: CoreDB.vb --- InsertNewRow()" & vbNewLine
          ErrMessage = ErrMessage & StrTestSQL
          CoreLibrary.WriteLog(ErrMessage, ex.Message)
+      Finally
+         If cn IsNot Nothing Then cn.Dispose()
       End Try
 
    End Sub
@@ -248,11 +255,12 @@ Public Class CoreDB
       ' General.db_location. Errors are only logged.
       Dim StrTestSQL As String = ""
 
+      Dim cn As SqlCeConnection = Nothing
+
       Try
          'Declare local variables.
          Dim strSql As String
          Dim cmd As SqlCeCommand
-         Dim cn As SqlCeConnection
 
          StrTestSQL = StrTestSQL & "TableName: " & TableName & vbNewLine
          StrTestSQL = StrTestSQL & "SetStr: " & SetStr & vbNewLine
@@ -293,6 +301,8 @@ Public Class CoreDB
          ErrMessage = "Location: CoreDB.vb --- UpdateDB() [Without cn passing in]" & vbNewLine
          ErrMessage = ErrMessage & StrTestSQL
          CoreLibrary.WriteLog(ErrMessage, ex.Message)
+      Finally
+         If cn IsNot Nothing Then cn.Dispose()
       End Try
 
    End Sub
@@ -358,11 +368,12 @@ Public Class CoreDB
       ' is then only logged and nothing is deleted.
       Dim StrTestSQL As String = ""
 
+      Dim cn As SqlCeConnection = Nothing
+
       Try
          'Declare local variables.
          Dim strSql As String
          Dim cmd As SqlCeCommand
-         Dim cn As SqlCeConnection
 
          StrTestSQL = StrTestSQL & "TableName: " & TableName & vbNewLine
          StrTestSQL = StrTestSQL & "WhereStr: " & WhereStr & vbNewLine
@@ -398,6 +409,8 @@ Public Class CoreDB
          ErrMessage = "Location: CoreDB.vb --- DeleteRecord() [With cn pass in] " & vbNewLine
          ErrMessage = ErrMessage & StrTestSQL
          CoreLibrary.WriteLog(ErrMessage, ex.Message)
+      Finally
+         If cn IsNot Nothing Then cn.Dispose()
       End Try
 
    End Sub
@@ -475,11 +488,11 @@ Public Class CoreDB
       ' Messages are read from General.System_db_location, not from the customer database at
       ' General.db_location.
       Dim result As String
+      Dim cn As SqlCeConnection = Nothing
 
       Try
          'Declare local variables.
          Dim LanguageResult As String = ""
-         Dim cn As SqlCeConnection
          Dim cmd As SqlCeCommand
          Dim strSql As String
          Dim dtr As SqlCeDataReader
@@ -501,6 +514,7 @@ Public Class CoreDB
          While dtr.Read
             LanguageResult = dtr.GetString(0)
          End While
+         dtr.Close()
 
          'Close connection to DB.
          cn.Close()
@@ -525,6 +539,7 @@ Public Class CoreDB
             While dtr.Read
                LanguageResult = dtr.GetString(0)
             End While
+            dtr.Close()
 
             'Close connection to DB.
             cn.Close()
@@ -543,6 +558,8 @@ Public Class CoreDB
       Catch ex As Exception
          'Log error.
          CoreLibrary.WriteLog("Location: CoreDB.vb --- GetLanguage() [With LanguageID passing in]", ex.Message)
+      Finally
+         If cn IsNot Nothing Then cn.Dispose()
       End Try
 
       Return result
@@ -561,11 +578,11 @@ Public Class CoreDB
       ' Customer and Profile tables are kept, so a second run inserts the rows again, and any
       ' rejected inserts are only logged.
       Dim result As Boolean
+      Dim oldDB As SqlCeConnection = Nothing
+      Dim newDB As SqlCeConnection = Nothing
 
       Try
          'Declare require database.
-         Dim oldDB As SqlCeConnection
-         Dim newDB As SqlCeConnection
          Dim da As SqlCeDataAdapter
 
          'Open databases.
@@ -755,7 +772,7 @@ Public Class CoreDB
             ElseIf oldProfile("RecordStatus") = "Completed" Then
                RecordStatus = "Completed"
                SyncStatus = "New"
-            ElseIf oldProfile("RecordStatus") = "Inactive" Then
+            ElseIf oldProfile("RecordStatus") = "Inactive" OrElse oldProfile("RecordStatus") = "COMPLETEDInactive" OrElse oldProfile("RecordStatus") = "NoGraphicInactive" Then
                RecordStatus = "Inactive"
                SyncStatus = "New,Deleted"
             ElseIf oldProfile("RecordStatus") = "NoGraphic" Then
@@ -820,7 +837,11 @@ Public Class CoreDB
          ' False, such as a failed open, a missing first row or a file error.
          result = True
       Catch ex As Exception
+         CoreLibrary.WriteLog("Location: CoreDB.vb --- TransferDBRecordFrom157To200()", ex.Message)
          result = False
+      Finally
+         If oldDB IsNot Nothing Then oldDB.Dispose()
+         If newDB IsNot Nothing Then newDB.Dispose()
       End Try
 
       Return result

@@ -163,8 +163,8 @@ Public Class DalviLorTests
     Assert.False(File.Exists(Path.Combine(app, "FirstStart.txt")))
   End Sub
 
-  ' Each 1.57 status becomes its 2.00 record and sync status; one with no mapping takes none
-  ' from the row before it.
+  ' Each 1.57 status becomes its 2.00 record and sync status; a deleted profile (COMPLETEDInactive)
+  ' becomes Inactive.
   <Fact>
   Public Sub MigrationMapsEachStatus()
     Install157()
@@ -172,7 +172,7 @@ Public Class DalviLorTests
     Dim db As String = Path.Combine(app, "new_caldero_db.sdf")
     Assert.Equal("Completed|Updated", Sql(db, "SELECT RecordStatus, SyncStatus FROM Distributor;"))
     Assert.Equal("1|New|NotReady" & vbLf & "2|Completed|New" & vbLf & "3|Inactive|New,Deleted", Sql(db, "SELECT ID, RecordStatus, SyncStatus FROM Customer ORDER BY ID;"))
-    Assert.Equal("10|New|NotReady|b1|Texture|screen" & vbLf & "11|Completed|New|||" & vbLf & "12|Inactive|New,Deleted|||" & vbLf & "13|NoGraphic|Updated|||" & vbLf & "14|||||",
+    Assert.Equal("10|New|NotReady|b1|Texture|screen" & vbLf & "11|Completed|New|||" & vbLf & "12|Inactive|New,Deleted|||" & vbLf & "13|NoGraphic|Updated|||" & vbLf & "14|Inactive|New,Deleted|||",
                  Sql(db, "SELECT ProfileID, RecordStatus, SyncStatus, Breakout, AdditionalSystem3, RecommendationScreen FROM Profile ORDER BY ProfileID;"))
     Assert.Equal("7/1/2005 2:05:09 PM", Sql(db, "SELECT CreateDateTime FROM Profile WHERE ProfileID = 11;"))
   End Sub
