@@ -258,6 +258,7 @@ Module calderoDriver
 
         Catch ex As Exception
             WriteLog("Location: calderoDriver.vb --- SaveCapturedImage()", ex.Message)
+            Return "Fail"
         End Try
 
     End Function
