@@ -780,10 +780,11 @@ Module calderoReportModule
         Private Shared Function getMarketDesc(ByVal CountryKey As String, ByVal LanguageKey As String) As String
             Dim sSQL As String
             Dim dbSystemsInfo As New SqlServerCe.SqlCeConnection("Data Source=" & General.System_db_location)
-            Dim cmd As SqlServerCe.SqlCeCommand
-            Dim dr As SqlServerCe.SqlCeDataReader
+            Dim cmd As SqlServerCe.SqlCeCommand = Nothing
+            Dim dr As SqlServerCe.SqlCeDataReader = Nothing
             Dim Result As String
 
+            Try
             dbSystemsInfo.Open()
 
             ' Build select query
@@ -800,9 +801,13 @@ Module calderoReportModule
                 ' A NULL description in the first row makes GetString throw.
                 Result = dr.GetString(0)
             End If
-            ' The connection is closed only after the first row has been read.
-            dbSystemsInfo.Close()
-            dbSystemsInfo.Dispose()
+            Finally
+                ' The reader, command and connection are closed once the lookup ends.
+                If dr Is Nothing = False Then dr.Close()
+                If cmd Is Nothing = False Then cmd.Dispose()
+                dbSystemsInfo.Close()
+                dbSystemsInfo.Dispose()
+            End Try
 
             getMarketDesc = Result
         End Function
