@@ -143,14 +143,20 @@ Public Class classCustomer
     Public Shared Sub LoadCustomer(ByVal CustomerID As Integer)
         Try
             Dim db_conn As New SqlCeConnection("Data Source=" & db_location)
-            Dim cmd As SqlCeCommand
-            Dim dr As SqlCeDataReader
+            Dim cmd As SqlCeCommand = Nothing
+            Dim dr As SqlCeDataReader = Nothing
 
+            Try
             db_conn.Open()
             Dim szSQL As String = "Select * From Customer Where ID = '" & CustomerID & "'"
             cmd = New SqlCeCommand(szSQL, db_conn)
             dr = cmd.ExecuteReader
             If dr.Read Then
+                For i As Integer = 0 To 17
+                    If dr.IsDBNull(i) Then
+                        Throw New InvalidCastException("Customer column " & i.ToString & " is null.")
+                    End If
+                Next
                 ID = dr.GetInt32(0)
                 Name = dr.GetString(1)
                 Gender = dr.GetString(2)
@@ -171,7 +177,11 @@ Public Class classCustomer
                 NotUsed5 = dr.GetString(17)
             End If
             db_conn.Close()
-            db_conn.Dispose()
+            Finally
+                If dr IsNot Nothing Then dr.Dispose()
+                If cmd IsNot Nothing Then cmd.Dispose()
+                db_conn.Dispose()
+            End Try
         Catch ex As Exception
             WriteLog("Location: classCustomer.vb --- LoadCustomer()", ex.Message)
         End Try
