@@ -38,7 +38,7 @@ Public Class classDistributor
     ''' </summary>
     Public Sub New()
         Try
-            Dim db_conn As New SqlCeConnection("Data Source=" & db_location)
+            Using db_conn As New SqlCeConnection("Data Source=" & db_location)
             Dim cmd As SqlCeCommand
             Dim dr As SqlCeDataReader
 
@@ -46,6 +46,7 @@ Public Class classDistributor
             Dim szSQL As String = "Select * From Distributor"
             cmd = New SqlCeCommand(szSQL, db_conn)
             dr = cmd.ExecuteReader
+            Using dr
             Do While dr.Read
                 UUID = dr.GetString(0)
                 CurrentCustomerID = dr.GetInt32(1)
@@ -71,8 +72,10 @@ Public Class classDistributor
                 NotUsed4 = dr.GetString(21)
                 NotUsed5 = dr.GetString(22)
             Loop
+            End Using
             db_conn.Close()
             db_conn.Dispose()
+            End Using
         Catch ex As Exception
             WriteLog("Location: classDistributor.vb --- New()", ex.Message)
         End Try
