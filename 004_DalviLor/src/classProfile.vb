@@ -88,6 +88,7 @@ Public Class classProfile
             AdditionalSystem1 = "" 'Wrinkles
             AdditionalSystem2 = "" 'Texture
             AdditionalSystem3 = "" ' Pores
+            RecommendationScreen = ""
             PlaceOrderItem = ""
             ADPOrder = "" 'No, Yes
             RecordStatus = ""
@@ -183,6 +184,7 @@ Public Class classProfile
 
         Catch ex As Exception
             WriteLog("Location: classProfile.vb --- Add()", ex.Message)
+            Throw
         End Try
     End Sub
 
@@ -585,6 +587,7 @@ Public Class classProfile
 
             Dim dbConnection As New SqlCeConnection("Data Source=" & General.System_db_location)
             dbConnection.Open()
+            Try
 
             ' ScoreType goes into the SQL text as a column name, because a parameter cannot stand
             ' for a column. It must name a column of Weighting, as the four names used in
@@ -619,8 +622,10 @@ Public Class classProfile
                 End While
             End If
 
-            dbConnection.Close()
-            dbConnection.Dispose()
+            Finally
+                dbConnection.Close()
+                dbConnection.Dispose()
+            End Try
             Return ReturnValue
 
         Catch ex As Exception
