@@ -73,8 +73,8 @@ Module fullScreen
 
         ' get the window's rectangle
         Dim r As New RECT
-        ' Only the top edge moves, to y = 26. The height read here is kept, so a window enlarged
-        ' by HideTaskBar keeps its extra 26 pixels.
+        ' The top edge moves to y = 26 and the height shrinks by HHTASKBARHEIGHT, so a window enlarged
+        ' by HideTaskBar returns to its original size.
         GetWindowRect(hwnd, r)
 
         ' get the window's original width
@@ -83,7 +83,7 @@ Module fullScreen
         ' use the SHFullScreen function to show the windows \ taskbar
         SHFullScreen(hwnd, SHFS_SHOWTASKBAR)
         ' resize to the original size
-        SetWindowPos(hwnd, IntPtr.Zero, 0, HHTASKBARHEIGHT, width, height, SWP_NOZORDER)
+        SetWindowPos(hwnd, IntPtr.Zero, 0, HHTASKBARHEIGHT, width, height - HHTASKBARHEIGHT, SWP_NOZORDER)
     End Sub
 
 
