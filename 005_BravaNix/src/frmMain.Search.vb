@@ -117,10 +117,10 @@ Partial Public Class frmMain
         End If
 
         ' The title is rebuilt from the "0021" template each time because Replace finds nothing
-        ' once the placeholders are filled. Here the raw SortKeyString goes in, while the sort
-        ' handlers insert the translated name from codes 0024 to 0028.
+        ' once the placeholders are filled. Here, as in the sort handlers, the translated name
+        ' from codes 0024 to 0028 goes in.
         lblMyProfilesMainTitle.Text = GetLanguage("0021")
-        lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(FieldName)", SortKeyString)
+        lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(FieldName)", TranslatedSortKeyName())
         lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(start)", FormattingDate(DateTimePicker1.Value))
         lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(end)", FormattingDate(DateTimePicker2.Value))
 
@@ -425,14 +425,24 @@ Partial Public Class frmMain
                 LoadChart6()
             End If
 
-            ' The raw SortKeyString goes into the title here, as in SearchRecord, not the
-            ' translated name.
+            ' The translated name of SortKeyString goes into the title here, as in
+            ' SearchRecord.
             lblMyProfilesMainTitle.Text = GetLanguage("0021")
-            lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(FieldName)", SortKeyString)
+            lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(FieldName)", TranslatedSortKeyName())
             lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(start)", FormattingDate(DateTimePicker1.Value))
             lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(end)", FormattingDate(DateTimePicker2.Value))
         End If
     End Sub
+
+    Private Function TranslatedSortKeyName() As String
+        Dim LangCode As String = ""
+        If SortKeyString = "Name" Then LangCode = "0024"
+        If SortKeyString = "Phone" Then LangCode = "0025"
+        If SortKeyString = "Profile Date" Then LangCode = "0026"
+        If SortKeyString = "# Profiles" Then LangCode = "0027"
+        If SortKeyString = "Rating" Then LangCode = "0028"
+        Return GetLanguage(LangCode)
+    End Function
 
     Private Sub cmdShowAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdShowAll.Click
         LoadMyProfilesTab()
