@@ -97,12 +97,12 @@ Partial Public Class frmMain
             ProfileSelector5.ForeColor = Color.Black
             ProfileSelector6.ForeColor = Color.Black
 
-            ProfileSelector1.Image = Image.FromFile(currAppPath & "\ActiveProfile.jpg")
-            ProfileSelector2.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-            ProfileSelector3.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-            ProfileSelector4.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-            ProfileSelector5.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-            ProfileSelector6.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
+            ProfileSelector1.Image = LoadReplacementImage(ProfileSelector1.Image, currAppPath & "\ActiveProfile.jpg")
+            ProfileSelector2.Image = LoadReplacementImage(ProfileSelector2.Image, currAppPath & "\InActiveProfile.jpg")
+            ProfileSelector3.Image = LoadReplacementImage(ProfileSelector3.Image, currAppPath & "\InActiveProfile.jpg")
+            ProfileSelector4.Image = LoadReplacementImage(ProfileSelector4.Image, currAppPath & "\InActiveProfile.jpg")
+            ProfileSelector5.Image = LoadReplacementImage(ProfileSelector5.Image, currAppPath & "\InActiveProfile.jpg")
+            ProfileSelector6.Image = LoadReplacementImage(ProfileSelector6.Image, currAppPath & "\InActiveProfile.jpg")
         Else
             ' With no active profile, the report is left as it was and only a message is
             ' shown.
@@ -187,12 +187,12 @@ Partial Public Class frmMain
             ProfileSelector5.ForeColor = Color.Black
             ProfileSelector6.ForeColor = Color.Black
 
-            ProfileSelector1.Image = Image.FromFile(currAppPath & "\ActiveProfile.jpg")
-            ProfileSelector2.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-            ProfileSelector3.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-            ProfileSelector4.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-            ProfileSelector5.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-            ProfileSelector6.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
+            ProfileSelector1.Image = LoadReplacementImage(ProfileSelector1.Image, currAppPath & "\ActiveProfile.jpg")
+            ProfileSelector2.Image = LoadReplacementImage(ProfileSelector2.Image, currAppPath & "\InActiveProfile.jpg")
+            ProfileSelector3.Image = LoadReplacementImage(ProfileSelector3.Image, currAppPath & "\InActiveProfile.jpg")
+            ProfileSelector4.Image = LoadReplacementImage(ProfileSelector4.Image, currAppPath & "\InActiveProfile.jpg")
+            ProfileSelector5.Image = LoadReplacementImage(ProfileSelector5.Image, currAppPath & "\InActiveProfile.jpg")
+            ProfileSelector6.Image = LoadReplacementImage(ProfileSelector6.Image, currAppPath & "\InActiveProfile.jpg")
         Else
             MessageBox.Show(GetLanguage("0066"), "LanveFen CaldeRo", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
@@ -328,8 +328,8 @@ Partial Public Class frmMain
         GridEX1.SendToBack()
         GridEX2.SendToBack()
         plReports.SendToBack()
-        picListViewButton.Image = Image.FromFile(currAppPath & "\ListViewInactive.jpg")
-        picDetailViewButton.Image = Image.FromFile(currAppPath & "\DetailViewInactive.jpg")
+        picListViewButton.Image = LoadReplacementImage(picListViewButton.Image, currAppPath & "\ListViewInactive.jpg")
+        picDetailViewButton.Image = LoadReplacementImage(picDetailViewButton.Image, currAppPath & "\DetailViewInactive.jpg")
         picExitProfile.Visible = True
         picListViewButton.Visible = False
         picDetailViewButton.Visible = False
@@ -384,12 +384,12 @@ Partial Public Class frmMain
         ProfileSelector4.ForeColor = Color.Black
         ProfileSelector5.ForeColor = Color.Black
         ProfileSelector6.ForeColor = Color.Black
-        ProfileSelector1.Image = Image.FromFile(currAppPath & "\ActiveProfile.jpg")
-        ProfileSelector2.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector3.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector4.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector5.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector6.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector1.Image = LoadReplacementImage(ProfileSelector1.Image, currAppPath & "\ActiveProfile.jpg")
+        ProfileSelector2.Image = LoadReplacementImage(ProfileSelector2.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector3.Image = LoadReplacementImage(ProfileSelector3.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector4.Image = LoadReplacementImage(ProfileSelector4.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector5.Image = LoadReplacementImage(ProfileSelector5.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector6.Image = LoadReplacementImage(ProfileSelector6.Image, currAppPath & "\InActiveProfile.jpg")
     End Sub
 
     ''' <summary>
@@ -433,12 +433,12 @@ Partial Public Class frmMain
         ProfileSelector4.ForeColor = Color.Black
         ProfileSelector5.ForeColor = Color.Black
         ProfileSelector6.ForeColor = Color.Black
-        ProfileSelector1.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector2.Image = Image.FromFile(currAppPath & "\ActiveProfile.jpg")
-        ProfileSelector3.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector4.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector5.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector6.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector1.Image = LoadReplacementImage(ProfileSelector1.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector2.Image = LoadReplacementImage(ProfileSelector2.Image, currAppPath & "\ActiveProfile.jpg")
+        ProfileSelector3.Image = LoadReplacementImage(ProfileSelector3.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector4.Image = LoadReplacementImage(ProfileSelector4.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector5.Image = LoadReplacementImage(ProfileSelector5.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector6.Image = LoadReplacementImage(ProfileSelector6.Image, currAppPath & "\InActiveProfile.jpg")
     End Sub
 
     ''' <summary>
@@ -482,12 +482,12 @@ Partial Public Class frmMain
         ProfileSelector4.ForeColor = Color.Black
         ProfileSelector5.ForeColor = Color.Black
         ProfileSelector6.ForeColor = Color.Black
-        ProfileSelector1.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector2.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector3.Image = Image.FromFile(currAppPath & "\ActiveProfile.jpg")
-        ProfileSelector4.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector5.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        ProfileSelector6.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector1.Image = LoadReplacementImage(ProfileSelector1.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector2.Image = LoadReplacementImage(ProfileSelector2.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector3.Image = LoadReplacementImage(ProfileSelector3.Image, currAppPath & "\ActiveProfile.jpg")
+        ProfileSelector4.Image = LoadReplacementImage(ProfileSelector4.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector5.Image = LoadReplacementImage(ProfileSelector5.Image, currAppPath & "\InActiveProfile.jpg")
+        ProfileSelector6.Image = LoadReplacementImage(ProfileSelector6.Image, currAppPath & "\InActiveProfile.jpg")
     End Sub
 
 End Class

@@ -55,12 +55,12 @@ Partial Public Class frmMain
         Me.ProfileSelector5.ForeColor = Color.Black
         Me.ProfileSelector6.ForeColor = Color.Black
 
-        Me.ProfileSelector1.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector2.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector3.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector4.Image = Image.FromFile(currAppPath & "\ActiveProfile.jpg")
-        Me.ProfileSelector5.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector6.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector1.Image = LoadReplacementImage(Me.ProfileSelector1.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector2.Image = LoadReplacementImage(Me.ProfileSelector2.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector3.Image = LoadReplacementImage(Me.ProfileSelector3.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector4.Image = LoadReplacementImage(Me.ProfileSelector4.Image, currAppPath & "\ActiveProfile.jpg")
+        Me.ProfileSelector5.Image = LoadReplacementImage(Me.ProfileSelector5.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector6.Image = LoadReplacementImage(Me.ProfileSelector6.Image, currAppPath & "\InActiveProfile.jpg")
     End Sub
 
     ''' <summary>
@@ -104,12 +104,12 @@ Partial Public Class frmMain
         Me.ProfileSelector5.ForeColor = Color.White
         Me.ProfileSelector6.ForeColor = Color.Black
 
-        Me.ProfileSelector1.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector2.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector3.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector4.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector5.Image = Image.FromFile(currAppPath & "\ActiveProfile.jpg")
-        Me.ProfileSelector6.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector1.Image = LoadReplacementImage(Me.ProfileSelector1.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector2.Image = LoadReplacementImage(Me.ProfileSelector2.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector3.Image = LoadReplacementImage(Me.ProfileSelector3.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector4.Image = LoadReplacementImage(Me.ProfileSelector4.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector5.Image = LoadReplacementImage(Me.ProfileSelector5.Image, currAppPath & "\ActiveProfile.jpg")
+        Me.ProfileSelector6.Image = LoadReplacementImage(Me.ProfileSelector6.Image, currAppPath & "\InActiveProfile.jpg")
     End Sub
 
     ''' <summary>
@@ -153,12 +153,12 @@ Partial Public Class frmMain
         Me.ProfileSelector5.ForeColor = Color.Black
         Me.ProfileSelector6.ForeColor = Color.White
 
-        Me.ProfileSelector1.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector2.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector3.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector4.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector5.Image = Image.FromFile(currAppPath & "\InActiveProfile.jpg")
-        Me.ProfileSelector6.Image = Image.FromFile(currAppPath & "\ActiveProfile.jpg")
+        Me.ProfileSelector1.Image = LoadReplacementImage(Me.ProfileSelector1.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector2.Image = LoadReplacementImage(Me.ProfileSelector2.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector3.Image = LoadReplacementImage(Me.ProfileSelector3.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector4.Image = LoadReplacementImage(Me.ProfileSelector4.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector5.Image = LoadReplacementImage(Me.ProfileSelector5.Image, currAppPath & "\InActiveProfile.jpg")
+        Me.ProfileSelector6.Image = LoadReplacementImage(Me.ProfileSelector6.Image, currAppPath & "\ActiveProfile.jpg")
     End Sub
 
     ''' <summary>
@@ -209,8 +209,8 @@ Partial Public Class frmMain
         Next
         Me.GridEX1.Update()
 
-        Me.picListViewButton.Image = Image.FromFile(currAppPath & "\ListViewActive.jpg")
-        Me.picDetailViewButton.Image = Image.FromFile(currAppPath & "\DetailViewInactive.jpg")
+        Me.picListViewButton.Image = LoadReplacementImage(Me.picListViewButton.Image, currAppPath & "\ListViewActive.jpg")
+        Me.picDetailViewButton.Image = LoadReplacementImage(Me.picDetailViewButton.Image, currAppPath & "\DetailViewInactive.jpg")
 
         Me.GridEX1.BringToFront()
         Me.GridEX2.SendToBack()
@@ -285,8 +285,8 @@ Partial Public Class frmMain
         Next
         Me.GridEX2.Update()
 
-        Me.picListViewButton.Image = Image.FromFile(currAppPath & "\ListViewInactive.jpg")
-        Me.picDetailViewButton.Image = Image.FromFile(currAppPath & "\DetailViewActive.jpg")
+        Me.picListViewButton.Image = LoadReplacementImage(Me.picListViewButton.Image, currAppPath & "\ListViewInactive.jpg")
+        Me.picDetailViewButton.Image = LoadReplacementImage(Me.picDetailViewButton.Image, currAppPath & "\DetailViewActive.jpg")
         Me.GridEX1.SendToBack()
         Me.GridEX2.BringToFront()
         MyProfilesView = "Detail"
@@ -343,8 +343,8 @@ Partial Public Class frmMain
 
         If LastViewStatus = "List" Then
             'switch listview
-            Me.picListViewButton.Image = Image.FromFile(currAppPath & "\ListViewActive.jpg")
-            Me.picDetailViewButton.Image = Image.FromFile(currAppPath & "\DetailViewInactive.jpg")
+            Me.picListViewButton.Image = LoadReplacementImage(Me.picListViewButton.Image, currAppPath & "\ListViewActive.jpg")
+            Me.picDetailViewButton.Image = LoadReplacementImage(Me.picDetailViewButton.Image, currAppPath & "\DetailViewInactive.jpg")
 
             Me.GridEX1.BringToFront()
             Me.GridEX2.SendToBack()
@@ -380,8 +380,8 @@ Partial Public Class frmMain
             End If
         Else
             'switch Detailview
-            Me.picListViewButton.Image = Image.FromFile(currAppPath & "\ListViewInactive.jpg")
-            Me.picDetailViewButton.Image = Image.FromFile(currAppPath & "\DetailViewActive.jpg")
+            Me.picListViewButton.Image = LoadReplacementImage(Me.picListViewButton.Image, currAppPath & "\ListViewInactive.jpg")
+            Me.picDetailViewButton.Image = LoadReplacementImage(Me.picDetailViewButton.Image, currAppPath & "\DetailViewActive.jpg")
             Me.GridEX1.SendToBack()
             Me.GridEX2.BringToFront()
             MyProfilesView = "Detail"
@@ -509,4 +509,13 @@ Partial Public Class frmMain
         ' printed.
         Call ReloadHome()
     End Sub
+
+    ''' <summary>
+    ''' Loads an image from a file and disposes the image it replaces.
+    ''' </summary>
+    Private Function LoadReplacementImage(ByVal oldImage As Image, ByVal fileName As String) As Image
+        Dim newImage As Image = Image.FromFile(fileName)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
+        Return newImage
+    End Function
 End Class
