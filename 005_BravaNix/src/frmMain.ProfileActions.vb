@@ -68,22 +68,24 @@ Partial Public Class frmMain
                         Dim CustomerID As Integer = GridEX2.GetRow(i).Cells(1).Value
                         Dim CustomerUUIDView As New DataView(Me.Profile_ds.Profile)
                         CustomerUUIDView.RowFilter = "UUID = '" & UUIDValue & "' And CustomerID = '" & CustomerID & "' And RecordStatus <> 'Inactive' And RecordStatus <> 'Delete'"
-                        CustomerUUIDView.Sort = "CreateDateTime DESC"
-                        Dim ProfileID As Integer = CustomerUUIDView.Item(0)("ProfileID")
-                        Dim CustomerName As String = Me.Customer_ds.Customer.FindByUUIDID(UUIDValue, CustomerID).Name
-                        CreatePDF(UUIDValue, CustomerID, ProfileID, CustomerName)
+                        If CustomerUUIDView.Count > 0 Then
+                            CustomerUUIDView.Sort = "CreateDateTime DESC"
+                            Dim ProfileID As Integer = CustomerUUIDView.Item(0)("ProfileID")
+                            Dim CustomerName As String = Me.Customer_ds.Customer.FindByUUIDID(UUIDValue, CustomerID).Name
+                            CreatePDF(UUIDValue, CustomerID, ProfileID, CustomerName)
 
-                        Dim strFileName As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) + "\CaldeRo\" + CustomerName + ".jpg"
-                        Dim strProfileEmail As String = Me.Customer_ds.Customer.FindByUUIDID(UUIDValue, CustomerID).Email
-                        Dim SMTPServer As String = "EmailDemo@emaildemo.com"
-                        Dim FromAddress As String = "EmailDemo@emaildemo.com"
-                        Dim Subject As String = "LanveFen CaldeRo Skin Analyzer"
-                        Dim strText As String = ""
-                        Dim strCC As String = ""
+                            Dim strFileName As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) + "\CaldeRo\" + CustomerName + ".jpg"
+                            Dim strProfileEmail As String = Me.Customer_ds.Customer.FindByUUIDID(UUIDValue, CustomerID).Email
+                            Dim SMTPServer As String = "EmailDemo@emaildemo.com"
+                            Dim FromAddress As String = "EmailDemo@emaildemo.com"
+                            Dim Subject As String = "LanveFen CaldeRo Skin Analyzer"
+                            Dim strText As String = ""
+                            Dim strCC As String = ""
 
-                        Email(strProfileEmail, SMTPServer, FromAddress, Subject, strFileName, strText, strCC)
+                            Email(strProfileEmail, SMTPServer, FromAddress, Subject, strFileName, strText, strCC)
 
-                        TargetProfileCount = TargetProfileCount + 1
+                            TargetProfileCount = TargetProfileCount + 1
+                        End If
                     End If
                 Next
                 If FirstProfile = True Then
@@ -264,12 +266,14 @@ Partial Public Class frmMain
                         Dim CustomerID As Integer = GridEX2.GetRow(i).Cells(1).Value
                         Dim CustomerUUIDView As New DataView(Me.Profile_ds.Profile)
                         CustomerUUIDView.RowFilter = "UUID = '" & UUIDValue & "' And CustomerID = '" & CustomerID & "' And RecordStatus <> 'Inactive' And RecordStatus <> 'Delete'"
-                        CustomerUUIDView.Sort = "CreateDateTime DESC"
-                        Dim ProfileID As Integer = CustomerUUIDView.Item(0)("ProfileID")
-                        Dim CustomerName As String = Me.Customer_ds.Customer.FindByUUIDID(UUIDValue, CustomerID).Name
-                        CreatePDF(UUIDValue, CustomerID, ProfileID, CustomerName)
-                        Dim strFileName As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\CaldeRo\"
-                        TargetProfileCount = TargetProfileCount + 1
+                        If CustomerUUIDView.Count > 0 Then
+                            CustomerUUIDView.Sort = "CreateDateTime DESC"
+                            Dim ProfileID As Integer = CustomerUUIDView.Item(0)("ProfileID")
+                            Dim CustomerName As String = Me.Customer_ds.Customer.FindByUUIDID(UUIDValue, CustomerID).Name
+                            CreatePDF(UUIDValue, CustomerID, ProfileID, CustomerName)
+                            Dim strFileName As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\CaldeRo\"
+                            TargetProfileCount = TargetProfileCount + 1
+                        End If
 
                     End If
                 Next
