@@ -31,7 +31,7 @@ Partial Public Class frmMain
 			Dim CustID, ProID As Integer
 			CustID = 0 : ProID = 0
 			Dim NewCurCustID As Integer = CurCustID
-			Dim NewCurProID As Integer = CurProID
+			Dim NewCurProID As Integer = OldDistCurProID
 			Dim CanResig As Boolean = True
 			' Both device counters at zero means nothing was created on the device, so nothing
 			' is renumbered.
@@ -61,12 +61,14 @@ Partial Public Class frmMain
                        ClosePPCDBConnection()
 
                        'rename old folder names
+                       Dim KeepOldFolder As Boolean = False
 					Try
                            ' The new folder must exist before the photo can be moved into it. A
-                           ' failed move is only logged.
+                           ' failed move is logged and the old folder is kept.
                            my_rapi.CreateDeviceDirectory(PPC_DataFilePath & "\" & CustID.ToString)
                            my_rapi.MoveDeviceFile(PPC_DataFilePath & "\" & OldCustID.ToString & "\Photo.bmp", PPC_DataFilePath & "\" & CustID.ToString & "\" & "Photo.bmp")
                        Catch ex As Exception
+                           KeepOldFolder = True
                            General.Log("Location: ResignPPCID() - Fail to move customer photo", ex.Message)
                        End Try
                        For k As Integer = 0 To TableProfile.Rows.Count - 1
@@ -86,11 +88,15 @@ Partial Public Class frmMain
                                'rename old folder names 
                                Try
                                    ' Profile images move into the new customer folder before the
-                                   ' old profile folder is removed recursively.
+                                   ' old profile folder is removed recursively, only when all moved.
                                    My_rapi.CreateDeviceDirectory(PPC_DataFilePath & "\" & CustID.ToString & "\" & ProID.ToString)
-                                   MoveResigedProfile(PPC_DataFilePath & "\" & OldCustID.ToString & "\" & OldProID.ToString, PPC_DataFilePath & "\" & CustID.ToString & "\" & ProID.ToString)
-                                   My_rapi.RemoveDeviceDirectory(PPC_DataFilePath & "\" & OldCustID.ToString & "\" & OldProID.ToString, True)
+                                   If MoveResigedProfile(PPC_DataFilePath & "\" & OldCustID.ToString & "\" & OldProID.ToString, PPC_DataFilePath & "\" & CustID.ToString & "\" & ProID.ToString) Then
+                                       My_rapi.RemoveDeviceDirectory(PPC_DataFilePath & "\" & OldCustID.ToString & "\" & OldProID.ToString, True)
+                                   Else
+                                       KeepOldFolder = True
+                                   End If
                                Catch ex As Exception
+                                   KeepOldFolder = True
                                    General.Log("Location: ResignPPCID() - Can not remove customer profile file", ex.Message)
                                End Try
                                ' Profile IDs run across all customers, not per customer. The last
@@ -102,7 +108,9 @@ Partial Public Class frmMain
 					Try
                            ' Removed only after all its profile folders are moved, because a
                            ' recursive remove would delete them too.
-                           My_rapi.RemoveDeviceDirectory(PPC_DataFilePath & "\" & OldCustID.ToString, True)
+                           If Not KeepOldFolder Then
+                               My_rapi.RemoveDeviceDirectory(PPC_DataFilePath & "\" & OldCustID.ToString, True)
+                           End If
 					Catch ex As Exception
 						General.Log("Location: ResignPPCID() - Can not remove customer files", ex.Message)
 					End Try
@@ -111,7 +119,7 @@ Partial Public Class frmMain
 				Next
 				'update the distributor
 				RowDist("CurrentCustomerID") = NewCurCustID
-				' If no profile was renumbered, CurrentProfileID keeps the device's own value.
+				' If no profile was renumbered, CurrentProfileID takes the desktop's value.
 				RowDist("CurrentProfileID") = NewCurProID
                    ConnectToPPCDB()
                    SQL = "UPDATE Distributor SET CurrentCustomerID = " & NewCurCustID & ", CurrentProfileID = " & NewCurProID
@@ -165,14 +173,18 @@ Partial Public Class frmMain
                            Cmd = New SqlCeCommand(SQL, PPC_DB_Conn)
                            Cmd.CommandType = CommandType.Text
                            Cmd.ExecuteNonQuery()
-                           ' The folder creation and photo copy below have no Try of their own,
-                           ' so a failed copy ends the whole sync in the outer catch. An existing
+                           ' The folder creation and photo copy below have a Try of their own,
+                           ' so a failed copy is logged and the sync goes on. An existing
                            ' device photo is overwritten.
                            ClosePPCDBConnection()
-                           'create folder for customer in PPC
-                           My_rapi.CreateDeviceDirectory(PPC_DataFilePath & "\" & RowCustomer("ID").ToString)
-                           'Copy photo to customer folder
-                           My_rapi.CopyFileToDevice(General.DataFilePath & "\" & RowDist("UUID") & "\" & RowCustomer("ID").ToString & "\Photo.bmp", PPC_DataFilePath & "\" & RowCustomer("ID").ToString & "\" & "Photo.bmp", True)
+                           Try
+                               'create folder for customer in PPC
+                               My_rapi.CreateDeviceDirectory(PPC_DataFilePath & "\" & RowCustomer("ID").ToString)
+                               'Copy photo to customer folder
+                               My_rapi.CopyFileToDevice(General.DataFilePath & "\" & RowDist("UUID") & "\" & RowCustomer("ID").ToString & "\Photo.bmp", PPC_DataFilePath & "\" & RowCustomer("ID").ToString & "\" & "Photo.bmp", True)
+                           Catch ex As Exception
+                               General.Log("Location: ResignPPCID() - Can not copy customer photo", ex.Message)
+                           End Try
 
                            'get profile for customer
                            For j As Integer = 0 To Profile_ds.Profile.Rows.Count - 1
@@ -238,6 +250,7 @@ Partial Public Class frmMain
 			Return True
 		Catch ex As Exception
 			General.Log("Location: ResignPPCID()", ex.Message)
+			ClosePPCDBConnection()
 			Return False
 		End Try
 	End Function
@@ -262,6 +275,7 @@ Partial Public Class frmMain
            ' Counts successful moves among the first six files, the discoloration images and
            ' graphs.
            Dim flg As Integer = 0
+           Dim AllMoved As Boolean = True
            For i As Integer = 0 To Len - 1
                ' Each file is tried on its own, so a missing one does not stop the rest from
                ' moving.
@@ -271,6 +285,7 @@ Partial Public Class frmMain
                        flg += 1
                    End If
                Catch ex As Exception
+                   If my_rapi.DeviceFileExists(SrcPath & "\" & FileName(i)) Then AllMoved = False
                    ' Each failure among the six later files is logged. Among the first six, only
                    ' a failure at the last one is logged, and only when the earlier successes are
                    ' not exactly two.
@@ -281,5 +296,6 @@ Partial Public Class frmMain
                    End If
                End Try
            Next
+           Return AllMoved
        End Function
    End Class
