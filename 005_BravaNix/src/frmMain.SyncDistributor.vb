@@ -166,18 +166,20 @@ Partial Public Class frmMain
 
                 cn.ConnectionString = General.dbConnStr
                 cn.Open()
-
-                da = New System.Data.OleDb.OleDbDataAdapter()
-                ' Merges run in MergeOrder. If A merges into B and B later merges into C, A's
-                ' profiles end up under C.
-                strSQL = "SELECT * FROM MergeTable WHERE UUID = ? Order By MergeOrder"
-                da.SelectCommand = New System.Data.OleDb.OleDbCommand(strSQL, cn)
-                ' Needs at least one Distributor row in the dataset. Otherwise the error is caught
-                ' below and the method returns False.
-                da.SelectCommand.Parameters.AddWithValue("@UUID", CaldeRoPPC_ds.Tables("Distributor").Rows(0)("UUID"))
-                da.Fill(ds, "MergeTable")
-                cn.Close()
-                cn.Dispose()
+                Try
+                    da = New System.Data.OleDb.OleDbDataAdapter()
+                    ' Merges run in MergeOrder. If A merges into B and B later merges into C, A's
+                    ' profiles end up under C.
+                    strSQL = "SELECT * FROM MergeTable WHERE UUID = ? Order By MergeOrder"
+                    da.SelectCommand = New System.Data.OleDb.OleDbCommand(strSQL, cn)
+                    ' Needs at least one Distributor row in the dataset. Otherwise the error is caught
+                    ' below and the method returns False.
+                    da.SelectCommand.Parameters.AddWithValue("@UUID", CaldeRoPPC_ds.Tables("Distributor").Rows(0)("UUID"))
+                    da.Fill(ds, "MergeTable")
+                Finally
+                    cn.Close()
+                    cn.Dispose()
+                End Try
             Catch ex As Exception
                 General.Log("Location: MergedCustomer() - Read MergeTable into dataset fail", ex.Message)
                 Return False
@@ -231,6 +233,7 @@ Partial Public Class frmMain
                                     ClosePPCDBConnection()
 
                                 Catch ex As Exception
+                                    ClosePPCDBConnection()
                                     General.Log("Location: MergedCustomer() - Can not update profile", ex.Message)
                                     Return False
                                 End Try
@@ -277,17 +280,19 @@ Partial Public Class frmMain
 
                     cn.ConnectionString = General.dbConnStr
                     cn.Open()
+                    Try
+                        da = New System.Data.OleDb.OleDbDataAdapter()
+                        ' Matches on MergeOrder only, so every MergeTable row with this value is
+                        ' removed, whatever its UUID.
+                        sqlstr = "Delete FROM MergeTable WHERE MergeOrder = ?"
 
-                    da = New System.Data.OleDb.OleDbDataAdapter()
-                    ' Matches on MergeOrder only, so every MergeTable row with this value is
-                    ' removed, whatever its UUID.
-                    sqlstr = "Delete FROM MergeTable WHERE MergeOrder = ?"
-
-                    da.DeleteCommand = New System.Data.OleDb.OleDbCommand(sqlstr, cn)
-                    da.DeleteCommand.Parameters.AddWithValue("@MergeOrder", Merge_dr("MergeOrder"))
-                    da.DeleteCommand.ExecuteNonQuery()
-                    cn.Close()
-                    cn.Dispose()
+                        da.DeleteCommand = New System.Data.OleDb.OleDbCommand(sqlstr, cn)
+                        da.DeleteCommand.Parameters.AddWithValue("@MergeOrder", Merge_dr("MergeOrder"))
+                        da.DeleteCommand.ExecuteNonQuery()
+                    Finally
+                        cn.Close()
+                        cn.Dispose()
+                    End Try
 
 
                 Catch ex As Exception
@@ -312,8 +317,8 @@ Partial Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' Moves a profile's known image files on the device. Errors are logged and not rethrown, so
-    ''' the caller goes on to update the database.
+    ''' Moves a profile's known image files on the device. Errors are logged and rethrown, so
+    ''' the caller stops before updating the database.
     ''' </summary>
     Private Sub MovePPCProfileImage(ByVal srcCustomerID As Integer, ByVal srcProfileID As Integer, _
                                     ByVal desCustomerID As Integer, ByVal desProfileID As Integer)
@@ -351,11 +356,14 @@ Partial Public Class frmMain
             MyFileName(11) = "textureGraph.bmp"
             DistributorImageIndex = 0
             For i = 0 To n - 1
-                MovePPCFile(src_prfle_path & "\" & MyFileName(i), des_prfle_path & "\" & MyFileName(i), i, DistributorImageIndex)
+                If Not MovePPCFile(src_prfle_path & "\" & MyFileName(i), des_prfle_path & "\" & MyFileName(i), i, DistributorImageIndex) Then
+                    Throw New IOException("Profile image could not be moved: " & MyFileName(i))
+                End If
             Next
 
         Catch ex As Exception
             General.Log("frmMain.vb - CopyDataFiles()" & " Description: " & "Copy file from pocket pc", ex.Message)
+            Throw
         End Try
 
 
