@@ -261,14 +261,22 @@ Partial Public Class frmMain
                     Dim photoDesktopFilePath As String = General.DataFilePath & "\" & dis_UUID & "\" & Customer_dr("ID").ToString & "\Photo.bmp"
                     Dim photoTempFilePath As String = General.DataFilePath & "\" & dis_UUID & "\" & Customer_dr("ID").ToString & "\Photo2.bmp"
 
-                    ' The old device photo is removed before the new copy is written.
-                    If my_rapi.DeviceFileExists(photoPPCFilePath) Then my_rapi.DeleteDeviceFile(photoPPCFilePath)
-
                     ' File.Copy without overwrite throws if Photo2.bmp is left over from an
                     ' earlier run. The photo is then not pushed and only a log entry is written.
                     IO.File.Copy(photoDesktopFilePath, photoTempFilePath)
-                    my_rapi.CopyFileToDevice(photoTempFilePath, photoPPCFilePath, True)
-                    IO.File.Delete(photoTempFilePath)
+
+                    Try
+
+                        ' The old device photo is removed before the new copy is written.
+                        If my_rapi.DeviceFileExists(photoPPCFilePath) Then my_rapi.DeleteDeviceFile(photoPPCFilePath)
+
+                        my_rapi.CopyFileToDevice(photoTempFilePath, photoPPCFilePath, True)
+
+                    Finally
+
+                        IO.File.Delete(photoTempFilePath)
+
+                    End Try
 
                 End If
 
