@@ -100,7 +100,7 @@ Partial Public Class frmMain
             tmpRow = tmpDS.Image.NewImageRow()
 
             Dim ds As DataSet = New DataSet
-            Dim myConnection As OleDbConnection = New OleDbConnection
+            Using myConnection As OleDbConnection = New OleDbConnection
 
             myConnection.ConnectionString = "Provider = Microsoft.Jet.OLEDB.4.0 ; Data Source = " + General.currAppPath + "\caldero.mdb"
             myConnection.Open()
@@ -124,6 +124,7 @@ Partial Public Class frmMain
             adapter.SelectCommand.Parameters.Add("UUID", thisUUID)
             adapter.Fill(ds, "Profile")
             myConnection.Close()
+            End Using
 
             ' Each query must return at least one row. Otherwise Rows(0) throws, the outer handler
             ' logs it, and nothing is drawn, printed or marked.
@@ -294,61 +295,59 @@ Partial Public Class frmMain
             ' visible. For example, outline 5,5,630,130 and fill 6,6,629,129.
             Dim bitmap1 As Bitmap = New Bitmap(640, 970)
             Dim oGraphic As Graphics = Graphics.FromImage(bitmap1)
-            Dim LightBlue As Color = Color.LightBlue
-            Dim LightWhite As Color = Color.White
             Dim rectF1 As New Rectangle(0, 0, 640, 970)
-            oGraphic.FillRectangle(New SolidBrush(LightWhite), rectF1)
+            oGraphic.FillRectangle(System.Drawing.Brushes.White, rectF1)
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 5, 630, 130)
-            oGraphic.FillRectangle(New SolidBrush(LightBlue), New Rectangle(6, 6, 629, 129))
+            oGraphic.FillRectangle(System.Drawing.Brushes.LightBlue, New Rectangle(6, 6, 629, 129))
             'Photo
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 10, 10, 170, 120)
-            oGraphic.DrawImage(New Bitmap(customerPhotoDir), 11, 11, 169, 119)
+            DrawImageFromFile(oGraphic, customerPhotoDir, 11, 11, 169, 119)
 
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 185, 10, 445, 120)
-            oGraphic.FillRectangle(New SolidBrush(LightWhite), New Rectangle(186, 11, 444, 119))
+            oGraphic.FillRectangle(System.Drawing.Brushes.White, New Rectangle(186, 11, 444, 119))
             'Logo
-            oGraphic.DrawImage(New Bitmap(General.currAppPath + "\report_logo.bmp"), 195, 20, 420, 50)
+            DrawImageFromFile(oGraphic, General.currAppPath + "\report_logo.bmp", 195, 20, 420, 50)
 
             'Customer Name            
-            oGraphic.DrawString(tmpRow.CustomerName, MyFont, New SolidBrush(Color.Gray), 200, 80)
+            oGraphic.DrawString(tmpRow.CustomerName, MyFont, System.Drawing.Brushes.Gray, 200, 80)
 
             Dim drawFormat As New StringFormat
             drawFormat.Alignment = StringAlignment.Center
 
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 140, 310, 20)
-            oGraphic.FillRectangle(New SolidBrush(LightBlue), New Rectangle(6, 141, 309, 19))
+            oGraphic.FillRectangle(System.Drawing.Brushes.LightBlue, New Rectangle(6, 141, 309, 19))
             ' The header text is centred on x = 158, near the middle of the 5–315 box. The
             ' right-hand panels use 481 for the 325–635 box.
-            oGraphic.DrawString(tmpRow.LabelText1, MyFont2, New SolidBrush(Color.DarkBlue), 158, 142, drawFormat)
+            oGraphic.DrawString(tmpRow.LabelText1, MyFont2, System.Drawing.Brushes.DarkBlue, 158, 142, drawFormat)
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 160, 310, 250)
 
             Dim textureImage As String = thisCustomerPhotoPath + "\" & thisProfileRow("ProfileID") & "\" & "textureGraph.bmp"
-            oGraphic.DrawImage(New Bitmap(textureImage), 6, 161, 309, 249)
+            DrawImageFromFile(oGraphic, textureImage, 6, 161, 309, 249)
 
             'Discoloration Percentile            
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 325, 140, 310, 20)
-            oGraphic.FillRectangle(New SolidBrush(LightBlue), New Rectangle(326, 141, 309, 19))
-            oGraphic.DrawString(tmpRow.LabelText2, MyFont2, New SolidBrush(Color.DarkBlue), 481, 142, drawFormat)
+            oGraphic.FillRectangle(System.Drawing.Brushes.LightBlue, New Rectangle(326, 141, 309, 19))
+            oGraphic.DrawString(tmpRow.LabelText2, MyFont2, System.Drawing.Brushes.DarkBlue, 481, 142, drawFormat)
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 325, 160, 310, 250)
 
             Dim discImage As String = thisCustomerPhotoPath + "\" & thisProfileRow("ProfileID") & "\" & imageName
-            oGraphic.DrawImage(New Bitmap(discImage), 326, 161, 309, 249)
+            DrawImageFromFile(oGraphic, discImage, 326, 161, 309, 249)
 
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 415, 310, 20)
-            oGraphic.FillRectangle(New SolidBrush(LightBlue), New Rectangle(6, 416, 309, 19))
-            oGraphic.DrawString(tmpRow.LabelText3, MyFont2, New SolidBrush(Color.DarkBlue), 158, 417, drawFormat)
+            oGraphic.FillRectangle(System.Drawing.Brushes.LightBlue, New Rectangle(6, 416, 309, 19))
+            oGraphic.DrawString(tmpRow.LabelText3, MyFont2, System.Drawing.Brushes.DarkBlue, 158, 417, drawFormat)
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 435, 310, 250)
 
             Dim wrinklesImage As String = thisCustomerPhotoPath + "\" & thisProfileRow("ProfileID") & "\" & "wrinkleGraph.bmp"
-            oGraphic.DrawImage(New Bitmap(wrinklesImage), 6, 436, 309, 249)
+            DrawImageFromFile(oGraphic, wrinklesImage, 6, 436, 309, 249)
 
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 325, 415, 310, 20)
-            oGraphic.FillRectangle(New SolidBrush(LightBlue), New Rectangle(326, 416, 309, 19))
-            oGraphic.DrawString(tmpRow.LabelText4, MyFont2, New SolidBrush(Color.DarkBlue), 481, 417, drawFormat)
+            oGraphic.FillRectangle(System.Drawing.Brushes.LightBlue, New Rectangle(326, 416, 309, 19))
+            oGraphic.DrawString(tmpRow.LabelText4, MyFont2, System.Drawing.Brushes.DarkBlue, 481, 417, drawFormat)
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 325, 435, 310, 250)
 
             Dim poresImage As String = thisCustomerPhotoPath + "\" & thisProfileRow("ProfileID") & "\" & "PoresGraph.bmp"
-            oGraphic.DrawImage(New Bitmap(poresImage), 326, 436, 309, 249)
+            DrawImageFromFile(oGraphic, poresImage, 326, 436, 309, 249)
 
             Dim leftDrawFormat As New StringFormat
             leftDrawFormat.Alignment = StringAlignment.Near
@@ -361,41 +360,45 @@ Partial Public Class frmMain
             'Distributor Information            
             'Dis_Name
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 690, 630, 20)
-            oGraphic.FillRectangle(New SolidBrush(LightBlue), New Rectangle(6, 691, 629, 19))
-            oGraphic.DrawString(tmpRow.LabelText5, MyFont3, New SolidBrush(Color.DarkBlue), 5, 692, leftDrawFormat)
+            oGraphic.FillRectangle(System.Drawing.Brushes.LightBlue, New Rectangle(6, 691, 629, 19))
+            oGraphic.DrawString(tmpRow.LabelText5, MyFont3, System.Drawing.Brushes.DarkBlue, 5, 692, leftDrawFormat)
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 710, 630, 110)
 
-            oGraphic.DrawString(tmpRow.LabelText6, MyFont2, New SolidBrush(Color.DarkBlue), New RectangleF(6, 720, 150, 20), centerDrawFormat)
-            oGraphic.DrawString(tmpRow.Dis_Name, MyFont4, New SolidBrush(Color.DarkBlue), New RectangleF(157, 720, 200, 20), leftDrawFormat)
+            oGraphic.DrawString(tmpRow.LabelText6, MyFont2, System.Drawing.Brushes.DarkBlue, New RectangleF(6, 720, 150, 20), centerDrawFormat)
+            oGraphic.DrawString(tmpRow.Dis_Name, MyFont4, System.Drawing.Brushes.DarkBlue, New RectangleF(157, 720, 200, 20), leftDrawFormat)
 
-            oGraphic.DrawString(tmpRow.LabelText7, MyFont2, New SolidBrush(Color.DarkBlue), New RectangleF(6, 745, 150, 20), centerDrawFormat)
-            oGraphic.DrawString(tmpRow.Dis_ID, MyFont4, New SolidBrush(Color.DarkBlue), New RectangleF(157, 745, 200, 20), leftDrawFormat)
+            oGraphic.DrawString(tmpRow.LabelText7, MyFont2, System.Drawing.Brushes.DarkBlue, New RectangleF(6, 745, 150, 20), centerDrawFormat)
+            oGraphic.DrawString(tmpRow.Dis_ID, MyFont4, System.Drawing.Brushes.DarkBlue, New RectangleF(157, 745, 200, 20), leftDrawFormat)
 
-            oGraphic.DrawString(tmpRow.LabelText8, MyFont2, New SolidBrush(Color.DarkBlue), New RectangleF(6, 770, 150, 20), centerDrawFormat)
-            oGraphic.DrawString(tmpRow.Dis_GWP, MyFont4, New SolidBrush(Color.DarkBlue), New RectangleF(157, 770, 450, 20), leftDrawFormat)
+            oGraphic.DrawString(tmpRow.LabelText8, MyFont2, System.Drawing.Brushes.DarkBlue, New RectangleF(6, 770, 150, 20), centerDrawFormat)
+            oGraphic.DrawString(tmpRow.Dis_GWP, MyFont4, System.Drawing.Brushes.DarkBlue, New RectangleF(157, 770, 450, 20), leftDrawFormat)
 
-            oGraphic.DrawString(tmpRow.LabelText9, MyFont2, New SolidBrush(Color.DarkBlue), New RectangleF(6, 795, 150, 20), centerDrawFormat)
-            oGraphic.DrawString(tmpRow.Dis_Email, MyFont4, New SolidBrush(Color.DarkBlue), New RectangleF(157, 795, 450, 20), leftDrawFormat)
+            oGraphic.DrawString(tmpRow.LabelText9, MyFont2, System.Drawing.Brushes.DarkBlue, New RectangleF(6, 795, 150, 20), centerDrawFormat)
+            oGraphic.DrawString(tmpRow.Dis_Email, MyFont4, System.Drawing.Brushes.DarkBlue, New RectangleF(157, 795, 450, 20), leftDrawFormat)
 
             ' The phone and date rows form a second column starting at x = 358. Their labels are
             ' right-aligned in a 100-wide box, and the values start at x = 459.
-            oGraphic.DrawString(tmpRow.LabelText10, MyFont2, New SolidBrush(Color.DarkBlue), New RectangleF(358, 720, 100, 20), centerDrawFormat)
-            oGraphic.DrawString(tmpRow.Dis_Phone, MyFont4, New SolidBrush(Color.DarkBlue), New RectangleF(459, 720, 200, 20), leftDrawFormat)
+            oGraphic.DrawString(tmpRow.LabelText10, MyFont2, System.Drawing.Brushes.DarkBlue, New RectangleF(358, 720, 100, 20), centerDrawFormat)
+            oGraphic.DrawString(tmpRow.Dis_Phone, MyFont4, System.Drawing.Brushes.DarkBlue, New RectangleF(459, 720, 200, 20), leftDrawFormat)
 
-            oGraphic.DrawString(tmpRow.LabelText11, MyFont2, New SolidBrush(Color.DarkBlue), New RectangleF(358, 745, 100, 20), centerDrawFormat)
-            oGraphic.DrawString(tmpRow.AnalysisDate, MyFont4, New SolidBrush(Color.DarkBlue), New RectangleF(459, 745, 200, 20), leftDrawFormat)
+            oGraphic.DrawString(tmpRow.LabelText11, MyFont2, System.Drawing.Brushes.DarkBlue, New RectangleF(358, 745, 100, 20), centerDrawFormat)
+            oGraphic.DrawString(tmpRow.AnalysisDate, MyFont4, System.Drawing.Brushes.DarkBlue, New RectangleF(459, 745, 200, 20), leftDrawFormat)
 
             'Analyst Notes
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 825, 630, 20)
-            oGraphic.FillRectangle(New SolidBrush(LightBlue), New Rectangle(6, 826, 629, 19))
-            oGraphic.DrawString(tmpRow.LabelText14, MyFont3, New SolidBrush(Color.DarkBlue), 5, 827, leftDrawFormat)
+            oGraphic.FillRectangle(System.Drawing.Brushes.LightBlue, New Rectangle(6, 826, 629, 19))
+            oGraphic.DrawString(tmpRow.LabelText14, MyFont3, System.Drawing.Brushes.DarkBlue, 5, 827, leftDrawFormat)
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 845, 630, 110)
 
             ' Anything drawn past the bitmap's bottom edge at y = 970 is not kept in the image.
-            oGraphic.DrawString(tmpRow.Notes, MyFont4, New SolidBrush(Color.DarkBlue), New RectangleF(6, 846, 629, 1190), leftDrawFormat)
+            oGraphic.DrawString(tmpRow.Notes, MyFont4, System.Drawing.Brushes.DarkBlue, New RectangleF(6, 846, 629, 1190), leftDrawFormat)
 
             ' Drawing must be finished before the bitmap is saved.
             oGraphic.Dispose()
+            MyFont.Dispose()
+            MyFont2.Dispose()
+            MyFont3.Dispose()
+            MyFont4.Dispose()
 
             bitmap1.Save(JPGImagePath, System.Drawing.Imaging.ImageFormat.Jpeg)
             bitmap1.Dispose()
@@ -410,7 +413,7 @@ Partial Public Class frmMain
             pd.Print()
 
             'Update profile print status
-            Dim thisconnection As OleDbConnection = New OleDbConnection
+            Using thisconnection As OleDbConnection = New OleDbConnection
             Dim myStr As String
             thisconnection.ConnectionString = "Provider = Microsoft.Jet.OLEDB.4.0 ; Data Source = " + General.currAppPath + "\caldero.mdb"
             thisconnection.Open()
@@ -423,6 +426,7 @@ Partial Public Class frmMain
             cmd.ExecuteNonQuery()
             thisconnection.Close()
             thisconnection.Dispose()
+            End Using
 
             ' This updates the in-memory profile table, so the form shows the new status without a
             ' reload. If the profile is not in the loaded table, the lookup gives Nothing and the
@@ -435,6 +439,12 @@ Partial Public Class frmMain
             General.Log("frmMain.vb - PrintSkinReport() Description: PrintSkinReport Fail", ex.Message)
         End Try
     End Function
+
+    Private Sub DrawImageFromFile(ByVal g As Graphics, ByVal path As String, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer)
+        Using img As New Bitmap(path)
+            g.DrawImage(img, x, y, w, h)
+        End Using
+    End Sub
 
 
     ''' <summary>
