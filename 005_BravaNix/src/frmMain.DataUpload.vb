@@ -29,6 +29,8 @@ Partial Public Class frmMain
 
             objDB.Open()
 
+            Try
+
             objDataAdapter = New System.Data.OleDb.OleDbDataAdapter
             SQL = "SELECT * FROM Country where CountryKey = ?"
             objDataAdapter.SelectCommand = New OleDb.OleDbCommand(SQL, objDB)
@@ -39,7 +41,9 @@ Partial Public Class frmMain
 
             ' The filled DataSet keeps its rows after the connection closes, so reading them next
             ' still works.
+            Finally
             objDB.Close()
+            End Try
 
             Return CStr(objDataSet.Tables("Country").Rows(0).Item("CountryName"))
 
