@@ -70,10 +70,11 @@ Partial Public Class frmMain
         Dim FirstMonth As Integer
         Dim FirstYear As Integer
 
-        ' Month minus 12 is always zero or less for months 1 to 12, so the wrap below always runs.
-        ' FirstMonth ends up equal to the end month, and FirstYear one year earlier. Example: end
-        ' month 3 gives 3 - 12 = -9, wrapped to month 3 of the previous year.
-        FirstMonth = ChartEndDate.Month - 12
+        ' Month minus 11 is zero or less for months 1 to 11, so the wrap below runs except in December.
+        ' FirstMonth ends up one month after the end month, and FirstYear one year earlier (the same
+        ' year for December). Example: end month 3 gives 3 - 11 = -8, wrapped to month 4 of the
+        ' previous year.
+        FirstMonth = ChartEndDate.Month - 11
         FirstYear = ChartEndDate.Year
         If FirstMonth <= 0 Then
             FirstMonth = FirstMonth + 12
@@ -266,9 +267,9 @@ Partial Public Class frmMain
                     dr = dt_Profile.Rows(j)
                     If (dr("UUID") = currUUID And dr("CustomerID") = TempCustomerID And dr("RecordStatus") <> "Delete" And dr("RecordStatus") <> "Inactive") Then
                         OrderDate = dr("CreateDateTime")
-                        If OrderDate.Year = MapYear And OrderDate.Month = MapMonth Then
+                        If OrderDate.Year = MapYear And OrderDate.Month = MapMonth And (MapYear > ChartStartDate.Year Or (MapYear = ChartStartDate.Year And MapMonth >= ChartStartDate.Month)) Then
                             If MapYear = ChartEndDate.Year And MapMonth = ChartEndDate.Month Then
-                                If OrderDate.Day <= ChartEndDate.Day Then
+                                If OrderDate.Day <= ChartEndDate.Day And (MapYear <> ChartStartDate.Year Or MapMonth <> ChartStartDate.Month Or OrderDate.Day >= ChartStartDate.Day) Then
                                     RecCount = RecCount + 1
                                     FlagCountedCustomer = True
                                 End If
@@ -400,9 +401,9 @@ Partial Public Class frmMain
                                     OrderDate = dr("CreateDateTime")
                                     ' Same month and edge-day rules as GetMonthValue, so the
                                     ' flagged customers match the clicked bar's count.
-                                    If OrderDate.Year = EndYear And OrderDate.Month = EndMonth Then
+                                    If OrderDate.Year = EndYear And OrderDate.Month = EndMonth And (EndYear > ChartStartDate.Year Or (EndYear = ChartStartDate.Year And EndMonth >= ChartStartDate.Month)) Then
                                         If EndYear = ChartEndDate.Year And EndMonth = ChartEndDate.Month Then
-                                            If OrderDate.Day <= ChartEndDate.Day Then
+                                            If OrderDate.Day <= ChartEndDate.Day And (EndYear <> ChartStartDate.Year Or EndMonth <> ChartStartDate.Month Or OrderDate.Day >= ChartStartDate.Day) Then
                                                 RecCount = RecCount + 1
                                                 FlagCountedCustomer = True
                                             End If
