@@ -125,12 +125,12 @@ Partial Public Class frmMain
                     drs = dt.Rows(i)
                     If drs("UUID") = currUUID And drs("CustomerID") = customid And drs("RecordStatus") <> "Delete" And drs("RecordStatus") <> "Inactive" And drs("PlaceOrderItem") <> "N" And drs("PlaceOrderItem") <> "" Then
                         dt1 = drs("CreateDateTime")
-                        If dt1.Year = Year And dt1.Month = Month Then
+                        If dt1.Year = Year And dt1.Month = Month And (Year > ChartStartDate.Year Or (Year = ChartStartDate.Year And Month >= ChartStartDate.Month)) Then
                             ' Boundary months are partial. In ChartEndDate's month only days up to
                             ' its day count, and in ChartStartDate's month only days from its day
                             ' on.
                             If (Year = ChartEndDate.Year And Month = ChartEndDate.Month) Then
-                                If (dt1.Day <= ChartEndDate.Day) Then
+                                If (dt1.Day <= ChartEndDate.Day) And (Year <> ChartStartDate.Year Or Month <> ChartStartDate.Month Or dt1.Day >= ChartStartDate.Day) Then
                                     MonthValue = MonthValue + 1
                                 End If
                             ElseIf Year = ChartStartDate.Year And Month = ChartStartDate.Month Then
@@ -244,9 +244,9 @@ Partial Public Class frmMain
                                 drs = dt.Rows(j)
                                 If drs("UUID") = currUUID And drs("CustomerID") = customid And drs("RecordStatus") <> "Delete" And drs("RecordStatus") <> "Inactive" And drs("RecordStatus") <> "Inactive" And drs("PlaceOrderItem") <> "N" And drs("PlaceOrderItem") <> "" Then
                                     dt1 = drs("CreateDateTime")
-                                    If dt1.Year = Year And dt1.Month = Month Then
+                                    If dt1.Year = Year And dt1.Month = Month And (Year > ChartStartDate.Year Or (Year = ChartStartDate.Year And Month >= ChartStartDate.Month)) Then
                                         If (Year = ChartEndDate.Year And Month = ChartEndDate.Month) Then
-                                            If (dt1.Day <= ChartEndDate.Day) Then
+                                            If (dt1.Day <= ChartEndDate.Day) And (Year <> ChartStartDate.Year Or Month <> ChartStartDate.Month Or dt1.Day >= ChartStartDate.Day) Then
                                                 MonthValue = MonthValue + 1
                                                 blProfile = True
                                             End If
