@@ -66,9 +66,8 @@ Partial Public Class frmMain
                 ' keep the log file the most recent "1000" lines
                 Dim lstreader As System.IO.StreamReader = System.IO.File.OpenText(currAppPath & "\log.txt")
                 Dim intCount As Integer = 0
-                ' Counting stops at the first empty line or at end of file, and the trim below
-                ' relies on this count.
-                Do While lstreader.ReadLine <> ""
+                ' Counting stops at end of file, and the trim below relies on this count.
+                Do While lstreader.ReadLine() IsNot Nothing
                     intCount = intCount + 1
                 Loop
                 lstreader.Close()
