@@ -464,6 +464,7 @@ Partial Public Class frmMain
 
                     customSize = New System.Drawing.Size(120, 90)
                     ResizedImage = New Bitmap(objImage, customSize)
+                    objImage.Dispose()
                     e.Row.Cells(5).Image = ResizedImage
                 End If
 
