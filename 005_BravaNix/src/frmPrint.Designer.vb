@@ -120,7 +120,7 @@ Partial Class frmPrint
         '
         'frmPrint
         '
-        Me.AcceptButton = Me.Button4
+        Me.AcceptButton = Me.Button3
         Me.AutoScaleBaseSize = New System.Drawing.Size(6, 13)
         Me.BackColor = System.Drawing.Color.FromArgb(CType(CType(166, Byte), Integer), CType(CType(187, Byte), Integer), CType(CType(192, Byte), Integer))
         Me.CancelButton = Me.Button4
