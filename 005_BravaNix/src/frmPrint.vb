@@ -137,15 +137,19 @@ Public Class frmPrint
             Dim iLoop As Integer
             Dim currCustomer As DataRowView
             Dim thisRow As DataRow
+            Dim failed As Integer = 0
             For iLoop = 0 To Count - 1
-                currCustomer = dvCustomerList.Item(0)
+                currCustomer = dvCustomerList.Item(failed)
                 thisCustomerID = CInt(currCustomer.Item("CustomerID"))
                 thisProfileID = CInt(currCustomer.Item("ProfileID"))
 
                 '=================================================================================
                 'Generate Final Report.
                 '=================================================================================
-                Call PrintSkinReport(currUUID, thisCustomerID, thisProfileID)
+                If Not CBool(PrintSkinReport(currUUID, thisCustomerID, thisProfileID)) Then
+                    failed = failed + 1
+                    Continue For
+                End If
 
                 Dim aConn As New OleDbConnection
                 aConn.ConnectionString = "Provider = Microsoft.Jet.OLEDB.4.0 ; " _
@@ -164,7 +168,7 @@ Public Class frmPrint
                 thisRow.Item("PrintStatus") = "Y"
             Next
             Me.Enabled = True
-            Return True
+            Return failed = 0
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show(ex.Message, "LanveFen CaldeRo", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Enabled = True
@@ -187,18 +191,22 @@ Public Class frmPrint
             Dim iLoop As Integer
             Dim currCustomer As DataRowView
             Dim thisRow As DataRow
+            Dim failed As Integer = 0
             For iLoop = 0 To Count - 1
-                ' Always take the first row, as in PrintAllUnPrinted. Setting PrintStatus to 'Y'
-                ' drops the row out of the 'NewRecord' filter, so index 0 moves to the next
-                ' profile, and Count is fixed before the loop.
-                currCustomer = dvCustomerList.Item(0)
+                ' Take the first row not yet skipped, as in PrintAllUnPrinted. Setting PrintStatus
+                ' to 'Y' drops the row out of the 'NewRecord' filter, so the same index moves to the
+                ' next profile; a row whose report failed is skipped. Count is fixed before the loop.
+                currCustomer = dvCustomerList.Item(failed)
                 thisCustomerID = CInt(currCustomer.Item("CustomerID"))
                 thisProfileID = CInt(currCustomer.Item("ProfileID"))
 
                 '=================================================================================
                 'Generate Final Report.
                 '=================================================================================
-                Call PrintSkinReport(currUUID, thisCustomerID, thisProfileID)
+                If Not CBool(PrintSkinReport(currUUID, thisCustomerID, thisProfileID)) Then
+                    failed = failed + 1
+                    Continue For
+                End If
 
                 Dim aConn As New OleDbConnection
                 aConn.ConnectionString = "Provider = Microsoft.Jet.OLEDB.4.0 ; " _
@@ -216,7 +224,7 @@ Public Class frmPrint
                 thisRow.Item("PrintStatus") = "Y"
             Next
             Me.Enabled = True
-            Return True
+            Return failed = 0
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show(ex.Message, "LanveFen CaldeRo", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Enabled = True
@@ -304,7 +312,7 @@ Public Class frmPrint
             'If the font doesn't exist, popup a message and exit this function.
             If FontExist = False Then
                 MsgBox(GetLanguage("0193"), MsgBoxStyle.OkOnly, "LanveFen CaldeRo")
-                Exit Function
+                Return False
             End If
 
             ' Sizes are in points, the default unit of this Font constructor.
@@ -547,8 +555,8 @@ Public Class frmPrint
 
             step1 = "4"
             'Create a new bitmap with the proper image size and get the associated Graphics object for the bitmap
-            Dim trueImage As New Bitmap(640, 970)
-            Dim gfxImage As Graphics = Graphics.FromImage(trueImage)
+            Using trueImage As New Bitmap(640, 970)
+            Using gfxImage As Graphics = Graphics.FromImage(trueImage)
 
             'DRAW BACKGROUND
             Dim LabelColor1 As System.Drawing.Color = System.Drawing.Color.LightBlue
@@ -563,10 +571,10 @@ Public Class frmPrint
             gfxImage.DrawRectangle(Pens.Blue, 10, 10, 170, 120)   ' 6
 
             'DRAW PHOTO
-            gfxImage.DrawImage(New Bitmap(fullPath1 & "\Photo.bmp"), 11, 11, 169, 119)
+            DrawImageFile(gfxImage, fullPath, 11, 11, 169, 119)
             gfxImage.DrawRectangle(Pens.Blue, 185, 10, 445, 120)   ' 8
             gfxImage.FillRectangle(New SolidBrush(LabelColor2), New Rectangle(186, 11, 444, 119))
-            gfxImage.DrawImage(New Bitmap(currAppPath & "\report_logo.bmp"), 195, 20, 420, 50)
+            DrawImageFile(gfxImage, currAppPath & "\report_logo.bmp", 195, 20, 420, 50)
             gfxImage.DrawString(rowReport.CustomerName, fontdlg1, New SolidBrush(System.Drawing.Color.Gray), 200, 80)
 
             'DRAW PICTURE 1
@@ -579,7 +587,8 @@ Public Class frmPrint
             gfxImage.DrawString(rowReport.LabelText1, fontdlg2, New SolidBrush(System.Drawing.Color.DarkBlue), 158, 142, stringFormat)
             gfxImage.DrawRectangle(Pens.Blue, New Rectangle(5, 160, 310, 250))   ' 3
             Dim texImagePath As String = fullPath1 & "\" & thisRowProfile.Item("ProfileID") & "\textureGraph.bmp"
-            gfxImage.DrawImage(New Bitmap(texImagePath), 6, 161, 309, 249)
+            If Not File.Exists(texImagePath) Then texImagePath = currAppPath & "\test.jpg"
+            DrawImageFile(gfxImage, texImagePath, 6, 161, 309, 249)
 
             'DRAW PICTURE 2
             gfxImage.DrawRectangle(Pens.Blue, New Rectangle(325, 140, 310, 20)) ' 4
@@ -587,7 +596,8 @@ Public Class frmPrint
             gfxImage.DrawString(rowReport.LabelText2, fontdlg2, New SolidBrush(System.Drawing.Color.DarkBlue), 481, 142, stringFormat)
             gfxImage.DrawRectangle(Pens.Blue, New Rectangle(325, 160, 310, 250)) ' 5
             Dim discImagePath As String = fullPath1 & "\" & thisRowProfile.Item("ProfileID") & "\" & imageText
-            gfxImage.DrawImage(New Bitmap(discImagePath), 326, 161, 309, 249)
+            If Not File.Exists(discImagePath) Then discImagePath = currAppPath & "\test.jpg"
+            DrawImageFile(gfxImage, discImagePath, 326, 161, 309, 249)
 
             'DRAW PICTURE 3
             gfxImage.DrawRectangle(Pens.Blue, New Rectangle(5, 415, 310, 20))   ' 7
@@ -595,7 +605,8 @@ Public Class frmPrint
             gfxImage.DrawString(rowReport.LabelText3, fontdlg2, New SolidBrush(System.Drawing.Color.DarkBlue), 158, 417, stringFormat)
             gfxImage.DrawRectangle(Pens.Blue, New Rectangle(5, 435, 310, 250))   ' 8
             Dim wrinImagePath As String = fullPath1 & "\" & thisRowProfile.Item("ProfileID") & "\wrinkleGraph.bmp"
-            gfxImage.DrawImage(New Bitmap(wrinImagePath), 6, 436, 309, 249)
+            If Not File.Exists(wrinImagePath) Then wrinImagePath = currAppPath & "\test.jpg"
+            DrawImageFile(gfxImage, wrinImagePath, 6, 436, 309, 249)
 
             'DRAW PICTURE 4
             gfxImage.DrawRectangle(Pens.Blue, New Rectangle(325, 415, 310, 20))  ' 9
@@ -603,7 +614,8 @@ Public Class frmPrint
             gfxImage.DrawString(rowReport.LabelText4, fontdlg2, New SolidBrush(System.Drawing.Color.DarkBlue), 481, 417, stringFormat)
             gfxImage.DrawRectangle(Pens.Blue, New Rectangle(325, 435, 310, 250)) ' 10
             Dim poreImagePath As String = fullPath1 & "\" & thisRowProfile.Item("ProfileID") & "\PoresGraph.bmp"
-            gfxImage.DrawImage(New Bitmap(poreImagePath), 326, 436, 309, 249)
+            If Not File.Exists(poreImagePath) Then poreImagePath = currAppPath & "\test.jpg"
+            DrawImageFile(gfxImage, poreImagePath, 326, 436, 309, 249)
 
             '===============================================================================================
             ' add skin findings text
@@ -655,6 +667,8 @@ Public Class frmPrint
             trueImage.Save(ImageTempOutputPath, System.Drawing.Imaging.ImageFormat.Jpeg)
 
             trueImage.Dispose()
+            End Using
+            End Using
 
             ' This must be set before pd.Print() below. pd_PrintPage reads this field to find the
             ' image to draw, and Print raises PrintPage before it returns.
@@ -664,11 +678,19 @@ Public Class frmPrint
             Dim pd As Printing.PrintDocument = New Printing.PrintDocument
             AddHandler pd.PrintPage, AddressOf pd_PrintPage
             pd.Print()
+            Return True
 
         Catch ex As Exception
             Log("frmPrint.vb - PrintSkinReport() Description: PrintSkinReport Fail", ex.Message)
+            Return False
         End Try
     End Function
+
+    Private Sub DrawImageFile(ByVal g As Graphics, ByVal fileName As String, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer)
+        Using img As New Bitmap(fileName)
+            g.DrawImage(img, x, y, w, h)
+        End Using
+    End Sub
 
 
     Private Function GetImageData(ByVal fileName As String) As Byte()
@@ -682,12 +704,13 @@ Public Class frmPrint
             ' open image file and read the data ( binary format )
             ' ==================================================================
             Dim b As BinaryReader
-            Dim f As FileStream = New FileStream(fileName, FileMode.Open, FileAccess.Read)
+            Using f As FileStream = New FileStream(fileName, FileMode.Open, FileAccess.Read)
             b = New BinaryReader(f)
 
             ' The length is converted to Int32, so a file over 2 GB throws. The catch below logs
             ' it and the function returns Nothing.
             Return b.ReadBytes(Convert.ToInt32(b.BaseStream.Length))
+            End Using
         Catch ex As Exception
             Log("frmPrint.vb - GetImageData() Description: GetImageData Fail", ex.Message)
         End Try
