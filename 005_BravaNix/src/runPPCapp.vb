@@ -1,6 +1,7 @@
 Module runPPCapp
     Public Declare Unicode Function CeRapiInit Lib "rapi.dll" () As Integer
     Public Declare Unicode Function CeRapiUninit Lib "rapi.dll" () As Integer
+    Private Declare Unicode Function CeCloseHandle Lib "rapi.dll" (ByVal hObject As IntPtr) As Integer
     Public Declare Unicode Function CeCreateProcess Lib "rapi.dll" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal Filename As String, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal param As String, ByVal procAttr As Integer, ByVal threadAttr As Integer, ByVal boolh As Integer, ByVal creFlags As Integer, ByVal env As Integer, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal curDir As String, ByVal si As Integer, ByRef pi As PROCESSINFO) As Integer
 
     Public Structure PROCESSINFO
@@ -21,6 +22,10 @@ Module runPPCapp
             ret = CeCreateProcess(fileName, Nothing, 0, 0, 0, 0, 0, Nothing, 0, pi)
         Else
             ret = CeCreateProcess(fileName, CmdLine, 0, 0, 0, 0, 0, Nothing, 0, pi)
+        End If
+        If ret <> 0 Then
+            CeCloseHandle(pi.hProcess)
+            CeCloseHandle(pi.hThread)
         End If
         ' ret already holds the result, so the session can close before it is checked.
         CeRapiUninit()

@@ -1,5 +1,5 @@
 /* Stand-in for the desktop's rapi.dll (remote API to the connected device): CeRapiInit,
-   CeRapiUninit and CeCreateProcess. The device is the folder named by DEVICE_ROOT (device path
+   CeRapiUninit, CeCreateProcess and CeCloseHandle. The device is the folder named by DEVICE_ROOT (device path
    \A\B is $DEVICE_ROOT/A/B); CeCreateProcess starts the mapped .NET exe under mono with
    MONO_IOMAP=all, detached, in its own folder. The callers declare the entries Unicode, but
    Mono passes a VB Declare's strings as UTF-8; UTF-16 text is taken too. */
@@ -140,4 +140,10 @@ int CeCreateProcess(const void *appName, const void *cmdLine, int procAttr, int 
     if (pi)
         pi->hProcess = pi->hThread = pi->dwProcessId = pi->dwThreadId = pid;
     return 1;
+}
+
+/* The handles CeCreateProcess gives are the process id, so no handle is held to release. */
+int CeCloseHandle(intptr_t handle)
+{
+    return handle != 0;
 }
