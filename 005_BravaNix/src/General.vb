@@ -173,6 +173,15 @@ Public Module General
     End Function
 
     ''' <summary>
+    ''' Draws the image in FileName at x, y in a w x h box, releasing the file once drawn.
+    ''' </summary>
+    Public Sub DrawImageFile(ByVal g As Graphics, ByVal FileName As String, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer)
+        Using img As New Bitmap(FileName)
+            g.DrawImage(img, x, y, w, h)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' True when the update reminder is due: automatic update is on (no NoAutoUpdate.txt) and
     ''' LastCheckDate.txt is missing or at least two weeks old.
     ''' </summary>

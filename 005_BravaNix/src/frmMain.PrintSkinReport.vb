@@ -301,12 +301,12 @@ Partial Public Class frmMain
             oGraphic.FillRectangle(System.Drawing.Brushes.LightBlue, New Rectangle(6, 6, 629, 129))
             'Photo
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 10, 10, 170, 120)
-            DrawImageFromFile(oGraphic, customerPhotoDir, 11, 11, 169, 119)
+            DrawImageFile(oGraphic, customerPhotoDir, 11, 11, 169, 119)
 
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 185, 10, 445, 120)
             oGraphic.FillRectangle(System.Drawing.Brushes.White, New Rectangle(186, 11, 444, 119))
             'Logo
-            DrawImageFromFile(oGraphic, General.currAppPath + "\report_logo.bmp", 195, 20, 420, 50)
+            DrawImageFile(oGraphic, General.currAppPath + "\report_logo.bmp", 195, 20, 420, 50)
 
             'Customer Name            
             oGraphic.DrawString(tmpRow.CustomerName, MyFont, System.Drawing.Brushes.Gray, 200, 80)
@@ -322,7 +322,7 @@ Partial Public Class frmMain
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 160, 310, 250)
 
             Dim textureImage As String = thisCustomerPhotoPath + "\" & thisProfileRow("ProfileID") & "\" & "textureGraph.bmp"
-            DrawImageFromFile(oGraphic, textureImage, 6, 161, 309, 249)
+            DrawImageFile(oGraphic, textureImage, 6, 161, 309, 249)
 
             'Discoloration Percentile            
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 325, 140, 310, 20)
@@ -331,7 +331,7 @@ Partial Public Class frmMain
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 325, 160, 310, 250)
 
             Dim discImage As String = thisCustomerPhotoPath + "\" & thisProfileRow("ProfileID") & "\" & imageName
-            DrawImageFromFile(oGraphic, discImage, 326, 161, 309, 249)
+            DrawImageFile(oGraphic, discImage, 326, 161, 309, 249)
 
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 415, 310, 20)
             oGraphic.FillRectangle(System.Drawing.Brushes.LightBlue, New Rectangle(6, 416, 309, 19))
@@ -339,7 +339,7 @@ Partial Public Class frmMain
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 5, 435, 310, 250)
 
             Dim wrinklesImage As String = thisCustomerPhotoPath + "\" & thisProfileRow("ProfileID") & "\" & "wrinkleGraph.bmp"
-            DrawImageFromFile(oGraphic, wrinklesImage, 6, 436, 309, 249)
+            DrawImageFile(oGraphic, wrinklesImage, 6, 436, 309, 249)
 
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 325, 415, 310, 20)
             oGraphic.FillRectangle(System.Drawing.Brushes.LightBlue, New Rectangle(326, 416, 309, 19))
@@ -347,7 +347,7 @@ Partial Public Class frmMain
             oGraphic.DrawRectangle(System.Drawing.Pens.Blue, 325, 435, 310, 250)
 
             Dim poresImage As String = thisCustomerPhotoPath + "\" & thisProfileRow("ProfileID") & "\" & "PoresGraph.bmp"
-            DrawImageFromFile(oGraphic, poresImage, 326, 436, 309, 249)
+            DrawImageFile(oGraphic, poresImage, 326, 436, 309, 249)
 
             Dim leftDrawFormat As New StringFormat
             leftDrawFormat.Alignment = StringAlignment.Near
@@ -439,12 +439,6 @@ Partial Public Class frmMain
             General.Log("frmMain.vb - PrintSkinReport() Description: PrintSkinReport Fail", ex.Message)
         End Try
     End Function
-
-    Private Sub DrawImageFromFile(ByVal g As Graphics, ByVal path As String, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer)
-        Using img As New Bitmap(path)
-            g.DrawImage(img, x, y, w, h)
-        End Using
-    End Sub
 
 
     ''' <summary>

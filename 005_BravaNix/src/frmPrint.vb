@@ -686,12 +686,6 @@ Public Class frmPrint
         End Try
     End Function
 
-    Private Sub DrawImageFile(ByVal g As Graphics, ByVal fileName As String, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer)
-        Using img As New Bitmap(fileName)
-            g.DrawImage(img, x, y, w, h)
-        End Using
-    End Sub
-
 
     Private Function GetImageData(ByVal fileName As String) As Byte()
         Try
