@@ -377,29 +377,8 @@ Partial Public Class frmMain
         DateTimePicker1.Enabled = True
         DateTimePicker2.Enabled = True
 
-        Dim SortKeyText As String = ""
-        If SortKeyString = "Name" Then
-            SortKeyText = "0024"
-        End If
-
-        If SortKeyString = "Phone" Then
-            SortKeyText = "0025"
-        End If
-
-        If SortKeyString = "Profile Date" Then
-            SortKeyText = "0026"
-        End If
-
-        If SortKeyString = "# Profiles" Then
-            SortKeyText = "0027"
-        End If
-
-        If SortKeyString = "Rating" Then
-            SortKeyText = "0028"
-        End If
-
         lblMyProfilesMainTitle.Text = GetLanguage("0021")
-        lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(FieldName)", GetLanguage(SortKeyText))
+        lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(FieldName)", TranslatedSortKeyName())
         lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(start)", FormattingDate(DateTimePicker1.Value))
         lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(end)", FormattingDate(DateTimePicker2.Value))
         ' Without a device, the sort and date title is replaced by the plain My Profiles caption.
