@@ -319,7 +319,7 @@ Public Class frmRecommend
             If InStr(userProfile.Answers, "skn016|151") > 0 And brecommend = False Then
                 ' Triggered by answer skn016|151 at the first real row whose type id is
                 ' numerically 3 or above. brecommend limits this to one insertion per run.
-                If key >= 1 And Val(bufferProdTypeID(key)) >= 3 Then
+                If Val(bufferProdTypeID(key)) >= 3 Then
                     x = 1
                     Do
                         If bufferProdID(x) = "110" Then
