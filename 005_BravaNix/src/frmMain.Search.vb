@@ -234,14 +234,7 @@ Partial Public Class frmMain
 
         lblMyProfilesMainTitle.Text = GetLanguage("0021")
 
-        Dim LangCode As String = ""
-        If SortKeyString = "Name" Then LangCode = "0024"
-        If SortKeyString = "Phone" Then LangCode = "0025"
-        If SortKeyString = "Profile Date" Then LangCode = "0026"
-        If SortKeyString = "# Profiles" Then LangCode = "0027"
-        If SortKeyString = "Rating" Then LangCode = "0028"
-
-        lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(FieldName)", GetLanguage(LangCode))
+        lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(FieldName)", TranslatedSortKeyName())
         lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(start)", FormattingDate(DateTimePicker1.Value))
         lblMyProfilesMainTitle.Text = lblMyProfilesMainTitle.Text.Replace("(end)", FormattingDate(DateTimePicker2.Value))
 
