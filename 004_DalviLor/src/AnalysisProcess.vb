@@ -2163,6 +2163,7 @@ Module AnalysisProcess
             If cumHist(threshold) = 0 Then
                 meanLow = 0
             Else
+                meanLow = 0
                 For al = 0 To threshold
                     meanLow += al * greyHist(al)
                 Next
@@ -2171,6 +2172,7 @@ Module AnalysisProcess
             If cumHist(threshold) = cumHist(255) Then
                 meanHigh = 0
             Else
+                meanHigh = 0
                 For am = threshold + 1 To 255
                     meanHigh += am * greyHist(am)
                 Next

@@ -148,6 +148,22 @@ Public Class ImagingTests
   End Sub
 
   <Fact>
+  Public Sub D5_DrynessTakesEachThresholdsOwnMeans()
+    ' Greys 30 and 160 with a 4 x 4 patch of 104: the threshold is 50, so the patch is the one dry region.
+    Dim file As String = Path.Combine(root, "dry.bmp")
+    Using b As New Bitmap(40, 40, Imaging.PixelFormat.Format24bppRgb)
+      For y As Integer = 0 To 39
+        For x As Integer = 0 To 39
+          Dim v As Integer = If(y < 20, 30, If(x >= 18 And x < 22 And y >= 28 And y < 32, 104, 160))
+          b.SetPixel(x, y, Color.FromArgb(v, v, v))
+        Next
+      Next
+      b.Save(file, Imaging.ImageFormat.Bmp)
+    End Using
+    Assert.Equal(2, CInt(dryness(file, "", "")))
+  End Sub
+
+  <Fact>
   Public Sub D6_ProfileKeepsTheBestDiscolorationSetAndTotalsWithTheMarketWeighting()
     Dim f As String = NewProfile("Anna", 3, 10, 2)
     classProfile.scoreDiscoloration2 = classProfile.scoreDiscoloration1 - 50
