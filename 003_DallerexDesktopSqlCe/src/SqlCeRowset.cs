@@ -1181,10 +1181,9 @@ namespace Dallerex.DesktopSqlCe
 
 			dts.MappingName = strName;
 			
-			// The loop starts at 1, so the first column (the bookmark slot when there is one)
-			// never gets a style. Types not listed, including those with empty cases, get no grid
-			// column either.
-			for(i = 1; i < nCols; ++ i)
+			// The loop starts past the bookmark slot when there is one, so the bookmark never gets a
+			// style. Types not listed, including those with empty cases, get no grid column either.
+			for(i = HasBookmark ? 1 : 0; i < nCols; ++ i)
 				switch(m_arrCol[i].Type.OleDbType)
 				{
 					case(OleDbType.DATE):
