@@ -421,9 +421,8 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub picMan1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picMan1.Click
         If System.IO.File.Exists(currAppPath & "\CaldeRo_Manual.pdf") Then
-            ' The key is opened with write access requested, although it is only tested for
-            ' presence.
-            Dim RK As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\Adobe\\Acrobat Reader", True)
+            ' The key is opened read-only; it is only tested for presence.
+            Dim RK As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\Adobe\\Acrobat Reader")
 
             If RK Is Nothing Then
                 Dim objr As DialogResult
@@ -453,7 +452,7 @@ Partial Public Class frmMain
 
     Private Sub picMan3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles picMan3.Click
         If System.IO.File.Exists(currAppPath & "\AximX51_Manual.pdf") Then
-            Dim RK As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\Adobe\\Acrobat Reader", True)
+            Dim RK As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\\Adobe\\Acrobat Reader")
 
             If RK Is Nothing Then
                 Dim objr As DialogResult
