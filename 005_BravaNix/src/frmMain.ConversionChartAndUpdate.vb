@@ -280,6 +280,11 @@ Partial Public Class frmMain
     End Sub
 
     Public Sub OnDisconnected_2(ByVal sender As Object, ByVal e As Jscape.Sftp.SftpDisconnectedEventArgs)
+        ' WorkOnFTP disconnects on the update's own thread; the form's controls change on the form's.
+        If InvokeRequired Then
+            Invoke(New MethodInvoker(Sub() OnDisconnected_2(sender, e)))
+            Exit Sub
+        End If
 
         lblSoftwareUpdate.Text = General.GetLanguage("0053")
         lblSoftwareUpdate.Update()
@@ -296,6 +301,12 @@ Partial Public Class frmMain
         Dim TotKb As Long = e.TotalBytes / 1024
 
         Dim PercentComplete As Integer = CInt(TransferredKb / TotKb * 100)
+        ' A download on the update's own thread raises this there: the overflow above still reaches
+        ' WorkOnFTP, and the controls change on the form's thread.
+        If InvokeRequired Then
+            Invoke(New MethodInvoker(Sub() OnProgress_2(Sender, e)))
+            Exit Sub
+        End If
         lblDownload.Text = General.GetLanguage("0116") & e.File.Substring(e.File.LastIndexOf("/") + 1) & " ( " & TransferredKb & " / " & TotKb & " KB )"
         lblDownload.Update()
         pgSoftwareUpdate.Value = PercentComplete
@@ -305,8 +316,8 @@ Partial Public Class frmMain
 
     Public Sub WorkOnFTP()
 
-        lblSoftwareUpdate.Text = General.GetLanguage("0117")
-        lblSoftwareUpdate.Update()
+        Invoke(New MethodInvoker(Sub() lblSoftwareUpdate.Text = General.GetLanguage("0117")))
+        Invoke(New MethodInvoker(AddressOf lblSoftwareUpdate.Update))
 
         Try
             Dim SvVersion As String = "/home/swupdate/software_update/ServerVersion.txt"
@@ -314,12 +325,12 @@ Partial Public Class frmMain
             sftp.Download("ServerVersion.txt")
 
         Catch ex As Exception
-            If ex.Message = "Arithmetic operation resulted in an overflow." Then
+            If TypeOf ex Is OverflowException Then
                 'Carry on...
             Else
                 sftp.Disconnect()
 
-                plSoftwareUpdate.Visible = False
+                Invoke(New MethodInvoker(Sub() plSoftwareUpdate.Visible = False))
 
                 MessageBox.Show(General.GetLanguage("0118"), _
                 "LanveFen CaldeRo", MessageBoxButtons.OK, _
@@ -330,7 +341,7 @@ Partial Public Class frmMain
                     MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
 
-                PictureBox74.Enabled = True
+                Invoke(New MethodInvoker(Sub() PictureBox74.Enabled = True))
 
                 Exit Sub
             End If
@@ -340,8 +351,8 @@ Partial Public Class frmMain
         writer.WriteLine(Today)
         writer.Close()
 
-        lblSoftwareUpdate.Text = General.GetLanguage("0119")
-        lblSoftwareUpdate.Update()
+        Invoke(New MethodInvoker(Sub() lblSoftwareUpdate.Text = General.GetLanguage("0119")))
+        Invoke(New MethodInvoker(AddressOf lblSoftwareUpdate.Update))
 
         Dim MktRow As DataRow = Distributor_ds.Distributor.FindByUUID(General.currUUID)
         Dim CurrMkt As String = "Country=" & MktRow.Item("MarketID")
@@ -375,8 +386,8 @@ Partial Public Class frmMain
 
                     If (StringVersionMajor = CurrVersionMajor And StringVersionMinor > CurrVersionMinor) Or (StringVersionMajor > CurrVersionMajor) Then
 
-                        lblSoftwareUpdate.Text = General.GetLanguage("0120")
-                        lblSoftwareUpdate.Update()
+                        Invoke(New MethodInvoker(Sub() lblSoftwareUpdate.Text = General.GetLanguage("0120")))
+                        Invoke(New MethodInvoker(AddressOf lblSoftwareUpdate.Update))
 
                         Dim sDirName As String = LocalVerReader.ReadLine()
 
@@ -408,12 +419,12 @@ Partial Public Class frmMain
                             CurrUpdateVer = sDirName
 
                         Catch ex As Exception
-                            If ex.Message = "Arithmetic operation resulted in an overflow." Then
+                            If TypeOf ex Is OverflowException Then
                                 'Carry on...
                             Else
                                 sftp.Disconnect()
 
-                                plSoftwareUpdate.Visible = False
+                                Invoke(New MethodInvoker(Sub() plSoftwareUpdate.Visible = False))
 
                                 MessageBox.Show(General.GetLanguage("0121"), _
                                 "LanveFen CaldeRo", MessageBoxButtons.OK, _
@@ -424,7 +435,7 @@ Partial Public Class frmMain
                                     MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
 
-                                PictureBox74.Enabled = True
+                                Invoke(New MethodInvoker(Sub() PictureBox74.Enabled = True))
                                 LocalVerReader.Close()
 
                                 Exit Sub
@@ -456,8 +467,8 @@ Partial Public Class frmMain
 
                     If (StringVersionMajor = CurrVersionMajor And StringVersionMinor > CurrVersionMinor) Or (StringVersionMajor > CurrVersionMajor) Then
 
-                        lblSoftwareUpdate.Text = General.GetLanguage("0122")
-                        lblSoftwareUpdate.Update()
+                        Invoke(New MethodInvoker(Sub() lblSoftwareUpdate.Text = General.GetLanguage("0122")))
+                        Invoke(New MethodInvoker(AddressOf lblSoftwareUpdate.Update))
 
                         Dim sDirName As String = LocalVerReader.ReadLine()
 
@@ -477,12 +488,12 @@ Partial Public Class frmMain
                             PPCwriter.Close()
 
                         Catch ex As Exception
-                            If ex.Message = "Arithmetic operation resulted in an overflow." Then
+                            If TypeOf ex Is OverflowException Then
                                 'Carry on...
                             Else
                                 sftp.Disconnect()
 
-                                plSoftwareUpdate.Visible = False
+                                Invoke(New MethodInvoker(Sub() plSoftwareUpdate.Visible = False))
 
                                 MessageBox.Show(General.GetLanguage("0121"), _
                                 "LanveFen CaldeRo", MessageBoxButtons.OK, _
@@ -492,7 +503,7 @@ Partial Public Class frmMain
                                     "LanveFen CaldeRo", MessageBoxButtons.OK, _
                                     MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
-                                PictureBox74.Enabled = True
+                                Invoke(New MethodInvoker(Sub() PictureBox74.Enabled = True))
                                 LocalVerReader.Close()
 
                                 Exit Sub
@@ -522,7 +533,7 @@ Partial Public Class frmMain
                        MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
                 Process.Start(General.currAppPath & "\PPC_Installer\LanveFenCaldeRoInstaller.exe")
-                plSoftwareUpdate.Visible = False
+                Invoke(New MethodInvoker(Sub() plSoftwareUpdate.Visible = False))
             End If
 
             If CurrUpdateVer <> "" Then
@@ -533,14 +544,16 @@ Partial Public Class frmMain
 
                 'Launch Desktop Install package
                 Process.Start(General.currAppPath & "\DesktopInstall\" & CurrUpdateVer & "\Setup.Exe")
-                plSoftwareUpdate.Visible = False
+                Invoke(New MethodInvoker(Sub() plSoftwareUpdate.Visible = False))
                 Application.Exit()
+                ' The form is closing: nothing is left to enable on it.
+                Exit Sub
             End If
 
 
         Else
 
-            plSoftwareUpdate.Visible = False
+            Invoke(New MethodInvoker(Sub() plSoftwareUpdate.Visible = False))
 
             MessageBox.Show(General.GetLanguage("0125"), _
             "LanveFen CaldeRo", MessageBoxButtons.OK, _
@@ -548,7 +561,7 @@ Partial Public Class frmMain
 
         End If
 
-        PictureBox74.Enabled = True
+        Invoke(New MethodInvoker(Sub() PictureBox74.Enabled = True))
 
     End Sub
 
